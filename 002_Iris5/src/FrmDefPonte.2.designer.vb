@@ -1,0 +1,54 @@
+Partial Class FrmDefPonte
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CboCat As System.Windows.Forms.ComboBox
+    Friend WithEvents GrdMat As System.Windows.Forms.DataGridView
+    Friend WithEvents GrpDati As System.Windows.Forms.GroupBox
+    Friend WithEvents RbtDatoUte As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10355 As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10456 As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10351 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents TxtLambda As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents CboCatMat As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents TxtMu As System.Windows.Forms.TextBox
+    Friend WithEvents TxtDescrMat As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents GrdSpessOrizz As DataGridView
+    Friend WithEvents Column6 As DataGridViewTextBoxColumn
+    Friend WithEvents Column9 As DataGridViewTextBoxColumn
+    Friend WithEvents GrdSpessVert As DataGridView
+    Friend WithEvents CtmMat As ContextMenuStrip
+    Friend WithEvents MnuCopia As ToolStripMenuItem
+    Friend WithEvents MnuIns As ToolStripMenuItem
+    Friend WithEvents MnuDiv As ToolStripMenuItem
+    Friend WithEvents PicGraf As PictureBox
+    Friend WithEvents BtnCalc As Button
+    Friend WithEvents Label16 As Label
+    Friend WithEvents TxtDescrPonte As TextBox
+    Friend WithEvents GrdU As DataGridView
+    Friend WithEvents MnuElim As ToolStripMenuItem
+    Friend WithEvents PnlGraf As Panel
+    Friend WithEvents BtnZoomPiu As Button
+    Friend WithEvents BtnZoomMeno As Button
+    Friend WithEvents TabPonte As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents CboMese As ComboBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents TxtTest As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents TxtURest As TextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents TabPage4 As TabPage
+    Friend WithEvents GrdStrutt As DataGridView
+    Friend WithEvents Column13 As DataGridViewButtonColumn
+End Class

@@ -1,0 +1,56 @@
+Partial Class FrmDefPonte
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents TxtUr1 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtT1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents CboBint1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents TxtUr2 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtT2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents CboBint2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents TxtUr3 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtT3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents CboBint3 As System.Windows.Forms.ComboBox
+    Friend WithEvents MnuCol As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BtnUndo As System.Windows.Forms.Button
+    Friend WithEvents BtnRedo As System.Windows.Forms.Button
+    Friend WithEvents BtnInfo As System.Windows.Forms.Button
+    Friend WithEvents PanelV As System.Windows.Forms.Panel
+    Friend WithEvents PanelO As System.Windows.Forms.Panel
+    Friend WithEvents BtnSalva As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents RbtDatoLett As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato6946 As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato11552 As System.Windows.Forms.RadioButton
+    Friend WithEvents PnlBtr0 As System.Windows.Forms.Panel
+    Friend WithEvents CboBtr0 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents TxtBtr0 As System.Windows.Forms.TextBox
+    Friend WithEvents BtnBtr0 As System.Windows.Forms.Button
+    Friend WithEvents PnlBtr1 As System.Windows.Forms.Panel
+    Friend WithEvents BtnBtr1 As System.Windows.Forms.Button
+    Friend WithEvents CboBtr1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents TxtBtr1 As System.Windows.Forms.TextBox
+    Friend WithEvents PnlBtr2 As System.Windows.Forms.Panel
+    Friend WithEvents BtnBtr2 As System.Windows.Forms.Button
+    Friend WithEvents CboBtr2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+End Class
