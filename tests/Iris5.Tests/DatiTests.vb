@@ -1,11 +1,9 @@
-Imports System.Windows.Forms
-
 ' The shipped data (DATI\zenvozo.mdb through OleDb, DATI\zenvozoU.db through SQLite) as the library opens
 ' and reads it from the test output folder, which is percorsoAppl.
 Public Class DatiTests
 
-    Private Shared Function Griglia(ParamArray nomi As String()) As DataGridView
-        Dim grd As New DataGridView
+    Private Shared Function Griglia(ParamArray nomi As String()) As System.Windows.Forms.DataGridView
+        Dim grd As New System.Windows.Forms.DataGridView
         For Each n As String In nomi
             grd.Columns.Add(n, n)
         Next
@@ -24,7 +22,7 @@ Public Class DatiTests
     Public Sub CaricaMat_MaterialiDiNormaPaginatiNellaGriglia()
         ZenvozoIO.ImpostaDB()
         Dim grd = Griglia("c0", "c1", "c2", "c3", "c4", "c5", "c6", "c7", "c8", "c9")
-        Dim lbl As New Label, btn As New Button
+        Dim lbl As New System.Windows.Forms.Label, btn As New System.Windows.Forms.Button
         ZenvozoForm.CaricaMat(grd, lbl, btn, "MET", "", "10456", 0, 2)
         Assert.Equal(2, grd.Rows.Count)
         Assert.Equal("Acciaio", grd.Rows(1).Cells(1).Value)
@@ -37,7 +35,7 @@ Public Class DatiTests
     Public Sub CaricaMat_MurSolMostranoMassaSuperficialeEResistenza()
         ZenvozoIO.ImpostaDB()
         Dim grd = Griglia("c0", "c1", "c2", "c3", "c4", "c5", "c6", "c7", "c8", "c9")
-        Dim lbl As New Label, btn As New Button
+        Dim lbl As New System.Windows.Forms.Label, btn As New System.Windows.Forms.Button
         ZenvozoForm.CaricaMat(grd, lbl, btn, "MUR", "", "10351p2", 2, 2)
         Assert.False(grd.Columns(3).Visible)
         Assert.True(grd.Columns(6).Visible)
