@@ -3,7 +3,7 @@
 Public Class DatiTests
 
     Private Shared Function Griglia(ParamArray nomi As String()) As System.Windows.Forms.DataGridView
-        Dim grd As New System.Windows.Forms.DataGridView
+        Dim grd As New System.Windows.Forms.DataGridView With {.AllowUserToAddRows = False}
         For Each n As String In nomi
             grd.Columns.Add(n, n)
         Next
