@@ -849,7 +849,7 @@ Public Class ClsGrafA
             Next
         Else
             For i As Integer = 0 To 12
-                nx(i) = x0 + mPonte.finestra(i) * mScala
+                nx(i) = x0 + mPonte.SpessEfX(i) * mScala
                 ny(i) = y0 - mPonte.SpessEfY(i) * mScala
                 If i >= 6 Then
                     ny(i) += 1

@@ -951,10 +951,10 @@ Public Class ClsGrafB
             Return
         End If
 
-        ' Any other bDef takes positions from mPonte.X and SpessEfY, which need at least 11 and 9
+        ' Any other bDef takes positions from mPonte.SpessEfX and SpessEfY, which need at least 11 and 9
         ' entries.
         For i = 0 To 10
-            nx(i) = x0 + mPonte.X(i) * mScala
+            nx(i) = x0 + mPonte.SpessEfX(i) * mScala
         Next
         For i = 0 To 8
             ny(i) = y0 - mPonte.SpessEfY(i) * mScala

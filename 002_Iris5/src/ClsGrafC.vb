@@ -517,9 +517,9 @@ Public Class ClsGrafC
         Else
             'calcolo delel subordinate
             For i As Integer = 0 To 2
-                ' Spess and SpessEfY must hold offsets from the origin, not single thicknesses,
+                ' SpessEfX and SpessEfY must hold offsets from the origin, not single thicknesses,
                 ' for indices 0 to 2.
-                nx(i) = x0 + (mPonte.Spess(i) * mScala)
+                nx(i) = x0 + (mPonte.SpessEfX(i) * mScala)
                 ny(i) = y0 - (mPonte.SpessEfY(i) * mScala)
             Next
         End If

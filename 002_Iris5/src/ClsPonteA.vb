@@ -215,7 +215,7 @@ Public Class ClsPonteA
 
             Case 0
 
-                If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
 
                     ' Best is True when no conductive mParSup layer lies between this one and an
                     ' end. Such a layer only loses its mParSup side, unless the mParInf layer at
@@ -286,12 +286,12 @@ Public Class ClsPonteA
 
                 Select Case indOrizz
                     Case 1 To nodo.Nadd1
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             nodo.mat(nodo.Madd1 + nodo.M + nodo.Madd - indVert, nodo.Nadd1 + nodo.N + nodo.Nadd - indOrizz).Annulla()
                         End If
                     Case nodo.Nadd1 + 1 To nodo.Nadd1 + nodo.N
 
-                        If Me.get_Mtrl(indOrizz, indVert).Lambda = 0 Then
+                        If Me.Mtrl(indOrizz, indVert).Lambda = 0 Then
                             If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 ' The last Madd1 row is never removed. Thickness 0 marks it
                                 ' absent, and CalcDelta and Ridim's scans pass over it.
@@ -309,13 +309,13 @@ Public Class ClsPonteA
                                 nodo.Madd1 -= 1
                             End If
                         Else
-                            If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                            If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 nodo.mat(nodo.Madd1 + nodo.M + nodo.Madd - indVert, indOrizz - nodo.Nadd1 - 1).Annulla()
                             End If
                         End If
 
                     Case nodo.Nadd1 + nodo.N + 1 To nodo.Nadd1 + nodo.N + nodo.Nadd
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             nodo.mat(nodo.Madd1 + nodo.M + nodo.Madd - indVert, indOrizz - nodo.Nadd1 - 1).Annulla()
                         End If
                 End Select
@@ -325,7 +325,7 @@ Public Class ClsPonteA
                 Select Case indOrizz
 
                     Case 0
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             ' Mirror of the mParSup case for the mSolSx side. An edge layer loses
                             ' only its mSolSx half unless the mSolDx layer at the same index is
                             ' void.
@@ -374,8 +374,8 @@ Public Class ClsPonteA
                         End If
 
                     Case 1 To nodo.Nadd1
-                        If Me.get_Mtrl(indOrizz, indVert).Lambda > 0 Then
-                            If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If Me.Mtrl(indOrizz, indVert).Lambda > 0 Then
+                            If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 nodo.mat(indVert - nodo.Madd1 - 1, nodo.N + nodo.Nadd + nodo.Nadd1 - indOrizz).Annulla()
                             End If
                         Else
@@ -396,13 +396,13 @@ Public Class ClsPonteA
                         End If
 
                     Case nodo.Nadd1 + 1 To nodo.Nadd1 + nodo.N
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             nodo.mat(indVert - nodo.Madd1 - 1, indOrizz - nodo.Nadd1 - 1).Annulla()
                         End If
 
                     Case nodo.Nadd1 + nodo.N + 1 To nodo.Nadd1 + nodo.N + nodo.Nadd
-                        If Me.get_Mtrl(indOrizz, indVert).Lambda > 0 Then
-                            If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If Me.Mtrl(indOrizz, indVert).Lambda > 0 Then
+                            If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 nodo.mat(indVert - nodo.Madd1 - 1, indOrizz - nodo.Nadd1 - 1).Annulla()
                             End If
                         Else
@@ -424,7 +424,7 @@ Public Class ClsPonteA
 
                     Case nodo.Nadd1 + nodo.N + nodo.Nadd + 1
 
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             ' Mirror for the mSolDx side, tested against mSolDx; with one row left
                             ' only mSolDx(0) is annulled.
                             If Me.Best(1, 1, indVert - nodo.Madd1 - 1) Or Me.Best(1, -1, indVert - nodo.Madd1 - 1) Then
@@ -472,13 +472,13 @@ Public Class ClsPonteA
                 Select Case indOrizz
 
                     Case 1 To nodo.Nadd1
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             nodo.mat(indVert - nodo.Madd1 - 1, nodo.Nadd1 + nodo.N + nodo.Nadd - indOrizz).Annulla()
                         End If
 
                     Case nodo.Nadd1 + 1 To nodo.Nadd1 + nodo.N
 
-                        If Me.get_Mtrl(indOrizz, indVert).Lambda = 0 Then
+                        If Me.Mtrl(indOrizz, indVert).Lambda = 0 Then
                             If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 ' The last Madd row is kept with thickness 0, so Madd stays at
                                 ' least 1.
@@ -494,20 +494,20 @@ Public Class ClsPonteA
                                 nodo.Madd -= 1
                             End If
                         Else
-                            If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                            If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                                 nodo.mat(indVert - nodo.Madd1 - 1, indOrizz - nodo.Nadd1 - 1).Annulla()
                             End If
                         End If
 
                     Case nodo.Nadd1 + nodo.N + 1 To nodo.Nadd1 + nodo.N + nodo.Nadd
-                        If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                        If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             nodo.mat(indVert - nodo.Madd1 - 1, indOrizz - nodo.Nadd1 - 1).Annulla()
                         End If
 
                 End Select
 
             Case nodo.M + nodo.Madd + nodo.Madd1 + 1
-                If MessageBox.Show("Eliminare " & Me.get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
+                If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                     ' Mirror for the mParInf side; the whole column goes only when the mParSup
                     ' layer at the same index is void.
                     If Me.Best(0, -1, indOrizz - nodo.Nadd1 - 1) Or Me.Best(0, 1, indOrizz - nodo.Nadd1 - 1) Then

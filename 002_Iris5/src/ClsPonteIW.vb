@@ -408,7 +408,7 @@ Public Class ClsPonteIW
                 Select Case indOrizz
                     Case 0, nodo.N + nodo.Nadd + nodo.Nadd1 + 1 'verticale esterno Bx o Dx
                         ' Any answer other than No goes ahead.
-                        r = MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo)
+                        r = MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo)
                         If r <> DialogResult.No Then
                             ' The last slab layer is never removed. Only the clicked side loses
                             ' its material (Lambda 0, empty cat), and the layer counts stay the
@@ -521,7 +521,7 @@ Public Class ClsPonteIW
                 End If
             Case nodo.M + nodo.Madd 'nodi a bx
                 If indOrizz > nodo.Nadd1 And indOrizz <= nodo.N + nodo.Nadd1 Then
-                    r = MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo)
+                    r = MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo)
                     If r <> DialogResult.No Then
                         ' N never drops below 1; the last lower-wall layer is only emptied.
                         If nodo.N = 1 Then

@@ -289,7 +289,7 @@ Public Class ClsPonteP
 			Case 0
 				' The last row is only cleared, never removed, so a wall always keeps one row.
 				If mParInf.materiali.Count = 1 Then
-					If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+					If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 					mParInf.materiali(0).Annulla()
 
 				Else
@@ -300,17 +300,17 @@ Public Class ClsPonteP
 							If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 							EliminaRiga(indVert)
 						Else
-							If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+							If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 							mParInf.materiali(indVert).Annulla()
 						End If
 					Else
-						If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+						If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 						EliminaRiga(indVert)
 					End If
 				End If
 			Case nodo.Nadd + 1
 				If mParSup.materiali.Count = 1 Then
-					If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+					If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 					mParSup.materiali(0).Annulla()
 				Else
 					If Best(2, 1, indVert) Or Best(2, -1, indVert) Then
@@ -318,11 +318,11 @@ Public Class ClsPonteP
 							If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 							EliminaRiga(indVert)
 						Else
-							If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+							If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 							mParSup.materiali(indVert).Annulla()
 						End If
 					Else
-						If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
+						If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 						EliminaRiga(indVert)
 					End If
 				End If
@@ -335,7 +335,7 @@ Public Class ClsPonteP
 						EliminaColonna(indOrizz - 1)
 
 					Else
-						If MessageBox.Show("Eliminare " & get_Mtrl(indOrizz, indVert).Descr & "?", "Elimina" _
+						If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina" _
 															, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 						nodo.mat(indVert, indOrizz - 1).Annulla()
 					End If

@@ -8,7 +8,7 @@ Public Class FrmCalcPsi
 		InitializeComponent()
 
 		' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-		Me.ColForm(My.Resources.iris, applCol)
+		ZenvozoForm.ColForm(Me, My.Resources.iris, applCol)
 		' Exactly four rows are created, once, because the Activated handler writes rows 0 to 3 by
 		' index each time it runs and never adds or removes rows.
 		GrdPsi.Rows.Add(4)

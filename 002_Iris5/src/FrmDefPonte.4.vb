@@ -146,7 +146,7 @@ Partial Public Class FrmDefPonte
         ' value from before the edit.
         Call AddPonte()
         ValCella(GrdSpessOrizz.Rows(0).Cells(e.ColumnIndex).Value, 0, -1, 0)
-        gestFrm.SpessOrrizz(e.ColumnIndex) = Val(VirgPunto(GrdSpessOrizz.Rows(0).Cells(e.ColumnIndex).Value.ToString))
+        gestFrm.SpessOrizz(e.ColumnIndex) = Val(VirgPunto(GrdSpessOrizz.Rows(0).Cells(e.ColumnIndex).Value.ToString))
         Call AggPonte()
         ' For category C with type 1 or 4, the two thickness grids are kept in step. The cell with
         ' the same index in the other grid is reloaded from the upper wall's layer thickness.

@@ -316,24 +316,24 @@ Public Class ClsProgIris
                 Select Case .Bint(i)
                     Case 0, 10
                         .Temper(i) = .Test
-                        .Item(i) = .UrEst
+                        .UR(i) = .UrEst
                     Case 1, 11
                         ' Month 13 uses fixed indoor values of 20 and 0.65 instead of condInt.
                         ' For example, Test -5 and UrEst 0.85 give 7.5 and 0.75.
                         If .IndMese = 13 Then
                             .Temper(i) = (.Test + 20) / 2
-                            .Item(i) = (.UrEst + 0.65) / 2
+                            .UR(i) = (.UrEst + 0.65) / 2
                         Else
                             .Temper(i) = (.Test + condInt.Ti(.IndMese)) / 2
-                            .Item(i) = (.UrEst + condInt.URi(.IndMese)) / 2
+                            .UR(i) = (.UrEst + condInt.URi(.IndMese)) / 2
                         End If
                     Case 2, 12
                         If .IndMese = 13 Then
                             .Temper(i) = 20
-                            .Item(i) = 0.65
+                            .UR(i) = 0.65
                         Else
                             .Temper(i) = condInt.Ti(.IndMese)
-                            .Item(i) = condInt.URi(.IndMese)
+                            .UR(i) = condInt.URi(.IndMese)
                         End If
                 End Select
             Next
