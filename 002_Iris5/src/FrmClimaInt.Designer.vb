@@ -378,7 +378,7 @@ Partial Class FrmClimaInt
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(250, 13)
         Me.Label14.TabIndex = 2
-        Me.Label14.Text = "Fattore di temperatura minimo fRsi,max (80%)"
+        Me.Label14.Text = "Fattore di temperatura di progetto fRsi,max (80%)"
         '
         'lblFrsi
         '
