@@ -42,6 +42,12 @@ Partial Class FrmIter
         Me.GrdIter.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.GrdIter.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colNmat, Me.colFlusso, Me.colDiff, Me.colL2d, Me.colVar})
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
+        DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.GrdIter.DefaultCellStyle = DataGridViewCellStyle1
         Me.GrdIter.Location = New System.Drawing.Point(20, 20)
         Me.GrdIter.Name = "GrdIter"
