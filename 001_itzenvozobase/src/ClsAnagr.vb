@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Job details. Every field starts as an empty string, not Nothing.
 ''' </summary>
-Public Class clsAnagr
+Public Class ClsAnagr
     Public committente As String = ""
     Public indirizzo As String = ""
     Public telefono As String = ""

@@ -5,7 +5,7 @@ Imports it.zenvozo.base
 ''' pressures and factors with a fixed method, so the last setter called decides where the pressures
 ''' come from.
 ''' </summary>
-Public Class clsCondInt
+Public Class ClsCondSup
 
 #Region "clima"
     Private clima As ClsClima
@@ -64,7 +64,7 @@ Public Class clsCondInt
                     mDpMax = 270
                 Case 2
                     mDpMin = 100
-                    mDpMax = 640
+                    mDpMax = 540
                 Case 3
                     mDpMin = 100
                     mDpMax = 810
@@ -188,6 +188,30 @@ Public Class clsCondInt
             Return mIndMese100
         End Get
     End Property
+    ''' <summary>
+    ''' Interior relative humidity (0..1) at the winter design condition: outside Tprog with the
+    ''' January humidity, inside 20 °C. Nothing while no month has been found critical.
+    ''' </summary>
+    Public ReadOnly Property URInv As Double?
+        Get
+            If mIndMese100 = 0 Then Return Nothing
+            Dim Pe As Double = clima.Urel(1) * PressSat(clima.Tprog)
+            Dim deltaP As Double = 0
+            Dim ur As Double
+            Select Case mTipoCalcSup
+                Case 1
+                    Return mPhiI / 100
+                Case 0
+                    deltaP = mDpMax
+                    If clima.Tprog > 0 Then deltaP = mDpMin + (mDpMax - mDpMin) * (20 - clima.Tprog) / 20
+                Case 2
+                    If mRicAria * mVol > 0 Then deltaP = 462 * ((20 + clima.Tprog) / 2 + 273) * mG / (mRicAria * mVol)
+            End Select
+            ur = (Pe + deltaP) / PressSat(20)
+            If ur > 1 Then ur = 1
+            Return ur
+        End Get
+    End Property
     Public ReadOnly Property ResMin80() As Double
         Get
             Return mResMin80
@@ -206,7 +230,7 @@ Public Class clsCondInt
         End Get
     End Property
 
-    Public ReadOnly Property UR(ByVal Index As Integer) As Double
+    Public ReadOnly Property URi(ByVal Index As Integer) As Double
         Get
             Return mUR(Index)
         End Get
@@ -218,7 +242,7 @@ Public Class clsCondInt
         End Get
     End Property
 
-    Public Property Temp(ByVal Index As Integer) As Double
+    Public Property Ti(ByVal Index As Integer) As Double
         Get
             Return mTemp(Index)
         End Get
@@ -264,7 +288,7 @@ Public Class clsCondInt
         Else
             For m As Integer = 1 To 12
                 If clima.Risc(m) > 0 Then
-                    mTemp(m) = prog.condInt.Ti(m)
+                    mTemp(m) = mTint
                 ElseIf clima.Te(m) < 18 Then
                     mTemp(m) = 18
                 Else
