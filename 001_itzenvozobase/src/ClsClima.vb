@@ -219,23 +219,23 @@ Public Class ClsClima
     End Property
 
     ''' <summary>
-    ''' Monthly mean partial pressure of water vapour outdoors [Pa].
+    ''' Monthly mean partial pressure of water vapour outdoors [Pa]: that of the reference
+    ''' province, but never above saturation at Te(m) (a higher site is colder).
     ''' </summary>
     Public ReadOnly Property Press(ByVal mese As Integer) As Double
         Get
-            Return mPressRif(mese)
+            If mese < 1 Or mese > 12 Then Return 0
+            Return Math.Min(mPressRif(mese), ZenvozoUtil.PressSat(Te(mese), 0))
         End Get
     End Property
 
     ''' <summary>
-    ''' Monthly mean outdoor relative humidity (0..1): Press / psat(Te), at most 1.
+    ''' Monthly mean outdoor relative humidity (0..1): Press / psat(Te).
     ''' </summary>
     Public ReadOnly Property Urel(ByVal mese As Integer) As Double
         Get
             If mese < 1 Or mese > 12 Then Return 0
-            Dim ur As Double = mPressRif(mese) / ZenvozoUtil.PressSat(Te(mese), 0)
-            If ur > 1 Then ur = 1
-            Return ur
+            Return Press(mese) / ZenvozoUtil.PressSat(Te(mese), 0)
         End Get
     End Property
 

@@ -50,7 +50,7 @@ Public Class CondSupTests
         GetType(ClsClima).GetField("mTeRif", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).SetValue(cli, New Double() {0, -2, 4.2, 9.2, 14.0, 17.9, 22.5, 25.1, 24.1, 20.4, 14.0, 7.9, 3.1})
         Dim cs As New ClsCondSup(cli)
         cs.IndClass = 2
-        Assert.Equal(590.0 + 540.0, cs.Press(1), 6)
+        Assert.Equal(cli.Press(1) + 540.0, cs.Press(1), 6)
     End Sub
 
     <Fact>
