@@ -2,7 +2,8 @@
 -- prov: one row per province, with its chief town (altitude, coordinates, ISTAT code, degree days
 --   of DPR 412/93), the design temperature and the vertical temperature gradient gradT [K/m] used
 --   to bring the monthly temperatures from the reference altitude to the site altitude
---   (UNI 10349: 1/178 northern Italy, 1/187 central and southern Italy).
+--   (about 1/178 K/m in northern and 1/187 K/m in central and southern Italy; to check
+--   against UNI 10349 province by province).
 -- comuni: municipalities with altitude, coordinates, ISTAT code and DPR 412/93 degree days.
 -- confProv: the bordering provinces whose data may be used instead (UNI 10349).
 -- datiClima: monthly mean outdoor temperature te1..te12 [°C] and vapour partial pressure
