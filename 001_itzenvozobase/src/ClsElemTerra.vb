@@ -37,19 +37,18 @@ Public Class ClsElemTerra
     End Sub
 
     Public Sub Apri(cnn As OleDb.OleDbConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        ApriDb(cnn, ID, IDterr, tipoPar)
+        ApriDb(New OleDb.OleDbCommand("", cnn), ID, IDterr, tipoPar)
     End Sub
 
     Public Sub Apri(cnn As SQLite.SQLiteConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        ApriDb(cnn, ID, IDterr, tipoPar)
+        ApriDb(New SQLite.SQLiteCommand("", cnn), ID, IDterr, tipoPar)
     End Sub
 
     ''' <summary>
     ''' Con IDterr 0 la riga è cercata per ID e tipoPar, come fa ClsTerra.Apri. Senza riga
     ''' l'elemento resta com'è; senza la colonna Alpha resta il valore attuale.
     ''' </summary>
-    Private Sub ApriDb(cnn As IDbConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        Dim cmd As IDbCommand = cnn.CreateCommand()
+    Private Sub ApriDb(cmd As IDbCommand, ID As Integer, IDterr As Integer, tipoPar As Integer)
         If IDterr > 0 Then
             cmd.CommandText = "SELECT * FROM terraElem WHERE ID=? AND tipoPar=? AND IDterr=?"
             AggiungiPar(cmd, ID, tipoPar, IDterr)
@@ -73,19 +72,18 @@ Public Class ClsElemTerra
     End Sub
 
     Public Sub Salva(cnn As OleDb.OleDbConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        SalvaDb(cnn, ID, IDterr, tipoPar)
+        SalvaDb(New OleDb.OleDbCommand("", cnn), ID, IDterr, tipoPar)
     End Sub
 
     Public Sub Salva(cnn As SQLite.SQLiteConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        SalvaDb(cnn, ID, IDterr, tipoPar)
+        SalvaDb(New SQLite.SQLiteCommand("", cnn), ID, IDterr, tipoPar)
     End Sub
 
     ''' <summary>
     ''' Sostituisce la riga dell'elemento (stessi ID, IDterr e tipoPar): ClsTerra.Salva cancella
     ''' solo la propria riga di terra.
     ''' </summary>
-    Private Sub SalvaDb(cnn As IDbConnection, ID As Integer, IDterr As Integer, tipoPar As Integer)
-        Dim cmd As IDbCommand = cnn.CreateCommand()
+    Private Sub SalvaDb(cmd As IDbCommand, ID As Integer, IDterr As Integer, tipoPar As Integer)
         cmd.CommandText = "DELETE FROM terraElem WHERE ID=? AND IDterr=? AND tipoPar=?"
         AggiungiPar(cmd, ID, IDterr, tipoPar)
         cmd.ExecuteNonQuery()

@@ -54,19 +54,18 @@ Public Class ClsGiunto
     End Function
 
     Public Sub Apri(cnn As OleDb.OleDbConnection, ID As Integer, tipo As Integer, tabella As String)
-        ApriDb(cnn, ID, tipo, tabella)
+        ApriDb(New OleDb.OleDbCommand("", cnn), ID, tipo, tabella)
     End Sub
 
     Public Sub Apri(cnn As SQLite.SQLiteConnection, ID As Integer, tipo As Integer, tabella As String)
-        ApriDb(cnn, ID, tipo, tabella)
+        ApriDb(New SQLite.SQLiteCommand("", cnn), ID, tipo, tabella)
     End Sub
 
     ''' <summary>
     ''' Senza riga corrispondente l'oggetto resta com'è. I campi sono caricati direttamente, senza
     ''' eventi.
     ''' </summary>
-    Private Sub ApriDb(cnn As IDbConnection, ID As Integer, tipo As Integer, tabella As String)
-        Dim cmd As IDbCommand = cnn.CreateCommand()
+    Private Sub ApriDb(cmd As IDbCommand, ID As Integer, tipo As Integer, tabella As String)
         Dim sql As String = String.Format("SELECT * FROM {0} WHERE ID=? AND tipo=?", tabella)
         cmd.CommandText = sql
         AggiungiPar(cmd, ID, tipo)
@@ -87,7 +86,7 @@ Public Class ClsGiunto
     End Sub
 
     Public Sub Salva(cnn As OleDb.OleDbConnection, ID As Integer, tipo As Integer, tabella As String)
-        Dim cmd As IDbCommand = ComandoInsert(cnn, ID, tipo, tabella)
+        Dim cmd As IDbCommand = ComandoInsert(New OleDb.OleDbCommand("", cnn), ID, tipo, tabella)
         cmd.ExecuteNonQuery()
     End Sub
 
@@ -96,7 +95,7 @@ Public Class ClsGiunto
     ''' entrambi i casi l'inserimento è ripetuto.
     ''' </summary>
     Public Sub Salva(cnn As SQLite.SQLiteConnection, ID As Integer, tipo As Integer, tabella As String)
-        Dim cmd As IDbCommand = ComandoInsert(cnn, ID, tipo, tabella)
+        Dim cmd As IDbCommand = ComandoInsert(New SQLite.SQLiteCommand("", cnn), ID, tipo, tabella)
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
@@ -109,8 +108,7 @@ Public Class ClsGiunto
         End Try
     End Sub
 
-    Private Function ComandoInsert(cnn As IDbConnection, ID As Integer, tipo As Integer, tabella As String) As IDbCommand
-        Dim cmd As IDbCommand = cnn.CreateCommand()
+    Private Function ComandoInsert(cmd As IDbCommand, ID As Integer, tipo As Integer, tabella As String) As IDbCommand
         cmd.CommandText = String.Format("INSERT INTO {0} (ID, tipo, psi, lungh, bMiglio) VALUES (?,?,?,?,?)", tabella)
         AggiungiPar(cmd, ID, tipo, Psi, LunghTot, BMiglio)
         Return cmd

@@ -134,29 +134,31 @@ Public Class ClsPareteTermica
         Return par
     End Function
 
+    ''' <summary>
+    ''' Carica l'elemento con chiave IDpar (se &gt; 0) o ID. s non è usato: i chiamanti passano "".
+    ''' </summary>
     Public Sub Apri(cnn As OleDb.OleDbConnection, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer, s As String)
-        ApriDb(cnn, tabella, tabellaMat, ID, IDpar)
+        ApriDb(New OleDb.OleDbCommand("", cnn), tabella, tabellaMat, ID, IDpar)
     End Sub
 
     Public Sub Apri(cnn As SQLite.SQLiteConnection, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer, s As String)
-        ApriDb(cnn, tabella, tabellaMat, ID, IDpar)
+        ApriDb(New SQLite.SQLiteCommand("", cnn), tabella, tabellaMat, ID, IDpar)
     End Sub
 
     ''' <summary>
     ''' Senza riga corrispondente l'oggetto resta com'è. Se la tabella degli strati manca o non ha
     ''' righe, restano i valori memorizzati; altrimenti spessore, massa e U sono ricalcolati.
     ''' </summary>
-    Private Sub ApriDb(cnn As IDbConnection, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer)
+    Private Sub ApriDb(cmd As IDbCommand, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer)
         Dim campo As String = If(IDpar > 0, "IDpar", "ID")
-        Dim cmd As IDbCommand = cnn.CreateCommand()
         cmd.CommandText = String.Format("SELECT * FROM {0} WHERE {1}=?", tabella, campo)
         AggiungiPar(cmd, If(IDpar > 0, IDpar, ID))
         Dim DR As IDataReader
         Try
             DR = cmd.ExecuteReader()
-        Catch
+        Catch When IDpar = 0
             ' Tabelle vecchie con la chiave IDfin.
-            cmd.CommandText = String.Format("SELECT * FROM {0} WHERE {1}=?", tabella, campo.Replace("ID", "IDfin"))
+            cmd.CommandText = String.Format("SELECT * FROM {0} WHERE IDfin=?", tabella)
             DR = cmd.ExecuteReader()
         End Try
         If Not DR.Read() Then
@@ -201,8 +203,8 @@ Public Class ClsPareteTermica
     ''' riga. Non cancella righe precedenti con la stessa chiave (vedi Elimina).
     ''' </summary>
     Public Sub Salva(cnn As OleDb.OleDbConnection, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer)
-        SalvaRiga(cnn, tabella, ID, IDpar)
-        SalvaStrati(cnn, tabellaMat, ID, IDpar)
+        SalvaRiga(New OleDb.OleDbCommand("", cnn), tabella, ID, IDpar)
+        SalvaStrati(New OleDb.OleDbCommand("", cnn), tabellaMat, ID, IDpar)
         SupEst.Salva(cnn, tabella, ID, IDpar, 1)
     End Sub
 
@@ -211,7 +213,7 @@ Public Class ClsPareteTermica
     ''' </summary>
     Public Sub Salva(cnn As SQLite.SQLiteConnection, tabella As String, tabellaMat As String, ID As Integer, IDpar As Integer)
         Try
-            SalvaRiga(cnn, tabella, ID, IDpar)
+            SalvaRiga(New SQLite.SQLiteCommand("", cnn), tabella, ID, IDpar)
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn, tabella)
@@ -219,22 +221,21 @@ Public Class ClsPareteTermica
                 ' Tabella con la vecchia chiave IDfin.
                 Call New SQLite.SQLiteCommand(String.Format("ALTER TABLE {0} RENAME COLUMN IDfin TO ID", tabella), cnn).ExecuteNonQuery()
             End If
-            SalvaRiga(cnn, tabella, ID, IDpar)
+            SalvaRiga(New SQLite.SQLiteCommand("", cnn), tabella, ID, IDpar)
         End Try
         Try
-            SalvaStrati(cnn, tabellaMat, ID, IDpar)
+            SalvaStrati(New SQLite.SQLiteCommand("", cnn), tabellaMat, ID, IDpar)
         Catch ex As Exception
             If Not ex.Message Like "*no such table*" Then Throw
             ' Si arriva qui solo se manca la tabella degli strati, prima di averne scritto uno.
             CreaTab(cnn, tabella)
-            SalvaStrati(cnn, tabellaMat, ID, IDpar)
+            SalvaStrati(New SQLite.SQLiteCommand("", cnn), tabellaMat, ID, IDpar)
         End Try
         SupEst.Salva(cnn, tabella, ID, IDpar, 1)
     End Sub
 
-    Private Sub SalvaRiga(cnn As IDbConnection, tabella As String, ID As Integer, IDpar As Integer)
+    Private Sub SalvaRiga(cmd As IDbCommand, tabella As String, ID As Integer, IDpar As Integer)
         If materiali.Count > 0 Then CalcMassaSup()
-        Dim cmd As IDbCommand = cnn.CreateCommand()
         cmd.CommandText = String.Format("INSERT INTO {0} (ID, IDpar, descr, spess, massaSup, U, orient, Rsi, Rse, Yie, chiInt, area) VALUES (?,?,?,?,?,?,?,?,?,?,?,?)", tabella)
         AggiungiPar(cmd, ID, IDpar, If(Descr, ""), mSpess, mMassaSup, mU, mOrient, mRsi, mRse, mYie, mChiInt, mArea)
         cmd.ExecuteNonQuery()
@@ -244,8 +245,7 @@ Public Class ClsPareteTermica
     ''' Gli strati portano solo la colonna chiave, così vanno bene sia paretiMat (IDpar) sia le
     ''' tabelle create da CreaTab (ID e IDpar).
     ''' </summary>
-    Private Sub SalvaStrati(cnn As IDbConnection, tabellaMat As String, ID As Integer, IDpar As Integer)
-        Dim cmd As IDbCommand = cnn.CreateCommand()
+    Private Sub SalvaStrati(cmd As IDbCommand, tabellaMat As String, ID As Integer, IDpar As Integer)
         Dim campo As String = If(IDpar > 0, "IDpar", "ID")
         For nr As Integer = 1 To materiali.Count
             With materiali(nr - 1)
