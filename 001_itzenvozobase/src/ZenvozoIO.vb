@@ -25,6 +25,8 @@ Public NotInheritable Class ZenvozoIO
         SìTutti = 2
         NoTutti = -2
         Nessuna = 0
+        ''' <summary>Ask once with a plain Sì/No, then go on as Sì.</summary>
+        Chiedi = 0
     End Enum
 
     Public Enum TipoConn
