@@ -114,10 +114,10 @@ Public Class ClsFinestra
             .mIndQ = mIndQ : .mQ = mQ
             ' The transparent part and its joint exist only when BOpa < 2, and the panel part only
             ' when BOpa > 0. Apri, Salva and the area handlers follow the same rule.
-            .mTelaio = mTelaio.Clone : If mBopa < 2 Then .mTrasp = mTrasp.Clone : .mGiuntoTrasp = mGiuntoTrasp.Clone
-            If mBopa > 0 Then .mPann = mPann.Clone : .mGiuntoPann = mGiuntoPann.Clone
-            .mOscur = mOscur.Clone
-            If mScherm.TipoCalc > 0 Then .mScherm = mScherm.Clone
+            .Telaio = mTelaio.Clone : If mBopa < 2 Then .Trasp = mTrasp.Clone : .GiuntoTrasp = mGiuntoTrasp.Clone
+            If mBopa > 0 Then .Pann = mPann.Clone : .GiuntoPann = mGiuntoPann.Clone
+            .mOscur = mOscur.Clone : .mFw = mFw.Clone
+            If mScherm.TipoCalc > 0 Then .Scherm = mScherm.Clone
             For i As Integer = 0 To 8
                 .mNr(i) = mNr(i)
                 ' Ombre is cloned only when some orientation has Nr > 0. Otherwise the clone keeps
@@ -161,7 +161,7 @@ Public Class ClsFinestra
             End Try
             ' Clearing the stored area makes Area come from Lw*Hw from now on. Example: Lw 1.2, Hw
             ' 1.5 gives 1.8 m².
-            Me.Area = 0
+            Me.Area = 0 : BcalcU = True
         End Set
     End Property
     Public Property Hw As Double
@@ -177,7 +177,7 @@ Public Class ClsFinestra
                 Next i
             Catch
             End Try
-            Me.Area = 0
+            Me.Area = 0 : BcalcU = True
         End Set
     End Property
     Public Property Lg As Double
@@ -438,8 +438,8 @@ Public Class ClsFinestra
         If Trasp(1).epsInt <= 0.8 Then bVetrBasso += 1
         For i As Integer = 2 To Trasp.NrVetri
             If i = Trasp.NrVetri Then
-                If Trasp(1).epsEst <= 0.8 Then bVetrBasso += 1
-            ElseIf Trasp(1).epsInt <= 0.8 Or Trasp(1).epsEst <= 0.8 Then
+                If Trasp(i).epsEst <= 0.8 Then bVetrBasso += 1
+            ElseIf Trasp(i).epsInt <= 0.8 Or Trasp(i).epsEst <= 0.8 Then
                 bVetrBasso += 1
             End If
         Next i
@@ -592,7 +592,7 @@ Public Class ClsFinestra
         Dim ang As Double = angSole / 90
         trasfDir = 1 - 0.25 / Q * ang * ang
         If ang > 0 Then _
-            trasfDir += -8 * Math.Exp((5.2 + 0.7 * Q) * Math.Log(ang)) + (7 + 0.25 / Q) * Math.Exp((5.26 + 0.06 * Trasp.NrVetri + (0.73 + 0.04 * Trasp.NrVetri)) * Q * Math.Log(ang))
+            trasfDir += -8 * Math.Exp((5.2 + 0.7 * Q) * Math.Log(ang)) + (7 + 0.25 / Q) * Math.Exp((5.26 + 0.06 * Trasp.NrVetri + (0.73 + 0.04 * Trasp.NrVetri) * Q) * Math.Log(ang))
         ' Clamped because the polynomial can go negative at large angles.
         If trasfDir < 0 Then trasfDir = 0
         ' When Idiff + Idir is 0, this evaluates 0/0 and returns NaN.
@@ -1007,7 +1007,8 @@ Public Class ClsFinestra
         Hg2 DOUBLE DEFAULT 0,
 
         indQ TINYINT DEFAULT 0,
-        Q DOUBLE DEFAULT 1)"
+        Q DOUBLE DEFAULT 1,
+        g DOUBLE DEFAULT 0)"
         Dim cmd As New SQLite.SQLiteCommand(sql, cnn) : cmd.ExecuteNonQuery()
         Telaio.CreaTab(cnn)
         Trasp.CreaTab(cnn)

@@ -69,7 +69,7 @@ Public Class ClsIntercGas
                 .ExecuteNonQuery()
             Catch ex As Exception
                 If ex.Message Like "*no such table*" Then
-                    CreaTab(cnn)
+                    CreaTab(cnn) : .ExecuteNonQuery()
                 Else
                     ' Any error other than a missing table is taken as the old column name IDfin.
                     ' The column is renamed to ID and the insert is run once more, and any error

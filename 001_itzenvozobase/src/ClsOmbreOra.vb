@@ -29,8 +29,8 @@ Public Class ClsOmbreOra
     Private mBobst As Byte
 
     'Angoli orientamento
-    '1) Beta  è l'elevazione del sole sopra l'orizzonte
-    '2) Gamma è l'azimut del sole misurato a partire dalla direzione Sud verso Est
+    '1) Beta  è l'inclinazione della finestra sull'orizzontale
+    '2) Gamma è l'azimut della finestra misurato a partire dalla direzione Sud verso Ovest
     Private mBeta As Double = PI / 2
     Private mGamma As Double
 
@@ -153,8 +153,7 @@ Public Class ClsOmbreOra
         mClima = cli
     End Sub
     ''' <summary>
-    ''' Copies only the inputs. The fields are written directly rather than through the setters, so
-    ''' the copy's monthly table and Ang are not computed.
+    ''' Copies the inputs, then computes the copy's monthly table and Ang.
     ''' </summary>
     Function Clone() As ClsOmbreOra
         Dim ombre As New ClsOmbreOra(mClima)
@@ -177,6 +176,7 @@ Public Class ClsOmbreOra
             .mBeta = mBeta
             .mGamma = mGamma
         End With
+        For t As Integer = 0 To 3 : ombre.CalcAng(t) : Next : ombre.CalcFshMedio()
         Return ombre
     End Function
     'comp in 2.0.12
@@ -316,7 +316,7 @@ Public Class ClsOmbreOra
     End Function
 
     ''' <summary>
-    ''' Ang is refreshed only by the dimension setters, not by Apri or Clone.
+    ''' Ang is refreshed by the dimension setters, Apri and Clone.
     ''' </summary>
     Default ReadOnly Property Ang(ByVal tipo As Integer) As Double
         Get
@@ -499,9 +499,9 @@ Public Class ClsOmbreOra
         End Get
     End Property 'tipo==> 0:Tf 1:GK 2:Du 3:Db  comp versione 1.0.5
     ''' <summary>
-    ''' Loads the row keyed by tipo, ID and nr into this instance's fields, bypassing the setters,
-    ''' so neither the monthly table nor Ang is recalculated. A failed query or a missing row
-    ''' changes nothing.
+    ''' Loads the row keyed by tipo, ID and nr into this instance's fields, then recomputes Ang and
+    ''' the monthly table, and returns this instance. A failed query or a missing row changes
+    ''' nothing.
     ''' </summary>
     Function Apri( _
   ByVal cnn As SQLiteConnection, _
@@ -509,7 +509,7 @@ Public Class ClsOmbreOra
   ByVal ID As Integer, _
   ByVal nr As Integer _
   ) As ClsOmbreOra
-        Dim ombre As New ClsOmbreOra(mClima)
+        Dim ombre As ClsOmbreOra = Me
         Dim cmd As New SQLiteCommand(String.Format("SELECT * FROM ombreOra WHERE tipo={0} AND ID={1} AND nr={2}", tipo, ID, nr), cnn)
         Dim rd As SQLiteDataReader
         Try
@@ -547,6 +547,7 @@ Public Class ClsOmbreOra
             End Try
         End If
         rd.Close()
+        For t As Integer = 0 To 3 : CalcAng(t) : Next : CalcFshMedio()
         Return ombre
     End Function
     ''' <summary>

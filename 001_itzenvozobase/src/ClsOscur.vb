@@ -41,7 +41,7 @@ Public Class ClsOscur
             exeCom.ExecuteNonQuery()
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
-                CreaTab(cnn)
+                CreaTab(cnn) : exeCom.ExecuteNonQuery()
             Else
                 Try
                     With New SQLiteCommand("ALTER TABLE finOsc RENAME COLUMN IDfin TO ID", cnn)

@@ -282,8 +282,7 @@ Public Class ClsSupEsterna
     End Sub
 
     ''' <summary>
-    ''' Mirrors the OleDb overload, except that column A is never written here; only R, G and B
-    ''' are.
+    ''' Mirrors the OleDb overload.
     ''' </summary>
     Public Sub Salva(ByVal cnn As SQLiteConnection, ByVal tabella As String, ByVal ID As Int32, ByVal IDpar As Int32, ByVal bPar As Byte)
         ' Creo la stringa di Inserimento con i parametri
@@ -356,6 +355,9 @@ Public Class ClsSupEsterna
             End If
         End Try
         ' Ora dovrei aggiornare i singoli colori e l'azienda ma lo faccio, per non complicarmi la vita, casinando un po'
+        Dim cmdA As New SQLiteCommand(String.Format("UPDATE {0} SET A=@A WHERE ID=@ID AND IDpar=@IDpar", tabella), cnn)
+        cmdA.Parameters.AddWithValue("@A", Colore.A) : cmdA.Parameters.AddWithValue("@ID", ID) : cmdA.Parameters.AddWithValue("@IDpar", IDpar)
+        Try : cmdA.ExecuteNonQuery() : Catch : End Try
         Try
             comando.CommandText = String.Format("UPDATE {0} SET R={1}, G={2}, B={3} WHERE ID={4} AND IDpar={5}", tabella, Colore.R, Colore.G, Colore.B, ID, IDpar)
             comando.ExecuteNonQuery()

@@ -65,7 +65,7 @@ Public Class ClsTelaio
             Cm.ExecuteNonQuery()
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
-                CreaTab(cnn)
+                CreaTab(cnn) : Cm.ExecuteNonQuery()
             Else
                 ' Any other failure is taken to mean the table still has the older IDfin column,
                 ' so it is renamed and the insert is retried.
