@@ -1,0 +1,23 @@
+Namespace My
+
+    ''' <summary>
+    ''' Application framework settings: FrmMainIris is the main form, and closing it ends the
+    ''' program. The start (splash, databases, licence) is in ApplicationEvents.vb.
+    ''' </summary>
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.Iris5.FrmMainIris
+        End Sub
+    End Class
+End Namespace
