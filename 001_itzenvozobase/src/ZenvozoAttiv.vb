@@ -164,7 +164,7 @@ Public NotInheritable Class ZenvozoAttiv
     ''' <summary>True when the service accepted; with bMsg its message (or its silence) is shown.</summary>
     Private Shared Function Esito(risp As PocoResponse, bMsg As Boolean) As Boolean
         If risp Is Nothing Then
-            If bMsg Then MessageBox.Show("Il servizio di attivazione non risponde. Verificare la connessione a internet.", "Attivazione")
+            If bMsg Then MessageBox.Show("Il servizio di attivazione non risponde. Verificare la connessione a internet.", "Servizio di attivazione non raggiungibile")
             Return False
         End If
         If bMsg AndAlso risp.message <> "" Then MessageBox.Show(risp.message, "Attivazione")

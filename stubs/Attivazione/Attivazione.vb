@@ -3,10 +3,11 @@
 ''' 127.0.0.1 that answers every request (member sign-in, company code, release, check of a kept
 ''' activation) with a refusal: a PocoResponse in JSON with success = false and a message.
 ''' Start: mono Attivazione.exe [port] (default 8731); the program's UrlAttivazione points here.
+''' Also compiled into tests/Iris5.Tests, which start it in the test process.
 ''' </summary>
 Public Module Attivazione
 
-    Public Const Risposta As String = "{""success"":false,""message"":""Attivazione rifiutata dal servizio di attivazione."",""data"":null}"
+    Private Const Risposta As String = "{""success"":false,""message"":""Attivazione rifiutata dal servizio di attivazione."",""data"":null}"
 
     Sub Main(args() As String)
         Dim porta As Integer = 8731
@@ -16,28 +17,27 @@ Public Module Attivazione
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    ''' <summary>Starts listening on http://127.0.0.1:porta/ and answers in the background.</summary>
-    Public Function Avvia(porta As Integer) As HttpListener
-        Dim hl As New HttpListener
+    ''' <summary>Starts answering on http://127.0.0.1:porta/ until the listener is closed.</summary>
+    Public Function Avvia(porta As Integer) As System.Net.HttpListener
+        Dim hl As New System.Net.HttpListener
         hl.Prefixes.Add("http://127.0.0.1:" & porta & "/")
         hl.Start()
-        Dim t As New Threading.Thread(Sub() Servi(hl, Risposta))
-        t.IsBackground = True
-        t.Start()
+        hl.BeginGetContext(AddressOf Rispondi, hl)
         Return hl
     End Function
 
-    Friend Sub Servi(hl As HttpListener, testo As String)
-        Do While hl.IsListening
-            Try
-                Dim ctx As HttpListenerContext = hl.GetContext()
-                Dim b() As Byte = Text.Encoding.UTF8.GetBytes(testo)
-                ctx.Response.ContentType = "application/json; charset=utf-8"
-                ctx.Response.ContentLength64 = b.Length
-                ctx.Response.OutputStream.Write(b, 0, b.Length)
-                ctx.Response.Close()
-            Catch ex As Exception
-            End Try
-        Loop
+    Private Sub Rispondi(ar As IAsyncResult)
+        Dim hl As System.Net.HttpListener = ar.AsyncState
+        Try
+            Dim ctx As System.Net.HttpListenerContext = hl.EndGetContext(ar)
+            Dim b() As Byte = Text.Encoding.UTF8.GetBytes(Risposta)
+            ctx.Response.ContentType = "application/json; charset=utf-8"
+            ctx.Response.ContentLength64 = b.Length
+            ctx.Response.OutputStream.Write(b, 0, b.Length)
+            ctx.Response.Close()
+            hl.BeginGetContext(AddressOf Rispondi, hl)
+        Catch ex As Exception
+            ' the listener was closed
+        End Try
     End Sub
 End Module
