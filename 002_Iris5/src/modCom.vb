@@ -19,7 +19,7 @@ Module modCom
     ''' and the user database is opened there.
     ''' </summary>
     Public Sub AvviaSoftware(x As Integer)
-        If System.Windows.Forms.Application.OpenForms("FrmMainIris") IsNot Nothing Then
+        If System.Windows.Forms.Application.OpenForms.OfType(Of FrmMainIris).Any Then
             My.Computer.FileSystem.WriteAllText(ZenvozoIO.percorsoUte & "\percorsoDb.txt", ZenvozoIO.percorsoDb & vbCrLf, False)
             If ZenvozoIO.connUte.State = ConnectionState.Open Then ZenvozoIO.connUte.Close()
             ZenvozoIO.ApriConnUte()

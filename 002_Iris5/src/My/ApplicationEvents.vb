@@ -12,7 +12,7 @@ Namespace My
             FrmSplash.Refresh()
             ZenvozoIO.ImpostaDB()
             AvviaSoftware(ZenvozoAttiv.VerifAttiv(True))
-            If System.Windows.Forms.Application.OpenForms("FrmMainIris") Is Nothing Then e.Cancel = True
+            If Not System.Windows.Forms.Application.OpenForms.OfType(Of FrmMainIris).Any Then e.Cancel = True
         End Sub
     End Class
 End Namespace
