@@ -40,8 +40,10 @@ Public Class AttivTests
         Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
                                  For Each frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
-                                     titoli.Add(frm.Text)
-                                     frm.Close()
+                                     If frm.GetType.DeclaringType Is GetType(Windows.Forms.MessageBox) Then
+                                         titoli.Add(frm.Text)
+                                         frm.Close()
+                                     End If
                                  Next
                              End Sub
         tmr.Start()
