@@ -11,9 +11,10 @@ Public Class FrmIter
     End Sub
 
     ''' <summary>
-    ''' Runs each time the form regains focus, so the rows are rebuilt rather than added to.
+    ''' Runs on loading and each time the form regains focus, so the rows are rebuilt rather than
+    ''' added to.
     ''' </summary>
-    Private Sub FrmIter_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
+    Private Sub FrmIter_Activated(sender As Object, e As EventArgs) Handles MyBase.Load, MyBase.Activated
         ' IDpon counts from 1; zero or less means no bridge is selected and the grid stays empty.
         If IDpon <= 0 Then Exit Sub
         Dim p As ClsPonte = prog.ponti(IDpon - 1)
