@@ -80,15 +80,12 @@ Public Class FrmApriPar
     Private Sub BtnApri_Click(sender As Object, e As EventArgs) Handles BtnApri.Click
         If IDpar = 0 Then Exit Sub
         parete = New ClsPareteIris
+        ' With IDpar above zero Apri keys the structure and its layers on IDpar.
         If RbtDb11552.Checked Then
-            parete.Apri(conn, "pareti11552", "paretiMat11552", IDpar, 0, "")
+            parete.Apri(conn, "pareti11552", "paretiMat11552", 0, IDpar, "")
         Else
-            parete.Apri(connUte, "pareti", "paretiMat", IDpar, 0, "")
+            parete.Apri(connUte, "pareti", "paretiMat", 0, IDpar, "")
         End If
-        ' Layers take the colour of their category, as everywhere a material is loaded.
-        For Each m As ClsMateriale In parete.materiali
-            m.Colore = Colore(m.cat)
-        Next
         ' The form is hidden, not closed, so the caller can still read parete and the check boxes.
         Hide()
     End Sub
