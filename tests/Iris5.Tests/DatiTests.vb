@@ -49,7 +49,7 @@ Public Class DatiTests
     Public Sub CaricaPareti_PareteVerticaliDelDatabaseNormeConFiltro()
         ZenvozoIO.ImpostaDB()
         Dim grd = Griglia("descr", "spess", "massaSup", "U")
-        Dim n = ZenvozoIO.CaricaPareti(0, grd, "mattoni", 1, 10, 0)
+        Dim n = ZenvozoIO.CaricaPareti(1, grd, "mattoni", 1, 10, 0)
         Assert.Equal(2, n)
         Assert.Equal("3", grd.Rows(1).HeaderCell.Value)
         Assert.Equal(0.29, grd.Rows(1).Cells("U").Value)

@@ -87,13 +87,33 @@ INSERT INTO ambConf VALUES
  (12,'Controterra',0.45),
  (13,'Vespaio aerato',0.8);
 
--- Walls (ZenvozoIO.CaricaPareti, bDb = 1): orient 0 wall, 1 roof, -1 floor; U with Rsi+Rse of
+-- Walls (ZenvozoIO.CaricaPareti, bDb = 1): orient 1 wall, 0 roof, -1 floor (ClsPareteBase.EOrientamento,
+-- FrmApriPar.cboOrient); U with Rsi+Rse of
 -- UNI EN ISO 6946 (0.17 horizontal, 0.14 upward, 0.21 downward heat flow).
 CREATE TABLE pareti11552 (IDpar INTEGER, descr TEXT, spess DOUBLE, massaSup DOUBLE, U DOUBLE, orient INTEGER);
 INSERT INTO pareti11552 VALUES
- (1,'Muratura in mattoni pieni 25 cm intonacata',0.28,498,1.80,0),
- (2,'Muratura in calcestruzzo 20 cm intonacata',0.23,448,2.81,0),
- (3,'Muratura in mattoni pieni 25 cm con isolamento esterno 10 cm',0.38,500,0.29,0),
- (4,'Copertura in calcestruzzo 20 cm con isolamento 12 cm',0.32,405,0.27,1),
+ (1,'Muratura in mattoni pieni 25 cm intonacata',0.28,498,1.80,1),
+ (2,'Muratura in calcestruzzo 20 cm intonacata',0.23,448,2.81,1),
+ (3,'Muratura in mattoni pieni 25 cm con isolamento esterno 10 cm',0.38,500,0.29,1),
+ (4,'Copertura in calcestruzzo 20 cm con isolamento 12 cm',0.32,405,0.27,0),
  (5,'Pavimento in calcestruzzo 20 cm con isolamento 8 cm e massetto',0.33,493,0.36,-1);
+-- Their layers (ClsPareteTermica.Apri from FrmApriPar), outside first, from the materiali rows above.
+CREATE TABLE paretiMat11552 (IDpar INTEGER, nr INTEGER, IDmat INTEGER, cat TEXT(3), descr TEXT, spess DOUBLE,
+ lambda DOUBLE, rho DOUBLE, c DOUBLE, mu DOUBLE, bUte INTEGER);
+INSERT INTO paretiMat11552 VALUES
+ (1,1,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (1,2,45,'MUR','Muratura in mattoni pieni 25 cm',0.25,0.72,1800,840,7,0),
+ (1,3,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (2,1,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (2,2,47,'MUR','Muratura in calcestruzzo 20 cm',0.20,1.35,2000,1000,100,0),
+ (2,3,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (3,1,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (3,2,38,'ISO','Polistirene espanso sinterizzato (EPS)',0.10,0.035,20,1450,60,0),
+ (3,3,45,'MUR','Muratura in mattoni pieni 25 cm',0.25,0.72,1800,840,7,0),
+ (3,4,11,'INT','Intonaco di calce e sabbia',0.015,0.80,1600,1000,10,0),
+ (4,1,40,'ISO','Lana di roccia',0.12,0.035,40,1030,1,0),
+ (4,2,1,'CLS','Calcestruzzo di media densità 2000 kg/m3',0.20,1.35,2000,1000,100,0),
+ (5,1,1,'CLS','Calcestruzzo di media densità 2000 kg/m3',0.20,1.35,2000,1000,100,0),
+ (5,2,39,'ISO','Polistirene espanso estruso (XPS)',0.08,0.034,35,1450,150,0),
+ (5,3,12,'INT','Intonaco di cemento e sabbia',0.05,1.0,1800,1000,10,0);
 COMMIT;
