@@ -171,10 +171,11 @@ Partial Class FrmApriPar
         '
         'descr
         '
+        Me.descr.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
         Me.descr.HeaderText = "Descrizione"
+        Me.descr.MinimumWidth = 100
         Me.descr.Name = "descr"
         Me.descr.ReadOnly = True
-        Me.descr.Width = 280
         '
         'spess
         '
