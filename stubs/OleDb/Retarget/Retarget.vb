@@ -38,6 +38,10 @@ Module Retarget
         Dim pdb As String = Path.ChangeExtension(f, ".pdb")
         Dim res As New DefaultAssemblyResolver
         res.AddSearchDirectory(cartella)
+        ' Framework assemblies that are not copied to the output folder (e.g. DataVisualization): Mono's.
+        For Each d In {"/usr/lib/mono/4.5", "/usr/lib/mono/4.5/Facades"}
+            If Directory.Exists(d) Then res.AddSearchDirectory(d)
+        Next
         Dim rp As New ReaderParameters With {.InMemory = True, .AssemblyResolver = res, .ReadSymbols = File.Exists(pdb)}
         Dim m As ModuleDefinition
         Try
