@@ -1,3 +1,7 @@
+' The tests share the library's static connections (ZenvozoIO.conn, connUte), which some of them
+' replace (FinestraTests), so the test classes run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The shipped data (DATI\zenvozo.mdb through OleDb, DATI\zenvozoU.db through SQLite) as the library opens
 ' and reads it from the test output folder, which is percorsoAppl.
 Public Class DatiTests
