@@ -1,43 +1,53 @@
 ' Post-build step for the OleDb stand-in (stubs/OleDb), which replaces the Jet OLE DB provider that
-' can't be had off Windows. Usage: dotnet OleDb.Retarget.dll <output folder> <stand-in dll>
-' Copies the stand-in into the folder and, in every assembly there that refers to
-' [System.Data]System.Data.OleDb.*, points those type references at the stand-in. Assemblies already
-' pointed at it hold no such references any more and are left untouched, so running it again is cheap.
+' can't be had off Windows. Usage: dotnet OleDb.Retarget.dll <output folder | assembly> <stand-in dll>
+' In the given assembly, or in every assembly of the folder (where the stand-in is copied), the type
+' references [System.Data]System.Data.OleDb.* are pointed at the stand-in. Assemblies already pointed at
+' it hold no such references any more and are left untouched, so running it again is cheap.
 Module Retarget
 
     Function Main(args As String()) As Integer
-        Dim cartella As String = Path.GetFullPath(args(0))
         Dim sostituto As String = Path.GetFullPath(args(1))
-        Dim dest As String = Path.Combine(cartella, Path.GetFileName(sostituto))
-        If Not File.Exists(dest) OrElse File.GetLastWriteTimeUtc(dest) <> File.GetLastWriteTimeUtc(sostituto) Then
-            File.Copy(sostituto, dest, True)
-        End If
-
         Dim nomeSost As AssemblyNameDefinition
         Dim tipiSost As New HashSet(Of String)
-        Using asmSost = AssemblyDefinition.ReadAssembly(dest)
+        Using asmSost = AssemblyDefinition.ReadAssembly(sostituto)
             nomeSost = asmSost.Name
             For Each t In asmSost.MainModule.Types
                 tipiSost.Add(t.FullName)
             Next
         End Using
 
+        Dim files As IEnumerable(Of String)
+        Dim cartella As String = Path.GetFullPath(args(0))
+        Dim dest As String = ""
+        If File.Exists(cartella) Then
+            files = {cartella}
+            cartella = Path.GetDirectoryName(cartella)
+        Else
+            dest = Path.Combine(cartella, Path.GetFileName(sostituto))
+            If Not File.Exists(dest) OrElse File.GetLastWriteTimeUtc(dest) <> File.GetLastWriteTimeUtc(sostituto) Then
+                File.Copy(sostituto, dest, True)
+                File.SetLastWriteTimeUtc(dest, File.GetLastWriteTimeUtc(sostituto))
+            End If
+            files = Directory.GetFiles(cartella, "*.dll").Concat(Directory.GetFiles(cartella, "*.exe"))
+        End If
+
         Dim chiave As Byte() = Text.Encoding.ASCII.GetBytes("System.Data.OleDb")
         Dim errori As Integer = 0
-        Dim files = Directory.GetFiles(cartella, "*.dll").Concat(Directory.GetFiles(cartella, "*.exe"))
         For Each f In files
             If String.Equals(f, dest, StringComparison.OrdinalIgnoreCase) Then Continue For
             ' Cheap first look: an assembly without the namespace name in its bytes has nothing to do.
             If Not Contiene(File.ReadAllBytes(f), chiave) Then Continue For
-            errori += Ritarga(f, cartella, nomeSost, tipiSost)
+            errori += Ritarga(f, {cartella, Path.GetDirectoryName(sostituto)}, nomeSost, tipiSost)
         Next
         Return If(errori > 0, 1, 0)
     End Function
 
-    Private Function Ritarga(f As String, cartella As String, nomeSost As AssemblyNameDefinition, tipiSost As HashSet(Of String)) As Integer
+    Private Function Ritarga(f As String, cartelle As String(), nomeSost As AssemblyNameDefinition, tipiSost As HashSet(Of String)) As Integer
         Dim pdb As String = Path.ChangeExtension(f, ".pdb")
         Dim res As New DefaultAssemblyResolver
-        res.AddSearchDirectory(cartella)
+        For Each d In cartelle
+            res.AddSearchDirectory(d)
+        Next
         ' Framework assemblies that are not copied to the output folder (e.g. DataVisualization): Mono's.
         For Each d In {"/usr/lib/mono/4.5", "/usr/lib/mono/4.5/Facades"}
             If Directory.Exists(d) Then res.AddSearchDirectory(d)
