@@ -33,10 +33,10 @@ Public NotInheritable Class ZenvozoRtfRep
 
     End Sub 'InitializeTable2
     Public Shared Sub DefinisciStili(ByVal doc As Document)
-        doc.DefaultPageSetup.TopMargin = "2.5cm"
-        doc.DefaultPageSetup.BottomMargin = "2cm"
-        doc.DefaultPageSetup.RightMargin = "2cm"
-        doc.DefaultPageSetup.LeftMargin = "2cm"
+        doc.LastSection.PageSetup.TopMargin = "2.5cm"
+        doc.LastSection.PageSetup.BottomMargin = "2cm"
+        doc.LastSection.PageSetup.RightMargin = "2cm"
+        doc.LastSection.PageSetup.LeftMargin = "2cm"
         Dim norm As MigraDoc.DocumentObjectModel.Style = doc.Styles("Normal")
         norm.Font.Name = "Arial"
         norm.Font.Size = 10

@@ -59,7 +59,7 @@ Public Class FrmSelRel
     Public Shared Sub ScriviRelazione(ByVal nomeFile As String, ByVal indici As IEnumerable(Of Integer))
         Dim doc As New MigraDoc.DocumentObjectModel.Document
         ZenvozoRtfRep.DefinisciStili(doc)
-        Dim sec As MigraDoc.DocumentObjectModel.Section = doc.AddSection
+        Dim sec As MigraDoc.DocumentObjectModel.Section = doc.LastSection
         Dim datiProg As New ClsProg With {.Descr = prog.descr, .Anagr = prog.anagr}
         datiProg.DefinisciPieDiPagina(sec)
         sec.AddParagraph("RELAZIONE DI CALCOLO DEI PONTI TERMICI", "Heading1")
@@ -84,7 +84,9 @@ Public Class FrmSelRel
         With prog.clima
             Dim cmd As New OleDb.OleDbCommand("SELECT comune FROM comuni WHERE ID = ?", .ConnCli)
             cmd.Parameters.AddWithValue("@ID", .IDcomune)
-            Riga(tab, "Località", cmd.ExecuteScalar & " (" & .Sigla & " - " & .Prov & ")")
+            ' Before a municipality is chosen (IDcomune 0) the province stands for it.
+            Dim comune As Object = cmd.ExecuteScalar
+            Riga(tab, "Località", If(comune Is Nothing, .Prov, comune.ToString) & " (" & .Sigla & ")")
             Riga(tab, "Altitudine s.l.m.", .Alt.ToString("0") & " m")
             Riga(tab, "Fonte dei dati climatici", If(.IndNorma = 0, "UNI 10349:1994", "UNI 10349:2016") & ", provincia di riferimento " & .SiglaRif)
             Riga(tab, "Gradi giorno", .GG.ToString("0") & " (" & If(.IndGG = 0, "DPR 412/93", "UNI 10349:2016") & "), zona climatica " & .Zc)
@@ -153,9 +155,9 @@ Public Class FrmSelRel
         ' set their scales, then the temperature map, and each image is taken right after its call.
         Dim grafica As ClsGraf = GraficaPonte(po)
         po.CalcSpess()
-        sec.AddParagraph("Geometria", "Heading3")
+        sec.AddParagraph("Superfici interne ed esterne", "Heading3")
         grafica.DisegnaPonteMat(600, 400, 2, Nothing)
-        Immagine(sec, grafica, IO.Path.Combine(cartella, "ponte" & n & "_geo.png"), "")
+        Immagine(sec, grafica, IO.Path.Combine(cartella, "ponte" & n & "_estint.png"), "")
         grafica.DisegnaRis(10, 10, 1, 0, po.FMax, po.FMin)
         grafica.DisegnaRis(10, 10, 2, 0, po.UMax, po.UMin)
         grafica.DisegnaRis(600, 600, 0, 0, po.TMaxScala, po.TMinScala)
@@ -172,8 +174,12 @@ Public Class FrmSelRel
         For j As Integer = 0 To 3
             vis(j) = po.cli.Bint(j) > -1
         Next
+        sec.AddParagraph("Temperature superficiali", "Heading3")
+        grafica.DisegnaPonteMat(300, 300, 3, Nothing)
+        Immagine(sec, grafica, IO.Path.Combine(cartella, "ponte" & n & "_bordi.png"), "Superfici da A a B", "6cm")
         grafica.DisegnaTempSup(600, 600, vis, po.TSupMin, po.TSupMax)
-        Immagine(sec, grafica, IO.Path.Combine(cartella, "ponte" & n & "_tsup.png"), "Temperature superficiali")
+        Immagine(sec, grafica, IO.Path.Combine(cartella, "ponte" & n & "_tsup.png"),
+                 "Temperature superficiali da A a B, da " & po.TSupMin.ToString("0.0") & " a " & po.TSupMax.ToString("0.0") & " °C")
 
         ScriviRis(sec, po)
     End Sub
@@ -298,12 +304,12 @@ Public Class FrmSelRel
     End Function
 
     ''' <summary>
-    ''' Saves the last drawing of grafica and adds it, 12 cm wide, with its caption below.
+    ''' Saves the last drawing of grafica and adds it (12 cm wide unless told) with its caption below.
     ''' </summary>
-    Private Shared Sub Immagine(sec As MigraDoc.DocumentObjectModel.Section, grafica As ClsGraf, file As String, didascalia As String)
+    Private Shared Sub Immagine(sec As MigraDoc.DocumentObjectModel.Section, grafica As ClsGraf, file As String, didascalia As String, Optional larg As String = "12cm")
         grafica.img.Save(file, Imaging.ImageFormat.Png)
         Dim img As MigraDoc.DocumentObjectModel.Shapes.Image = sec.AddImage(file)
-        img.Width = "12cm"
+        img.Width = larg
         img.LockAspectRatio = True
         If didascalia <> "" Then sec.AddParagraph(didascalia)
     End Sub
