@@ -95,15 +95,15 @@ Public Class FrmSelRel
         With prog.condInt
             Select Case .TipoCalcSup
                 Case 0
-                    Riga(tab, "Condizioni interne", "Classe di concentrazione di vapore " & .IndClass & " - " & ZenvozoStringhe.SclassiVap(.IndClass))
+                    Riga(tab, "Condizioni interne (UNI EN ISO 13788)", "Classe di concentrazione di vapore " & .IndClass & " - " & ZenvozoStringhe.SclassiVap(.IndClass))
                 Case 1
-                    Riga(tab, "Condizioni interne", "Temperatura interna e umidità interna relativa costanti (" & .Tint & " °C - " & .PhiI & " %)")
+                    Riga(tab, "Condizioni interne (UNI EN ISO 13788)", "Temperatura interna e umidità interna relativa costanti (" & .Tint & " °C - " & .PhiI & " %)")
                 Case 2
-                    Riga(tab, "Condizioni interne", "Ricambio d'aria: " & .RicAria & " vol/h e produzione di vapore: " & .G & " kg/h")
+                    Riga(tab, "Condizioni interne (UNI EN ISO 13788)", "Ricambio d'aria: " & .RicAria & " vol/h e produzione di vapore: " & .G & " kg/h")
             End Select
-            Riga(tab, "Mese critico per la formazione di muffe", If(.IndMese80 = 0, "-", Mese(.IndMese80)))
-            Riga(tab, "Fattore di temperatura fRsi,max", .FrsiMax80.ToString("0.000"))
-            Riga(tab, "Mese critico per la condensa superficiale", If(.IndMese100 = 0, "-", Mese(.IndMese100)))
+            Riga(tab, "Mese critico per la formazione di muffa (80%)", If(.IndMese80 = 0, "-", Mese(.IndMese80)))
+            Riga(tab, "Fattore di temperatura di progetto fRsi,max (80%)", .FrsiMax80.ToString("0.000"))
+            Riga(tab, "Mese critico per la condensa superficiale (100%)", If(.IndMese100 = 0, "-", Mese(.IndMese100)))
         End With
         sec.AddParagraph()
         tab = NuovaTab(sec, {"Mese", "Temperatura esterna [°C]", "Umidità rel. esterna [%]", "Temperatura interna [°C]", "Umidità rel. interna [%]"})
