@@ -1,0 +1,110 @@
+''' <summary>
+''' Bridges of every category added as FrmNuovoPonte adds them, given their structures as
+''' FrmDefPonte gives them, and calculated by ClsPonte.Calcola.
+''' </summary>
+Public Class PontiTests
+
+    Private Shared ReadOnly Property Prog As Iris5.ClsProgIris
+        Get
+            Return GetType(Iris5.ClsProgIris).Assembly.GetType("Iris5.modIris").GetField("prog").GetValue(Nothing)
+        End Get
+    End Property
+
+    Shared Sub New()
+        ZenvozoIO.percorsoAppl = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
+        Prog.clima.Sigla = "TO"
+        Prog.condInt.TipoCalcSup = 1
+        Prog.condInt.Tint = 20
+        Prog.condInt.calcTint()
+    End Sub
+
+    Private Shared Function Parete() As Iris5.ClsPareteIris
+        Dim par As New Iris5.ClsPareteIris
+        par.materiali.Add(New ClsMateriale With {.Descr = "Muratura", .Spess = 0.3, .Lambda = 0.5, .Mu = 10})
+        par.materiali.Add(New ClsMateriale With {.Descr = "Intonaco", .Spess = 0.02, .Lambda = 0.7, .Mu = 10})
+        par.CalcTot()
+        Return par
+    End Function
+
+    ''' <summary>
+    ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
+    ''' FrmDefPonte.5 assigns it (horizontal row, then the other row). As "Calcola tutto", a bridge
+    ''' that ValidaMat passes is calculated: the flow goes from inside to outside and Psi is finite.
+    ''' Bridges whose node cells are still to be drawn are refused by ValidaMat. (A and W are left out:
+    ''' A's empty junction passes ValidaMat and stops the solver on a zero pivot; W with a two-layer
+    ''' wall fails in ClsPonteW.DefDeltaElFin.)
+    ''' </summary>
+    <Theory>
+    <InlineData("Ca Cb SN", 3)>
+    <InlineData("B Bw IF NF SF P S PP R IWa IWb GF T", 0)>
+    Public Sub OgniCategoria(categorie As String, calcolati As Integer)
+        Dim frm As New Iris5.FrmNuovoPonte
+        Dim t As Type = GetType(Iris5.FrmNuovoPonte)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim lvw As Windows.Forms.ListView = t.GetProperty("lvwPonti", flags).GetValue(frm)
+        lvw.Handle.ToInt32()
+        Dim n As Integer = 0
+        For Each cat As String In categorie.Split(" "c)
+            t.GetField("cat", flags).SetValue(frm, cat)
+            t.GetMethod("CaricaPonti", flags).Invoke(frm, Nothing)
+            Assert.NotEqual(0, lvw.Items.Count)
+            For i As Integer = 0 To lvw.Items.Count - 1
+                lvw.Items(i).Selected = True
+                Dim pon As Iris5.ClsPonte = Prog.ponti(Prog.ponti.Count - 1)
+                pon.ParInf = Parete()
+                If {"B", "IF", "NF", "SF", "S", "P"}.Contains(pon.Cat) Then
+                    pon.ParSup = Parete()
+                    pon.MergePar(pon.ParInf, pon.ParSup)
+                End If
+                Select Case pon.Cat
+                    Case "C" : pon.ParSup = Parete()
+                    Case "IW", "T"
+                        pon.SolSx = Parete()
+                        pon.SolDx = Parete()
+                        pon.MergePar(pon.SolSx, pon.SolDx)
+                    Case Else : pon.SolDx = Parete()
+                End Select
+                pon.CalcSpess()
+                If pon.ValidaMat.All(Function(v) v = -1) Then
+                    pon.Calcola()
+                    n += 1
+                    Assert.True(pon.FlussoInt > 0 AndAlso pon.FlussoEst > 0, cat & i)
+                    Assert.InRange(pon.FlussoEst / pon.FlussoInt, 0.99, 1.01)
+                    Assert.False(Double.IsNaN(pon.PsiInt) OrElse Double.IsInfinity(pon.PsiInt), cat & i)
+                End If
+            Next
+        Next
+        Assert.Equal(calcolati, n)
+    End Sub
+
+    ''' <summary>
+    ''' P4: a calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
+    ''' ApriPonte, as FrmApriPonte adds it back, is the same bridge.
+    ''' </summary>
+    <Fact>
+    Public Sub PonteInArchivioRiapertoUguale()
+        Dim db As String = IO.Path.Combine(IO.Path.GetTempPath(), "arch_" & Guid.NewGuid.ToString("N") & ".db")
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DATI", "zenvozoU.db"), db)
+        ZenvozoIO.connUte = New SQLite.SQLiteConnection("Data Source=" & db)
+        ZenvozoIO.connUte.Open()
+        Prog.ponti.Clear()
+        Dim pon As New Iris5.ClsPonteC(1) With {.descr = "Angolo archivio"}
+        pon.ParInf = Parete()
+        pon.cli.Bint(1) = 2
+        pon.cli.Temper(1) = 20
+        pon.Rse = 0.05
+        Prog.ponti.Add(pon)
+        Dim m As Type = GetType(Iris5.ClsProgIris).Assembly.GetType("Iris5.modIO")
+        m.GetMethod("SalvaArch").Invoke(Nothing, Nothing)
+        Dim id As Object = New SQLite.SQLiteCommand("SELECT ID FROM ponti WHERE descr = 'Angolo archivio'", ZenvozoIO.connUte).ExecuteScalar
+        Dim ap As Iris5.ClsPonte = m.GetMethod("ApriPonte").Invoke(Nothing, {CInt(id), ZenvozoIO.connUte})
+        ZenvozoIO.connUte.Close()
+        Assert.Equal({"C", "1", "Angolo archivio"}, {ap.Cat, ap.Tipo.ToString, ap.descr})
+        Assert.Equal(pon.ParInf.materiali.Select(Function(x) x.Descr & x.Spess & "/" & x.Lambda), ap.ParInf.materiali.Select(Function(x) x.Descr & x.Spess & "/" & x.Lambda))
+        Assert.Equal(pon.cli.Bint, ap.cli.Bint)
+        Assert.Equal(pon.cli.Temper, ap.cli.Temper)
+        Assert.Equal(0.05, ap.Rse)
+        Assert.Equal(pon.nodo.mat(0, 0).Lambda, ap.nodo.mat(0, 0).Lambda)
+    End Sub
+
+End Class
