@@ -1,8 +1,10 @@
 ''' <summary>
 ''' Licence and update check (ZenvozoAttiv): the licence boxes, the timed version counted from the
 ''' first start, the activation service's refusal, the update link. The stand-ins of the two
-''' services (stubs/) run in this process.
+''' services (stubs/) run in this process. The collection runs alone: its message boxes must not
+''' meet other tests' windows.
 ''' </summary>
+<Collection("Attiv")>
 Public Class AttivTests
     Implements IDisposable
 
@@ -35,17 +37,20 @@ Public Class AttivTests
     Private Shared ReadOnly portaAtt As Integer = New Uri(Configuration.ConfigurationManager.AppSettings("UrlAttivazione")).Port
     Private Shared ReadOnly portaAgg As Integer = New Uri(Configuration.ConfigurationManager.AppSettings("UrlAggiornamenti")).Port
 
-    ' Runs f and closes every message box it shows, keeping their titles.
+    ' Closes the open message boxes, keeping their titles.
+    Private Sub ChiudiMessaggi()
+        For Each frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+            If frm.GetType.DeclaringType Is GetType(Windows.Forms.MessageBox) Then
+                titoli.Add(frm.Text)
+                frm.Close()
+            End If
+        Next
+    End Sub
+
+    ' Runs f and closes every message box it shows.
     Private Function ChiudiMsg(Of T)(f As Func(Of T)) As T
         Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
-                                     If frm.GetType.DeclaringType Is GetType(Windows.Forms.MessageBox) Then
-                                         titoli.Add(frm.Text)
-                                         frm.Close()
-                                     End If
-                                 Next
-                             End Sub
+        AddHandler tmr.Tick, AddressOf ChiudiMessaggi
         tmr.Start()
         ChiudiMsg = f()
         tmr.Stop()
@@ -121,4 +126,8 @@ Public Class AttivTests
         hl.Close()
         Assert.Equal({"", ""}, ZenvozoAttiv.VerificaAggiorn())
     End Sub
+End Class
+
+<CollectionDefinition("Attiv", DisableParallelization:=True)>
+Public Class AttivCollezione
 End Class
