@@ -214,7 +214,9 @@ Public NotInheritable Class ZenvozoForm
             ' Thermal resistance is thickness over conductivity, for example 0.2 / 0.8 =
             ' 0.250.
             riga.Cells(6).Value = (CDbl(DR("spess")) / CDbl(DR("lambda"))).ToString("0.###")
-            riga.Cells(9).Value = CDbl(DR("rigDin"))
+            ' Where column 9 is a check box (FrmArchMat's "Elimina") rigDin is not written, so
+            ' no row comes in ticked for deletion.
+            If Not TypeOf riga.Cells(9) Is DataGridViewCheckBoxCell Then riga.Cells(9).Value = CDbl(DR("rigDin"))
         Else
             ' Standard-database rows read mass and resistance from stored columns, and column
             ' 9 is left empty.

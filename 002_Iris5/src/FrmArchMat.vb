@@ -12,7 +12,8 @@ Public Class FrmArchMat
     Private Sub PulisciCampi()
         ' Only controls whose type is exactly TextBox are cleared, in the group and one panel
         ' level down. Numeric values in mat are not reset, because they update on KeyUp, not on
-        ' text change.
+        ' text change. The ID is, so the next Salva adds a new material.
+        mat.ID = 0
         For Each ctr As Control In GrpMat.Controls
             If ctr.GetType().Name = "TextBox" Then ctr.Text = ""
             If ctr.GetType().Name = "Panel" Then

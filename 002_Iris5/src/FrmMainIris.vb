@@ -104,7 +104,7 @@ Public Class FrmMainIris
             old_percorsoDb = percorsoDb
             ' Keeps only the folder, e.g. "C:\Dati\zenvozoU.db" becomes "C:\Dati"; the previous
             ' folder is saved first in old_percorsoDb.
-            percorsoDb = sfd.FileName.Replace("\zenvozoU.db", "")
+            percorsoDb = IO.Path.GetDirectoryName(sfd.FileName)
             MessageBox.Show("Selezionato il percorso '" & percorsoDb & "'")
             Call AvviaSoftware(VerifAttiv(True))
         End If
