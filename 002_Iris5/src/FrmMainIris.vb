@@ -205,6 +205,9 @@ Public Class FrmMainIris
         bVal = False
 
         prog = New ClsProgIris
+        ' The new project has no file yet and no province, which FrmClimaEst's lists would still show.
+        sFile = ""
+        FrmClimaEst.Close()
         Call PulisciForm()
         Call CaricaProg()
         Me.Text = "IRIS 5 - Nuovo progetto"
@@ -374,11 +377,8 @@ Public Class FrmMainIris
         FrmNuovoPonte.Activate()
 
         If Command() <> "" Then
-            ' The test skips the last character, so it matches a path followed by one trailing
-            ' character, such as a closing quote: for "C:\x.iris" in quotes, the five characters
-            ' before the final quote are ".iris". The command must be at least six characters
-            ' long.
-            If Command.Substring(Command.Length - 6, 5) = ".iris" Then
+            ' A path in quotes ("C:\x.iris", as the shell passes it) or bare (C:\x.iris).
+            If Command.Trim(""""c).EndsWith(".iris") Then
                 modIO.Apri(Command)
                 bVal = False
                 Call PulisciForm()

@@ -1439,6 +1439,7 @@ Module modIO
             If dlg.ShowDialog(FrmMainIris) = DialogResult.Cancel Then Exit Sub
             sFile = dlg.FileName
         ElseIf nf.Substring(nf.Length - 5, 5) = ".iris" Then
+            sFile = nf
         Else
             ' Any other argument has its first and last character dropped, as for a path wrapped
             ' in double quotes.
