@@ -139,7 +139,7 @@ Public Class ClsTrasp
         Return t
     End Function
 
-    Private Sub Apri(ByVal cmd As IDbCommand, ByVal ID As Integer)
+    Private Sub Apri(ByVal cmd As IDbCommand)
         Dim DR As IDataReader
         Try
             DR = cmd.ExecuteReader
@@ -170,7 +170,7 @@ Public Class ClsTrasp
     Public Sub Apri(ByVal cnn As OleDbConnection, ByVal ID As Integer)
         Dim cmd As New OleDbCommand("SELECT * FROM finTrasp WHERE ID=@id ORDER BY nr", cnn)
         cmd.Parameters.AddWithValue("@id", ID)
-        Apri(cmd, ID)
+        Apri(cmd)
         For j As Integer = 1 To NrVetri - 1
             Interc(j).Apri(cnn, ID, j)
         Next
@@ -178,7 +178,7 @@ Public Class ClsTrasp
     Public Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
         Dim cmd As New SQLiteCommand("SELECT * FROM finTrasp WHERE ID=@id ORDER BY nr", cnn)
         cmd.Parameters.AddWithValue("@id", ID)
-        Apri(cmd, ID)
+        Apri(cmd)
         For j As Integer = 1 To NrVetri - 1
             Interc(j).Apri(cnn, ID, j)
         Next
