@@ -94,7 +94,7 @@ Public Class ProgettoTests
             Assert.Equal(150.0, .Alt)
             Assert.Equal(CByte(1), .IndNorma)
             ' Pavia's 2016 January (1.6 °C at 77 m) brought up to 150 m; Abbiategrasso's 2499 GG: zone E.
-            Assert.Equal(1.6 - (150 - 77) * 0.005618, .Te(1), 6)
+            Assert.Equal(1.6 - (150 - 77) / 178, .Te(1), 6)
             Assert.Equal("E", .Zc)
         End With
         Dim grdCli As Windows.Forms.DataGridView = Membro(frm, "grdCli")
