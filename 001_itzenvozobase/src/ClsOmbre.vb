@@ -1,6 +1,3 @@
-Imports System.Math
-Imports System.Data.OleDb
-Imports System.Data.SQLite
 ''' <summary>
 ''' Monthly shading of a window for each orientation (0 horizontal, 1 S, 2 SE, 3 E, 4 NE, 5 N,
 ''' 6 NO, 7 O, 8 SO), as in UNI/TS 11300-1: F_sh,ob = F_hor F_ov F_fin from the angles Ang(k,

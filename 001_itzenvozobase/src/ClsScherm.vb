@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Data.SQLite
 ''' <summary>
 ''' Solar screen of a window, stored in finScherm keyed by window ID. TipoCalc 0 no screen, 1
 ''' Fshut given by the user, 2 Fshut computed by the window (EN 13363-1 simplified method, from

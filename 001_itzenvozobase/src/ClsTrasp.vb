@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Data.SQLite
 ''' <summary>
 ''' One pane of a glazing: thickness [m] and hemispherical emissivity of its outdoor-side (epsEst)
 ''' and room-side (epsInt) faces; 0.837 is uncoated soda-lime glass (EN 673).

@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-Imports it.zenvozo.base
 
 Public Class FrmApriPar
     ''' <summary>

@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Data.SQLite
 
 Public Class FinestraTests
     ''' <summary>
