@@ -1,9 +1,13 @@
+' The tests share the library's static connections (ZenvozoIO.conn, connUte), which some of them
+' replace (FinestraTests), so the test classes run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The shipped data (DATI\zenvozo.mdb through OleDb, DATI\zenvozoU.db through SQLite) as the library opens
 ' and reads it from the test output folder, which is percorsoAppl.
 Public Class DatiTests
 
     Private Shared Function Griglia(ParamArray nomi As String()) As System.Windows.Forms.DataGridView
-        Dim grd As New System.Windows.Forms.DataGridView
+        Dim grd As New System.Windows.Forms.DataGridView With {.AllowUserToAddRows = False}
         For Each n As String In nomi
             grd.Columns.Add(n, n)
         Next
