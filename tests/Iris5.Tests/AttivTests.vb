@@ -86,6 +86,25 @@ Public Class AttivTests
         Assert.Equal(restano, ZenvozoAttiv.giorniRes)
     End Sub
 
+    ' The start: with the timed version running, the licence check (VerifAttiv -> AvviaSoftware)
+    ' brings up FrmPW with the days left; closed without a choice, the main window stays shut.
+    <Fact>
+    Public Sub AvvioMostraFrmPW()
+        PrimoAvvio(Today.AddDays(-10))
+        Dim avvia = Reflection.Assembly.Load("Iris5").GetType("Iris5.modCom").GetMethod("AvviaSoftware")
+        Dim testo As String = Nothing
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim pw = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).FirstOrDefault(Function(f) f.Name = "FrmPW")
+                                 If pw IsNot Nothing Then testo = pw.Controls.Find("lblTempo", True)(0).Text : pw.Close()
+                             End Sub
+        tmr.Start()
+        avvia.Invoke(Nothing, {ZenvozoAttiv.VerifAttiv(False)})
+        tmr.Stop()
+        Assert.Equal("Versione a tempo: restano 20 giorni di utilizzo", testo)
+        Assert.DoesNotContain(Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form), Function(f) f.Name = "FrmMainIris")
+    End Sub
+
     <Fact>
     Public Sub AttivazioneRifiutataDalServizio()
         Dim hl As Net.HttpListener = Attivazione.Avvia(portaAtt)
