@@ -1,8 +1,10 @@
 ''' <summary>
 ''' Licence and update check (ZenvozoAttiv): the licence boxes, the timed version counted from the
 ''' first start, the activation service's refusal, the update link. The stand-ins of the two
-''' services (stubs/) run in this process.
+''' services (stubs/) run in this process. The collection runs alone: its message boxes must not
+''' meet other tests' windows.
 ''' </summary>
+<Collection("Attiv")>
 Public Class AttivTests
     Implements IDisposable
 
@@ -35,17 +37,20 @@ Public Class AttivTests
     Private Shared ReadOnly portaAtt As Integer = New Uri(Configuration.ConfigurationManager.AppSettings("UrlAttivazione")).Port
     Private Shared ReadOnly portaAgg As Integer = New Uri(Configuration.ConfigurationManager.AppSettings("UrlAggiornamenti")).Port
 
-    ' Runs f and closes every message box it shows, keeping their titles.
+    ' Closes the open message boxes, keeping their titles.
+    Private Sub ChiudiMessaggi()
+        For Each frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+            If frm.GetType.DeclaringType Is GetType(Windows.Forms.MessageBox) Then
+                titoli.Add(frm.Text)
+                frm.Close()
+            End If
+        Next
+    End Sub
+
+    ' Runs f and closes every message box it shows.
     Private Function ChiudiMsg(Of T)(f As Func(Of T)) As T
         Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
-                                     If frm.GetType.DeclaringType Is GetType(Windows.Forms.MessageBox) Then
-                                         titoli.Add(frm.Text)
-                                         frm.Close()
-                                     End If
-                                 Next
-                             End Sub
+        AddHandler tmr.Tick, AddressOf ChiudiMessaggi
         tmr.Start()
         ChiudiMsg = f()
         tmr.Stop()
@@ -79,6 +84,25 @@ Public Class AttivTests
         PrimoAvvio(Today.AddDays(-giorni))
         Assert.Equal(stato, ZenvozoAttiv.VerifAttiv(False))
         Assert.Equal(restano, ZenvozoAttiv.giorniRes)
+    End Sub
+
+    ' The start: with the timed version running, the licence check (VerifAttiv -> AvviaSoftware)
+    ' brings up FrmPW with the days left; closed without a choice, the main window stays shut.
+    <Fact>
+    Public Sub AvvioMostraFrmPW()
+        PrimoAvvio(Today.AddDays(-10))
+        Dim avvia = Reflection.Assembly.Load("Iris5").GetType("Iris5.modCom").GetMethod("AvviaSoftware")
+        Dim testo As String = Nothing
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim pw = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).FirstOrDefault(Function(f) f.Name = "FrmPW")
+                                 If pw IsNot Nothing Then testo = pw.Controls.Find("lblTempo", True)(0).Text : pw.Close()
+                             End Sub
+        tmr.Start()
+        avvia.Invoke(Nothing, {ZenvozoAttiv.VerifAttiv(False)})
+        tmr.Stop()
+        Assert.Equal("Versione a tempo: restano 20 giorni di utilizzo", testo)
+        Assert.DoesNotContain(Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form), Function(f) f.Name = "FrmMainIris")
     End Sub
 
     <Fact>
@@ -121,4 +145,8 @@ Public Class AttivTests
         hl.Close()
         Assert.Equal({"", ""}, ZenvozoAttiv.VerificaAggiorn())
     End Sub
+End Class
+
+<CollectionDefinition("Attiv", DisableParallelization:=True)>
+Public Class AttivCollezione
 End Class
