@@ -1,5 +1,5 @@
 -- PROG\validazione.iris: the validation project of the menu "Validazione secondo UNI EN ISO 10211" (FrmVal).
--- Same schema as prog.iris. Two SN bridges (a grid of cells: rows = layers of the structure, from the
+-- Same schema as prog.iris. An SN bridge (a grid of cells: rows = layers of the structure, from the
 -- outside, y = 0 at the last one; columns = cells of the node row 0), EN ISO 10211 Annex A:
 -- "Caso 1": half of a square column, 1 m x 2 m, lambda 1 W/(mK); 20 °C on the side y = 0 (side 1), 0 °C on the side
 --   y = 2 m (side 0) and on x = 0 (side face of side 0, open when Rse < 1/1000); x = 1 m is the symmetry plane.
