@@ -107,4 +107,36 @@ Public Class PontiTests
         Assert.Equal(pon.nodo.mat(0, 0).Lambda, ap.nodo.mat(0, 0).Lambda)
     End Sub
 
+    ''' <summary>
+    ''' T7: FrmRis shows every tab of a calculated corner, and the XML of "Esporta XML" (ModXml) holds
+    ''' its type and external Psi with a dot separator.
+    ''' </summary>
+    <Fact>
+    Public Sub RisultatiEXml()
+        Dim asm As Reflection.Assembly = GetType(Iris5.ClsProgIris).Assembly
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Prog.ponti.Clear()
+        Dim pon As New Iris5.ClsPonteC(1) With {.descr = "Angolo"}
+        pon.ParInf = Parete()
+        Prog.ponti.Add(pon)
+        pon.cli.IndMese = Prog.condInt.IndMese80
+        pon.cli.Test = Prog.clima.Te(pon.cli.IndMese)
+        Prog.DefCondInt(1)
+        pon.CalcSpess()
+        pon.Calcola()
+        asm.GetType("Iris5.modIris").GetField("IDpon").SetValue(Nothing, 1)
+        Dim frm As New Iris5.FrmRis
+        frm.Show()
+        Dim tab As Windows.Forms.TabControl = GetType(Iris5.FrmRis).GetProperty("tabGraf", flags).GetValue(frm)
+        For k As Integer = 0 To tab.TabCount - 1
+            tab.SelectedIndex = k
+        Next
+        frm.Close()
+        Dim xml As String = IO.Path.GetTempFileName()
+        asm.GetType("Iris5.ModXml").GetMethod("ScriviXmlOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {pon, xml})
+        Dim doc As XElement = XElement.Load(xml)
+        Assert.Equal("Ca1", doc.Element("tipo").Value)
+        Assert.Equal(pon.PsiEst, Double.Parse(doc.Element("psi").Value, Globalization.CultureInfo.InvariantCulture), 6)
+    End Sub
+
 End Class
