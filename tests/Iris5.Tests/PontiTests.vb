@@ -3,6 +3,7 @@
 ''' FrmDefPonte gives them, and calculated by ClsPonte.Calcola.
 ''' </summary>
 Public Class PontiTests
+    Implements IDisposable
 
     Private Shared ReadOnly Property Prog As Iris5.ClsProgIris
         Get
@@ -16,6 +17,11 @@ Public Class PontiTests
         Prog.condInt.TipoCalcSup = 1
         Prog.condInt.Tint = 20
         Prog.condInt.calcTint()
+    End Sub
+
+    ''' <summary>The bridges of a test leave the shared project after it.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Prog.ponti.Clear()
     End Sub
 
     Private Shared Function Parete() As Iris5.ClsPareteIris
@@ -85,6 +91,7 @@ Public Class PontiTests
     Public Sub PonteInArchivioRiapertoUguale()
         Dim db As String = IO.Path.Combine(IO.Path.GetTempPath(), "arch_" & Guid.NewGuid.ToString("N") & ".db")
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DATI", "zenvozoU.db"), db)
+        Dim connUte As SQLite.SQLiteConnection = ZenvozoIO.connUte
         ZenvozoIO.connUte = New SQLite.SQLiteConnection("Data Source=" & db)
         ZenvozoIO.connUte.Open()
         Prog.ponti.Clear()
@@ -99,6 +106,7 @@ Public Class PontiTests
         Dim id As Object = New SQLite.SQLiteCommand("SELECT ID FROM ponti WHERE descr = 'Angolo archivio'", ZenvozoIO.connUte).ExecuteScalar
         Dim ap As Iris5.ClsPonte = m.GetMethod("ApriPonte").Invoke(Nothing, {CInt(id), ZenvozoIO.connUte})
         ZenvozoIO.connUte.Close()
+        ZenvozoIO.connUte = connUte
         Assert.Equal({"C", "1", "Angolo archivio"}, {ap.Cat, ap.Tipo.ToString, ap.descr})
         Assert.Equal(pon.ParInf.materiali.Select(Function(x) x.Descr & x.Spess & "/" & x.Lambda), ap.ParInf.materiali.Select(Function(x) x.Descr & x.Spess & "/" & x.Lambda))
         Assert.Equal(pon.cli.Bint, ap.cli.Bint)
