@@ -84,6 +84,30 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
+    ''' M5: PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
+    ''' within the standard's 0.1 K. The solver runs at a fixed mesh (mNfix 40): on this case the
+    ''' imposed 20/0 °C corner keeps the total flow from settling, so Calcola refines on.
+    ''' </summary>
+    <Fact>
+    Public Sub ValidazioneCaso1()
+        Dim asm As Reflection.Assembly = GetType(Iris5.ClsProgIris).Assembly
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Using cnn As New SQLite.SQLiteConnection("Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PROG", "validazione.iris"))
+            cnn.Open()
+            asm.GetType("Iris5.modIO").GetMethod("ApriProg").Invoke(Nothing, {cnn})
+        End Using
+        Dim pon As Iris5.ClsPonte = Prog.ponti(0)
+        pon.CalcSpess()
+        Assert.Equal({-1, -1, -1}, pon.ValidaMat)
+        GetType(Iris5.ClsPonte).GetField("mNfix", flags).SetValue(pon, 40)
+        GetType(Iris5.ClsPonte).GetMethod("CalcPonte", flags).Invoke(pon, Nothing)
+        asm.GetType("Iris5.modIris").GetField("IDpon").SetValue(Nothing, 1)
+        Dim frm As New Iris5.FrmVal
+        GetType(Iris5.FrmVal).GetMethod("FrmVal_Activated", flags).Invoke(frm, {frm, EventArgs.Empty})
+        Assert.InRange(CDbl(GetType(Iris5.FrmVal).GetProperty("lblErr", flags).GetValue(frm).Text), 0, 0.1)
+    End Sub
+
+    ''' <summary>
     ''' P4: a calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
     ''' ApriPonte, as FrmApriPonte adds it back, is the same bridge.
     ''' </summary>
