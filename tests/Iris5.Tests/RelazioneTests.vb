@@ -66,7 +66,6 @@ Public Class RelazioneTests
         Assert.DoesNotContain("Angolo sud", rtf)
         ' The six drawings of each bridge are embedded as PNG pictures.
         Assert.Equal(12, Text.RegularExpressions.Regex.Matches(rtf, "\\pngblip").Count)
-        Prog.clima.ConnCli.Close()
     End Sub
 
 End Class
