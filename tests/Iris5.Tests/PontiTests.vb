@@ -36,12 +36,15 @@ Public Class PontiTests
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
     ''' FrmDefPonte.5 assigns it (horizontal row, then the other row). As "Calcola tutto", a bridge
     ''' that ValidaMat passes is calculated: the flow goes from inside to outside and Psi is finite.
-    ''' Bridges whose node cells are still to be drawn are refused by ValidaMat. (A and W are left out:
-    ''' A's empty junction passes ValidaMat and stops the solver on a zero pivot; W with a two-layer
-    ''' wall fails in ClsPonteW.DefDeltaElFin.)
+    ''' Bridges whose node cells are still to be drawn are refused by ValidaMat. ValidaMat of A and W
+    ''' does not look at those cells (A's junction and added bands, W's rows and side columns), so
+    ''' they are drawn here as the user draws them in FrmDefPonte; left empty, A's solver meets a zero
+    ''' pivot and W's mesh is shorter than DefDeltaElFin fills. A starts with every side outside, so
+    ''' side 1 is made an inside environment as CboBint does.
     ''' </summary>
     <Theory>
     <InlineData("Ca Cb SN", 3)>
+    <InlineData("A W", 3)>
     <InlineData("B Bw IF NF SF P S PP R IWa IWb GF T", 0)>
     Public Sub OgniCategoria(categorie As String, calcolati As Integer)
         Dim frm As New Iris5.FrmNuovoPonte
@@ -58,18 +61,32 @@ Public Class PontiTests
                 lvw.Items(i).Selected = True
                 Dim pon As Iris5.ClsPonte = Prog.ponti(Prog.ponti.Count - 1)
                 pon.ParInf = Parete()
-                If {"B", "IF", "NF", "SF", "S", "P"}.Contains(pon.Cat) Then
+                If {"A", "B", "IF", "NF", "SF", "S", "P"}.Contains(pon.Cat) Then
                     pon.ParSup = Parete()
                     pon.MergePar(pon.ParInf, pon.ParSup)
                 End If
                 Select Case pon.Cat
                     Case "C" : pon.ParSup = Parete()
-                    Case "IW", "T"
+                    Case "A", "IW", "T"
                         pon.SolSx = Parete()
                         pon.SolDx = Parete()
                         pon.MergePar(pon.SolSx, pon.SolDx)
                     Case Else : pon.SolDx = Parete()
                 End Select
+                Dim cls As New ClsMateriale With {.Descr = "Calcestruzzo", .Lambda = 2, .Mu = 100}
+                Dim nd As Iris5.ClsNodo = pon.nodo
+                If pon.Cat = "A" Then
+                    pon.cli.Bint(1) = 2
+                    Prog.DefCondInt(Prog.ponti.Count)
+                    pon.DefRs(1)
+                    For y As Integer = 1 To nd.Madd1 + nd.M + nd.Madd
+                        For x As Integer = 1 To nd.Nadd1 + nd.N + nd.Nadd : pon.Mtrl(x, y) = cls : Next
+                    Next
+                ElseIf pon.Cat = "W" Then
+                    For y As Integer = 0 To nd.Madd + nd.Madd1 - 1
+                        For x As Integer = If(y < nd.Madd1, 1, 0) To nd.N + If(y < nd.Madd1, 0, 1) : pon.Mtrl(x, y) = cls : Next
+                    Next
+                End If
                 pon.CalcSpess()
                 If pon.ValidaMat.All(Function(v) v = -1) Then
                     pon.Calcola()
