@@ -93,11 +93,4 @@ Public Class ClsElemTerra
         cmd.ExecuteNonQuery()
     End Sub
 
-    Private Shared Sub AggiungiPar(cmd As IDbCommand, ParamArray valori() As Object)
-        For Each v As Object In valori
-            Dim p As IDbDataParameter = cmd.CreateParameter()
-            p.Value = v
-            cmd.Parameters.Add(p)
-        Next
-    End Sub
 End Class

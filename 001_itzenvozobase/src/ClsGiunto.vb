@@ -114,13 +114,6 @@ Public Class ClsGiunto
         Return cmd
     End Function
 
-    Private Shared Sub AggiungiPar(cmd As IDbCommand, ParamArray valori() As Object)
-        For Each v As Object In valori
-            Dim p As IDbDataParameter = cmd.CreateParameter()
-            p.Value = v
-            cmd.Parameters.Add(p)
-        Next
-    End Sub
 
     ''' <summary>
     ''' Cancella il giunto di tipo tipo della finestra ID dalla tabella finGiunti.

@@ -257,13 +257,6 @@ Public Class ClsPareteTermica
         Next
     End Sub
 
-    Private Shared Sub AggiungiPar(cmd As IDbCommand, ParamArray valori() As Object)
-        For Each v As Object In valori
-            Dim p As IDbDataParameter = cmd.CreateParameter()
-            p.Value = v
-            cmd.Parameters.Add(p)
-        Next
-    End Sub
 
     ''' <summary>
     ''' Cancella la riga dell'elemento e i suoi strati; campoID è la colonna chiave.

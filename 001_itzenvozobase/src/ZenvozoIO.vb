@@ -56,6 +56,15 @@ Public NotInheritable Class ZenvozoIO
     End Function
 
 
+    ''' <summary>Adds the values to cmd as unnamed parameters, in order (for "?" markers).</summary>
+    Friend Shared Sub AggiungiPar(cmd As IDbCommand, ParamArray valori() As Object)
+        For Each v As Object In valori
+            Dim p As IDbDataParameter = cmd.CreateParameter()
+            p.Value = v
+            cmd.Parameters.Add(p)
+        Next
+    End Sub
+
     Public Shared Sub ImpostaDB()
         Dim fso As StreamReader
         Try
