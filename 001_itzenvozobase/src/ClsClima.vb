@@ -69,13 +69,7 @@ Public Class ClsClima
             If DR.Read Then
                 mProv = DR("prov").ToString
                 mRegione = DR("regione").ToString
-                mAlt = CDbl(DR("alt"))
-                mLatGr = CDbl(DR("latGr"))
-                mLatMin = CDbl(DR("latMin"))
-                mLongGr = CDbl(DR("longGr"))
-                mLongMin = CDbl(DR("longMin"))
-                mGG412 = CDbl(DR("GG"))
-                mIstat = DR("istat").ToString
+                LeggiLuogo(DR)
             End If
             DR.Close()
             SiglaRif = mSigla
@@ -109,13 +103,7 @@ Public Class ClsClima
             Cmd.Parameters.AddWithValue("@ID", mIDcomune)
             Dim DR As OleDb.OleDbDataReader = Cmd.ExecuteReader
             If DR.Read Then
-                mAlt = CDbl(DR("alt"))
-                mLatGr = CDbl(DR("latGr"))
-                mLatMin = CDbl(DR("latMin"))
-                mLongGr = CDbl(DR("longGr"))
-                mLongMin = CDbl(DR("longMin"))
-                mGG412 = CDbl(DR("GG"))
-                mIstat = DR("istat").ToString
+                LeggiLuogo(DR)
             End If
             DR.Close()
         End Set
@@ -315,6 +303,17 @@ Public Class ClsClima
 #End Region
 
 #Region "routines"
+    ''' <summary>Altitude, coordinates, DPR 412 degree days and ISTAT code of a prov or comuni row.</summary>
+    Private Sub LeggiLuogo(ByVal DR As IDataReader)
+        mAlt = CDbl(DR("alt"))
+        mLatGr = CDbl(DR("latGr"))
+        mLatMin = CDbl(DR("latMin"))
+        mLongGr = CDbl(DR("longGr"))
+        mLongMin = CDbl(DR("longMin"))
+        mGG412 = CDbl(DR("GG"))
+        mIstat = DR("istat").ToString
+    End Sub
+
     Private Sub CaricaDatiRif()
         Dim Cmd As New OleDb.OleDbCommand("SELECT * FROM prov WHERE sigla = ?", ConnCli)
         Cmd.Parameters.AddWithValue("@sigla", mSiglaRif)
