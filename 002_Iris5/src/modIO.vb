@@ -1318,6 +1318,8 @@ Module modIO
             If sFile = "" Then Exit Sub
         End If
 
+        ' A project that has no file yet is written whole, whichever bridge asked for the save.
+        If Not My.Computer.FileSystem.FileExists(sFile) Then ID = 0
 
         Application.UseWaitCursor = True
 

@@ -145,12 +145,19 @@ Public Class ProgettoTests
             Dim pon As New Iris5.ClsPonteC(1) With {.descr = "Angolo nord", .ParInf = par}
             .ponti.Add(pon)
         End With
+        ' "Salva il ponte termico" on a project without a file writes the whole project.
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "prog_" & Guid.NewGuid.ToString("N") & ".iris")
-        IO.File.Copy(IO.Path.Combine(ZenvozoIO.percorsoAppl, "PROG", "prog.iris"), file)
-        Using cnn As New System.Data.SQLite.SQLiteConnection("Data Source=" & file)
-            cnn.Open()
-            ModIO("SalvaProg", cnn)
-        End Using
+        SFile = file
+        ' Its closing "Salvataggio effettuato" is answered as the user answers it.
+        Dim ok As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler ok.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                   If f.GetType.Name = "MessageBoxForm" Then f.Close()
+                               Next
+                           End Sub
+        ok.Start()
+        ModIO("Salva", 1)
+        ok.Stop()
 
         ' From the command line: a bare path, or one in quotes as the shell passes it.
         For Each arg As String In {file, """" & file & """"}
