@@ -358,14 +358,14 @@ Partial Public Class FrmDefPonte
 
     Private Sub BtnRedo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRedo.Click
         IDvers += 1
-        ' Redo loads the entry just below the new index and disables itself on reaching
-        ' ponti.Count.
-        ponte = ponti(IDvers - 1).Clone
+        ' Undo leaves the shown version at ponti(IDvers), so Redo loads the next one and
+        ' disables itself on the newest, ponti.Count - 1.
+        ponte = ponti(IDvers).Clone
         prog.ponti(IDpon - 1) = ponte
         AssociaPonteGrafForm()
         Aggiorna()
         BtnUndo.Enabled = True
-        If IDvers = ponti.Count Then BtnRedo.Enabled = False
+        If IDvers = ponti.Count - 1 Then BtnRedo.Enabled = False
     End Sub
 
     Private Sub BtnInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnInfo.Click
