@@ -119,7 +119,7 @@ Module ModXml
                         Select Case xTipo
                             Case "A", "IWa", "IWb", "T"
                                 ponte.SolSx = xstrutt
-                            Case "B", "IF", "NF", "SF", "Ca", "Cb", "P", "R", "S", "W"
+                            Case "B", "IF", "NF", "SF", "UF", "UC", "Ca", "Cb", "C", "P", "R", "S", "W"
                                 ponte.ParInf = xstrutt
                             Case "GF", "PP"
                                 ponte.ParInf = xstrutt
@@ -130,9 +130,9 @@ Module ModXml
                         Select Case xTipo
                             Case "A", "IWa", "IWb", "T", "Bw"
                                 ponte.ParInf = xstrutt
-                            Case "B", "GF", "IF", "NF", "SF", "PP", "R"
+                            Case "B", "GF", "IF", "NF", "SF", "UF", "UC", "PP", "R"
                                 ponte.SolDx = xstrutt
-                            Case "Ca", "Cb"
+                            Case "Ca", "Cb", "C"
                                 ponte.ParSup = xstrutt
                             Case "P", "S"
                                 ponte.ParSup = xstrutt
@@ -143,7 +143,7 @@ Module ModXml
                             Case "A", "IWa", "IWb", "T"
                                 ponte.SolDx = xstrutt
                                 ponte.MergePar(ponte.SolSx, ponte.SolDx)
-                            Case "B", "IF", "NF", "SF"
+                            Case "B", "IF", "NF", "SF", "UF", "UC"
                                 ponte.ParSup = xstrutt
                                 ponte.MergePar(ponte.ParInf, ponte.ParSup)
                         End Select
