@@ -158,7 +158,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' T7: FrmRis shows every tab of a calculated corner, and the XML of "Esporta XML" (ModXml) holds
+    ''' T7: FrmRis shows every tab of a calculated corner, FrmCalcPsi its L2D, and the XML of "Esporta XML" (ModXml) holds
     ''' its type and external Psi with a dot separator.
     ''' </summary>
     <Fact>
@@ -182,6 +182,10 @@ Public Class PontiTests
             tab.SelectedIndex = k
         Next
         frm.Close()
+        Dim psi As New Iris5.FrmCalcPsi
+        GetType(Iris5.FrmCalcPsi).GetMethod("FrmCalcPsi_Activated", flags).Invoke(psi, {psi, EventArgs.Empty})
+        Assert.Equal(pon.L2d.ToString("0.000"), GetType(Iris5.FrmCalcPsi).GetProperty("LblL2d", flags).GetValue(psi).Text)
+        psi.Dispose()
         Dim xml As String = IO.Path.GetTempFileName()
         asm.GetType("Iris5.ModXml").GetMethod("ScriviXmlOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {pon, xml})
         Dim doc As XElement = XElement.Load(xml)
