@@ -992,7 +992,7 @@ Public Class ClsPonteB
             If mtrD.Spess > 0 Then
                 If mtrD.Lambda = 0 Then
                     tmp(1) = Me.mParInf.materiali.Count + Me.nodo.Nadd + Me.nodo.Nadd1
-                    tmp(2) = i + Me.nodo.Madd1
+                    tmp(2) = i + Me.nodo.Madd1 + 1
                     Return tmp
                 End If
             End If
@@ -1006,7 +1006,7 @@ Public Class ClsPonteB
                     If Me.mParInf.materiali(j).Spess > 0 Then
                         If Me.nodo.mat(i, j).Lambda = 0 Then
                             tmp(1) = j + Me.nodo.Nadd1
-                            tmp(2) = i + Me.nodo.Madd1
+                            tmp(2) = i + Me.nodo.Madd1 + 1
                             Return tmp
                         End If
                     End If
@@ -1056,7 +1056,7 @@ Public Class ClsPonteB
                                 ' Outer columns are reported as N+Nadd+Nadd1-1-j because the grid
                                 ' lists them in reverse.
                                 tmp(1) = Me.nodo.N + Me.nodo.Nadd + Me.nodo.Nadd1 - 1 - j
-                                tmp(2) = i + Me.nodo.Madd1
+                                tmp(2) = i + Me.nodo.Madd1 + 1
                                 Return tmp
                             End If
                         Next
@@ -1073,7 +1073,7 @@ Public Class ClsPonteB
                     Next
                     If condA = 0 Then
                         tmp(1) = Me.nodo.N + Me.nodo.Nadd + Me.nodo.Nadd1 - 1 - j
-                        tmp(2) = Me.nodo.Madd1
+                        tmp(2) = Me.nodo.Madd1 + 1
                         Return tmp
                     End If
                 End If

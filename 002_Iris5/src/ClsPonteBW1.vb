@@ -1028,7 +1028,7 @@ Public Class ClsPonteBW1
         For Each mtr As ClsMateriale In mSolDx.materiali
             If mtr.Spess > 0 AndAlso mtr.Lambda = 0 Then
                 ris(1) = mParInf.materiali.Count + nodo.Nadd + nodo.Nadd1
-                ris(2) = indice + nodo.Madd1
+                ris(2) = indice + nodo.Madd1 + 1
                 Return ris
             End If
             indice += 1
@@ -1042,7 +1042,7 @@ Public Class ClsPonteBW1
                 For j As Integer = 0 To mParInf.materiali.Count - 1
                     If mParInf.materiali(j).Spess > 0 AndAlso nodo.mat(i, j).Lambda = 0 Then
                         ris(1) = j + nodo.Nadd1
-                        ris(2) = i + nodo.Madd1
+                        ris(2) = i + nodo.Madd1 + 1
                         Return ris
                     End If
                 Next
@@ -1070,7 +1070,7 @@ Public Class ClsPonteBW1
 
                     If iSum = 0 Then
                         ris(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - i
-                        ris(2) = nodo.Madd1
+                        ris(2) = nodo.Madd1 + 1
                         Return ris
                     End If
 
@@ -1239,7 +1239,7 @@ Public Class ClsPonteBW1
                         For m2 As Integer = i - 1 To nodo.M + nodo.Madd Step -1
                             If nodo.mat(m2, j).Lambda = 0 Then
                                 ris(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - j
-                                ris(2) = nodo.M + nodo.Madd + nodo.Madd1 - i + 1
+                                ris(2) = nodo.M + nodo.Madd + nodo.Madd1 - i
                                 Return ris
                             End If
                         Next
