@@ -869,7 +869,7 @@ Public Class ClsPonteBW2
                 'la parete j non esiste più
                 nodo.mat(nodo.M + nodo.Madd + J, 0).Spess = 0.1
                 rit(1) = nodo.Nadd1
-                rit(2) = 1
+                rit(2) = 0
                 Return rit
             Else
                 nodo.Madd1 -= 1
@@ -885,7 +885,7 @@ Public Class ClsPonteBW2
             If somma = 0 Then
                 'non esiste nessun materiale alla riga inferiore
                 rit(1) = nodo.Nadd1
-                rit(2) = nodo.Madd1 - J
+                rit(2) = nodo.Madd1 - 1 - J
                 Return rit
             End If
         Next
@@ -956,7 +956,7 @@ Public Class ClsPonteBW2
                     For K = nodo.N + nodo.Nadd + 1 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                         If nodo.mat(0, K).Spess > 0 AndAlso nodo.mat(L, K).Lambda > 0 Then
                             rit(1) = nodo.Nadd1 - 1
-                            rit(2) = nodo.Madd1 + 1
+                            rit(2) = nodo.Madd1
                             Return rit
                         End If
                     Next
@@ -971,7 +971,7 @@ Public Class ClsPonteBW2
                     If mParInf.materiali(K).Spess > 0 And _
                          mParInf.materiali(K).Lambda > 0 AndAlso nodo.mat(J, K).Lambda = 0 Then
                         rit(1) = K + nodo.Nadd1
-                        rit(2) = J + nodo.Madd1 + 1
+                        rit(2) = J + nodo.Madd1
                         Return rit
                     End If
                 Next
@@ -991,7 +991,7 @@ Public Class ClsPonteBW2
                 For J = 0 To mSolDx.materiali.Count - 1
                     If mSolDx.materiali(J).Spess > 0 AndAlso nodo.mat(J, K).Lambda = 0 Then
                         rit(1) = K + nodo.Nadd1
-                        rit(2) = J + nodo.Madd1 + 1
+                        rit(2) = J + nodo.Madd1
                         Return rit
                     End If
                 Next
@@ -1004,7 +1004,7 @@ Public Class ClsPonteBW2
                         For I = nodo.M To J - 1
                             If nodo.mat(I, K).Lambda = 0 And nodo.mat(I, 0).Spess > 0 Then
                                 rit(1) = K + nodo.Nadd1
-                                rit(2) = I + nodo.Madd1 + 1
+                                rit(2) = I + nodo.Madd1
                                 Return rit
                             End If
                         Next
@@ -1015,7 +1015,7 @@ Public Class ClsPonteBW2
                                 If mParInf.materiali(I).Lambda Then Exit For
                                 If nodo.mat(J, I).Lambda = 0 And nodo.mat(J, 0).Spess > 0 Then
                                     rit(1) = nodo.Nadd1 + I
-                                    rit(2) = J + nodo.Madd1 + 1
+                                    rit(2) = J + nodo.Madd1
                                     Return rit
                                 End If
                             End If
@@ -1036,7 +1036,7 @@ Public Class ClsPonteBW2
                             For I = K - 1 To nodo.N + nodo.Nadd Step -1
                                 If nodo.mat(J, I).Lambda = 0 Then
                                     rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - I
-                                    rit(2) = J + nodo.Madd1 + 1
+                                    rit(2) = J + nodo.Madd1
                                     Return rit
                                 End If
                             Next
@@ -1044,14 +1044,14 @@ Public Class ClsPonteBW2
                             For I = J - 1 To nodo.M Step -1
                                 If nodo.mat(I, K).Lambda = 0 Then
                                     rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - K
-                                    rit(2) = I + nodo.Madd1 + 1
+                                    rit(2) = I + nodo.Madd1
                                     Return rit
                                 End If
                             Next
                             For I = nodo.M - 1 To 0 Step -1
                                 If nodo.mat(I, K).Lambda = 0 Then
                                     rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - K
-                                    rit(2) = I + nodo.Madd1 + 1
+                                    rit(2) = I + nodo.Madd1
                                     Return rit
                                 End If
                                 Exit For
@@ -1069,7 +1069,7 @@ Public Class ClsPonteBW2
                                     If nodo.mat(I, K).Lambda > 0 And _
                                              nodo.mat(I, 0).Spess > 0 Then
                                         rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - K
-                                        rit(2) = J + nodo.Madd1 + 1
+                                        rit(2) = J + nodo.Madd1
                                         Return rit
                                     End If
                                 Next
@@ -1092,7 +1092,7 @@ Public Class ClsPonteBW2
                         For I = J - 1 To nodo.M + nodo.Madd Step -1
                             If nodo.mat(I, K).Lambda = 0 Then
                                 rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - K
-                                rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - J + 1
+                                rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - 1 - J
                                 Return rit
                             End If
                         Next
@@ -1102,7 +1102,7 @@ Public Class ClsPonteBW2
                         For I = 0 To nodo.M - 1
                             If nodo.mat(I, K).Lambda Then Exit For
                             rit(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - K
-                            rit(2) = nodo.Madd1 + 1 + I
+                            rit(2) = nodo.Madd1 + I
                             Return rit
                         Next
 
@@ -1116,7 +1116,7 @@ Public Class ClsPonteBW2
                                     For K2 As Integer = K1 + 1 To nodo.N - 1
                                         If nodo.mat(J, K2).Lambda > 0 Then
                                             rit(1) = nodo.Nadd1 + K1
-                                            rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - J
+                                            rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - 1 - J
                                             Return rit
                                         End If
                                     Next
@@ -1130,7 +1130,7 @@ Public Class ClsPonteBW2
                             For K1 As Integer = I + 1 To nodo.N - 1
                                 If nodo.mat(J, K1).Lambda > 0 Then
                                     rit(1) = nodo.Nadd1 + I
-                                    rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - J
+                                    rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - 1 - J
                                     Return rit
                                 End If
                             Next
@@ -1146,7 +1146,7 @@ Public Class ClsPonteBW2
                                         nodo.M + nodo.Madd + nodo.Madd1 - 1
                         If nodo.mat(K1, I).Lambda > 0 Then
                             rit(1) = nodo.Nadd1 + I
-                            rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - J
+                            rit(2) = nodo.M + nodo.Madd + nodo.Madd1 - 1 - J
                             Return rit
                         End If
                     Next
