@@ -35,18 +35,23 @@ Public Class PontiTests
 
     ''' <summary>
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
-    ''' FrmDefPonte.5 assigns it (horizontal row, then the other row). As "Calcola tutto", a bridge
-    ''' that ValidaMat passes is calculated: the flow goes from inside to outside and Psi is finite.
-    ''' Bridges whose node cells are still to be drawn are refused by ValidaMat. ValidaMat of A and W
-    ''' does not look at those cells (A's junction and added bands, W's rows and side columns), so
-    ''' they are drawn here as the user draws them in FrmDefPonte; left empty, A's solver meets a zero
-    ''' pivot and W's mesh is shorter than DefDeltaElFin fills. A starts with every side outside, so
-    ''' side 1 is made an inside environment as CboBint does.
+    ''' FrmDefPonte.5 assigns it (horizontal row, then the other row; BW2 shows only the second).
+    ''' As BtnCalc, ValidaMat is asked and the cell it points at is given a material until it passes;
+    ''' then the bridge is calculated: the flow goes from inside to outside and Psi is finite.
+    ''' ValidaMat of A and W does not look at those cells (A's junction and added bands, W's rows and
+    ''' side columns), so they are drawn here as the user draws them in FrmDefPonte; left empty, A's
+    ''' solver meets a zero pivot and W's mesh is shorter than DefDeltaElFin fills. A starts with
+    ''' every side outside, so side 1 is made an inside environment as CboBint does. Likewise the
+    ''' user draws BW2's lower wall row (left empty, its elements are counted twice out of the mesh)
+    ''' and, for GF, the soil beside the floor's second layer (left empty, a zero pivot), after giving
+    ''' the floor area and perimeter as TxtAreaPer does.
     ''' </summary>
     <Theory>
-    <InlineData("Ca Cb SN", 3)>
+    <InlineData("Ca Cb SN", 7)>
     <InlineData("A W", 3)>
-    <InlineData("B Bw IF NF SF P S PP R IWa IWb GF T", 0)>
+    <InlineData("B Bw IF NF SF T", 12)>
+    <InlineData("P S PP R IWa IWb", 15)>
+    <InlineData("GF", 3)>
     Public Sub OgniCategoria(categorie As String, calcolati As Integer)
         Dim frm As New Iris5.FrmNuovoPonte
         Dim t As Type = GetType(Iris5.FrmNuovoPonte)
@@ -61,7 +66,7 @@ Public Class PontiTests
             For i As Integer = 0 To lvw.Items.Count - 1
                 lvw.Items(i).Selected = True
                 Dim pon As Iris5.ClsPonte = Prog.ponti(Prog.ponti.Count - 1)
-                pon.ParInf = Parete()
+                If pon.Cat <> "BW2" Then pon.ParInf = Parete()
                 If {"A", "B", "IF", "NF", "SF", "S", "P"}.Contains(pon.Cat) Then
                     pon.ParSup = Parete()
                     pon.MergePar(pon.ParInf, pon.ParSup)
@@ -87,9 +92,24 @@ Public Class PontiTests
                     For y As Integer = 0 To nd.Madd + nd.Madd1 - 1
                         For x As Integer = If(y < nd.Madd1, 1, 0) To nd.N + If(y < nd.Madd1, 0, 1) : pon.Mtrl(x, y) = cls : Next
                     Next
+                ElseIf pon.Cat = "BW2" Then
+                    pon.Mtrl(nd.Nadd1, nd.M + nd.Madd1) = cls
+                ElseIf pon.Cat = "GF" Then
+                    Dim ter As Iris5.ClsTerra = CType(pon, Iris5.ClsPonteGF).terreno
+                    ter.Pavimento.Area = 100 : ter.Muri(0).P = 40 : pon.SolDx.Area = 100
+                    For x As Integer = 0 To nd.Nadd1 - 1
+                        pon.Mtrl(x, nd.Madd1 + nd.M) = New ClsMateriale With {.Descr = "Terreno", .cat = "TRN", .Lambda = 2, .Mu = 50}
+                    Next
                 End If
                 pon.CalcSpess()
-                If pon.ValidaMat.All(Function(v) v = -1) Then
+                Dim err() As Integer = pon.ValidaMat
+                For k As Integer = 1 To 20
+                    If err(0) <> -1 OrElse err(1) = -1 Then Exit For
+                    pon.Mtrl(err(1), err(2)) = cls
+                    pon.CalcSpess()
+                    err = pon.ValidaMat
+                Next
+                If err.All(Function(v) v = -1) Then
                     pon.Calcola()
                     n += 1
                     Assert.True(pon.FlussoInt > 0 AndAlso pon.FlussoEst > 0, cat & i)
