@@ -968,7 +968,7 @@ Public Class ClsPonteB
                     Return tmp
                 ElseIf Me.Best(2, -1, i) = False And Me.mParSup.materiali(i).Lambda = 0 Then
                     tmp(1) = i + Me.nodo.Nadd1
-                    tmp(2) = 1
+                    tmp(2) = 0
                     Return tmp
                 End If
             End If

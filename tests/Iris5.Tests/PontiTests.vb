@@ -122,6 +122,24 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
+    ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
+    ''' drawing the highlighted cell fills the gap.
+    ''' </summary>
+    <Fact>
+    Public Sub ValidaMatIndicaLaLacunaDellaParete()
+        Dim pon As New Iris5.ClsPonteB(1) With {.ParInf = Parete()}
+        Dim sup As Iris5.ClsPareteIris = Parete()
+        sup.materiali(0).Lambda = 0
+        pon.ParSup = sup
+        pon.MergePar(pon.ParInf, pon.ParSup)
+        pon.SolDx = Parete()
+        pon.CalcSpess()
+        Dim err() As Integer = pon.ValidaMat
+        pon.Mtrl(err(1), err(2)) = New ClsMateriale With {.Descr = "Muratura", .Lambda = 0.5, .Mu = 10}
+        Assert.Equal(0.5, pon.ParSup.materiali(0).Lambda)
+    End Sub
+
+    ''' <summary>
     ''' M5: PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
     ''' within the standard's 0.1 K. The solver runs at a fixed mesh (mNfix 40): on this case the
     ''' imposed 20/0 °C corner keeps the total flow from settling, so Calcola refines on.
