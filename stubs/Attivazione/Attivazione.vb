@@ -19,25 +19,6 @@ Public Module Attivazione
 
     ''' <summary>Starts answering on http://127.0.0.1:porta/ until the listener is closed.</summary>
     Public Function Avvia(porta As Integer) As System.Net.HttpListener
-        Dim hl As New System.Net.HttpListener
-        hl.Prefixes.Add("http://127.0.0.1:" & porta & "/")
-        hl.Start()
-        hl.BeginGetContext(AddressOf Rispondi, hl)
-        Return hl
+        Return ServizioJson.Avvia(porta, Risposta)
     End Function
-
-    Private Sub Rispondi(ar As IAsyncResult)
-        Dim hl As System.Net.HttpListener = ar.AsyncState
-        Try
-            Dim ctx As System.Net.HttpListenerContext = hl.EndGetContext(ar)
-            Dim b() As Byte = Text.Encoding.UTF8.GetBytes(Risposta)
-            ctx.Response.ContentType = "application/json; charset=utf-8"
-            ctx.Response.ContentLength64 = b.Length
-            ctx.Response.OutputStream.Write(b, 0, b.Length)
-            ctx.Response.Close()
-            hl.BeginGetContext(AddressOf Rispondi, hl)
-        Catch ex As Exception
-            ' the listener was closed
-        End Try
-    End Sub
 End Module
