@@ -126,14 +126,10 @@ Public Class ClsOmbre
         Return (sH / tot) * (sO / tot) * (sF / tot)
     End Function
 
-    Private Const sqlIns As String = "INSERT INTO finOrient (ID, orient, nr, angOstrEst, angAggOrizz, angAggVert, L0, H0, L1, H1, L2, H2) VALUES (@p0, @p1, 0, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10)"
+    Private Const sqlIns As String = "INSERT INTO finOrient (ID, orient, nr, angOstrEst, angAggOrizz, angAggVert, L0, H0, L1, H1, L2, H2) VALUES (?, ?, 0, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
     Private Sub Parametri(ByVal cmd As IDbCommand, ByVal ID As Integer, ByVal orient As Integer)
         cmd.Parameters.Clear()
-        For Each v In New Object() {ID, orient, mAng(0, orient), mAng(1, orient), mAng(2, orient), mL(0, orient), mH(0, orient), mL(1, orient), mH(1, orient), mL(2, orient), mH(2, orient)}
-            Dim par As IDbDataParameter = cmd.CreateParameter
-            par.ParameterName = "@p" & cmd.Parameters.Count : par.Value = v
-            cmd.Parameters.Add(par)
-        Next
+        AggiungiPar(cmd, ID, orient, mAng(0, orient), mAng(1, orient), mAng(2, orient), mL(0, orient), mH(0, orient), mL(1, orient), mH(1, orient), mL(2, orient), mH(2, orient))
     End Sub
     ''' <summary>Inserts the finOrient row of one orientation (nr 0; the window then sets nr).</summary>
     Public Sub Salva(ByVal cnn As OleDbConnection, ByVal ID As Integer, ByVal orient As Integer)

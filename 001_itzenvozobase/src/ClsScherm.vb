@@ -84,22 +84,8 @@ Public Class ClsScherm
         mTau = CDbl(DR("tau")) : mRho = CDbl(DR("rho")) : mAlpha = CDbl(DR("alpha"))
         mFshut = CDbl(DR("fshut")) : mFshutRif = CDbl(DR("fshutRif"))
     End Sub
-    Public Sub Apri(ByVal cnn As OleDbConnection, ByVal ID As Integer)
-        Dim cmd As New OleDbCommand("SELECT * FROM finScherm WHERE ID=@id", cnn)
-        cmd.Parameters.AddWithValue("@id", ID)
-        Dim DR As OleDbDataReader
-        Try
-            DR = cmd.ExecuteReader
-        Catch
-            Exit Sub
-        End Try
-        If DR.Read Then Apri(DR)
-        DR.Close()
-    End Sub
-    Public Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
-        Dim cmd As New SQLiteCommand("SELECT * FROM finScherm WHERE ID=@id", cnn)
-        cmd.Parameters.AddWithValue("@id", ID)
-        Dim DR As SQLiteDataReader
+    Private Sub Apri(ByVal cmd As IDbCommand)
+        Dim DR As IDataReader
         Try
             DR = cmd.ExecuteReader
         Catch
@@ -113,15 +99,21 @@ Public Class ClsScherm
         If DR.Read Then Apri(DR)
         DR.Close()
     End Sub
+    Public Sub Apri(ByVal cnn As OleDbConnection, ByVal ID As Integer)
+        Dim cmd As New OleDbCommand("SELECT * FROM finScherm WHERE ID=@id", cnn)
+        cmd.Parameters.AddWithValue("@id", ID)
+        Apri(cmd)
+    End Sub
+    Public Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
+        Dim cmd As New SQLiteCommand("SELECT * FROM finScherm WHERE ID=@id", cnn)
+        cmd.Parameters.AddWithValue("@id", ID)
+        Apri(cmd)
+    End Sub
 
     Private Sub Parametri(ByVal cmd As IDbCommand, ByVal ID As Integer)
-        For Each v In New Object() {ID, TipoCalc, Besterna, Tau, Rho, Alpha, Fshut, FshutRif}
-            Dim par As IDbDataParameter = cmd.CreateParameter
-            par.ParameterName = "@p" & cmd.Parameters.Count : par.Value = v
-            cmd.Parameters.Add(par)
-        Next
+        AggiungiPar(cmd, ID, TipoCalc, Besterna, Tau, Rho, Alpha, Fshut, FshutRif)
     End Sub
-    Private Const sqlIns As String = "INSERT INTO finScherm (ID, tipoCalc, bEsterna, tau, rho, alpha, fshut, fshutRif) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7)"
+    Private Const sqlIns As String = "INSERT INTO finScherm (ID, tipoCalc, bEsterna, tau, rho, alpha, fshut, fshutRif) VALUES (?, ?, ?, ?, ?, ?, ?, ?)"
     Public Sub Salva(ByVal cnn As OleDbConnection, ByVal ID As Integer)
         Dim cmd As New OleDbCommand(sqlIns, cnn)
         Parametri(cmd, ID)

@@ -182,14 +182,10 @@ Public Class ClsTrasp
         Next
     End Sub
 
-    Private Const sqlIns As String = "INSERT INTO finTrasp (ID, nr, U, g, spess, epsInt, epsEst) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)"
+    Private Const sqlIns As String = "INSERT INTO finTrasp (ID, nr, U, g, spess, epsInt, epsEst) VALUES (?, ?, ?, ?, ?, ?, ?)"
     Private Sub Parametri(ByVal cmd As IDbCommand, ByVal ID As Integer, ByVal nr As Integer)
         cmd.Parameters.Clear()
-        For Each v In New Object() {ID, nr, mU, mGgln, Me(nr).Spess, Me(nr).epsInt, Me(nr).epsEst}
-            Dim par As IDbDataParameter = cmd.CreateParameter
-            par.ParameterName = "@p" & cmd.Parameters.Count : par.Value = v
-            cmd.Parameters.Add(par)
-        Next
+        AggiungiPar(cmd, ID, nr, mU, mGgln, Me(nr).Spess, Me(nr).epsInt, Me(nr).epsEst)
     End Sub
     Public Sub Salva(ByVal cnn As OleDbConnection, ByVal ID As Integer)
         Dim cmd As New OleDbCommand(sqlIns, cnn)
