@@ -47,12 +47,7 @@ Public NotInheritable Class ZenvozoRif
     ''' (0), the only kind the tables give.
     ''' </summary>
     Public Shared Sub DefUrif(ByVal zc As String, ByVal b As Integer)
-        Dim r As Integer = RigaZona(zc)
-        For i As Integer = 0 To 1
-            For j As Integer = 0 To 2
-                mUrif(i, j) = tabRif(r, 2 * j + i)
-            Next
-        Next
+        Copia(mUrif, tabRif, RigaZona(zc))
     End Sub
 
     ''' <summary>
@@ -61,10 +56,16 @@ Public NotInheritable Class ZenvozoRif
     ''' a and b select the group and the period and leave the two columns unchanged.
     ''' </summary>
     Public Shared Sub DefUlim(ByVal zc As String, ByVal regione As String, ByVal a As Integer, ByVal b As Integer)
-        Dim r As Integer = RigaZona(zc)
+        Copia(mUlim, tabLim, RigaZona(zc))
+    End Sub
+
+    ''' <summary>
+    ''' Copies row r of a table, whose columns alternate the two groups (2j, 2j+1), into u(group, j).
+    ''' </summary>
+    Private Shared Sub Copia(ByVal u(,) As Double, ByVal tab(,) As Double, ByVal r As Integer)
         For i As Integer = 0 To 1
             For j As Integer = 0 To 2
-                mUlim(i, j) = tabLim(r, 2 * j + i)
+                u(i, j) = tab(r, 2 * j + i)
             Next
         Next
     End Sub
