@@ -80,7 +80,7 @@ Public NotInheritable Class ZenvozoUtil
             Case "IF"
                 Return "Solai interpiano"
             Case "IW"
-                Return "Pareti interne"
+                Return "Parete interna"
             Case "IWa"
                 Return "Parete interna/solaio"
             Case "IWb"

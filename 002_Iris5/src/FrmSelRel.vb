@@ -122,7 +122,7 @@ Public Class FrmSelRel
         sec.AddParagraph("PONTE TERMICO " & n & " - " & po.descr, "Heading2")
         Dim tab As MigraDoc.DocumentObjectModel.Tables.Table = NuovaTab(sec)
         Riga(tab, "Descrizione", po.descr)
-        Riga(tab, "Categoria", NomeCat(po.Cat) & " (" & po.Cat & ", tipo " & po.Tipo & ")")
+        Riga(tab, "Categoria", ZenvozoUtil.NomeCatPonti(po.Cat) & " (" & po.Cat & ", tipo " & po.Tipo & ")")
 
         sec.AddParagraph("Condizioni al contorno", "Heading3")
         tab = NuovaTab(sec)
@@ -276,31 +276,6 @@ Public Class FrmSelRel
                 If (b(0) < 2 And b(1) < 2 And b(2) < 2 And b(3) = 2) Or (b(0) = 2 And b(1) = 2 And b(2) = 2 And b(3) < 2) Then Return {"1", "4"}
         End Select
         Return {"1", "2"}
-    End Function
-
-    ''' <summary>
-    ''' Category names as FrmNuovoPonte and FrmApriPonte list them.
-    ''' </summary>
-    Private Shared Function NomeCat(cat As String) As String
-        Select Case cat
-            Case "A" : Return "Nodi a croce"
-            Case "B" : Return "Balconi"
-            Case "BW1", "BW2" : Return "Balconi con serramento"
-            Case "C" : Return "Angoli"
-            Case "GF" : Return "Controterra"
-            Case "IF" : Return "Solai interpiano"
-            Case "IW" : Return "Parete interna"
-            Case "NF" : Return "Solai sotto ambiente non riscaldato"
-            Case "P" : Return "Pilastri"
-            Case "PP" : Return "Piano pilotis"
-            Case "R" : Return "Coperture"
-            Case "S" : Return "Cambiamento di spessore o materiale"
-            Case "SF" : Return "Solai su ambiente non riscaldato"
-            Case "SN" : Return "Elementi non omogenei"
-            Case "T" : Return "Terrazze"
-            Case "W" : Return "Serramenti"
-        End Select
-        Return cat
     End Function
 
     ''' <summary>
