@@ -19,10 +19,10 @@ Public Class FrmCalcPsi
 	End Sub
 
 	''' <summary>
-	''' This runs every time the form regains focus, so every header, cell and label is rewritten on
+	''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains focus, so every header, cell and label is rewritten on
 	''' each call rather than added to.
 	''' </summary>
-	Private Sub FrmCalcPsi_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
+	Private Sub FrmCalcPsi_Activated(sender As Object, e As EventArgs) Handles MyBase.Load, MyBase.Activated
 
 		' IDpon counts from 1. Zero or less means no bridge is selected, and the grid keeps its
 		' empty rows.

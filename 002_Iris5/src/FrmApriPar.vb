@@ -84,12 +84,12 @@ Public Class FrmApriPar
         Else
             parete.Apri(connUte, "pareti", "paretiMat", 0, IDpar, "")
         End If
-        ' The form is hidden, not closed, so the caller can still read parete and the check boxes.
-        Hide()
+        ' DialogResult hides the form without closing it, so the caller can still read parete and the check boxes.
+        DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub BtnAnnulla_Click(sender As Object, e As EventArgs) Handles BtnAnnulla.Click
         parete = Nothing
-        Hide()
+        DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 End Class

@@ -10,7 +10,7 @@ Public Class FrmApriPonte
     Private iFin As Integer
     Dim nRec As Integer = 50
     Private Sub FrmApriPar_Activated(sender As Object, e As EventArgs) _
-            Handles MyBase.Activated
+            Handles MyBase.Load, MyBase.Activated
         AggiornaPon()
     End Sub
 
@@ -97,8 +97,8 @@ Public Class FrmApriPonte
     Private Sub BtnAnnulla_Click(sender As Object, e As EventArgs) _
         Handles BtnAnnulla.Click
         ponte = Nothing
-        ' The form is hidden, not closed, so the caller can still read ponte.
-        Hide()
+        ' DialogResult hides the form without closing it, so the caller can still read ponte.
+        DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
     Private Sub BtnElim_Click(ByVal sender As Object, ByVal e As EventArgs) _
         Handles BtnElim.Click
@@ -133,7 +133,7 @@ Public Class FrmApriPonte
     Private Sub BtnApri_Click(ByVal sender As Object, ByVal e As EventArgs) _
         Handles BtnApri.Click
         ponte = ApriPonte(IDpon, connUte)
-        Hide()
+        DialogResult = Windows.Forms.DialogResult.OK
     End Sub
     Public Sub New()
         ' La chiamata è richiesta da Progettazione Windows Form.

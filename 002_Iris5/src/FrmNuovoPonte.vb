@@ -118,13 +118,14 @@ Public Class FrmNuovoPonte
             ' The count passed here is the new bridge's 1-based position.
             prog.DefCondInt(prog.ponti.Count)
 
-            ' Hide rather than Close keeps the instance for reuse.
-            Me.Hide()
+            ' DialogResult hides the dialog rather than closing it, which keeps the instance for reuse.
+            lvwPonti.SelectedItems.Clear()
+            DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 
     Private Sub BtnAnnulla_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAnnulla.Click
-        Me.Hide()
+        DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub CboCat_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCat.SelectedIndexChanged

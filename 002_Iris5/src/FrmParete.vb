@@ -225,12 +225,12 @@ Public Class FrmParete
 
     Private Sub BtnOK_Click(sender As Object, e As EventArgs) Handles BtnOK.Click
         parete.Descr = TxtDescr.Text
-        ' The form is hidden, not closed, so the caller can still read parete.
-        Hide()
+        ' DialogResult hides the form without closing it, so the caller can still read parete.
+        DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub BtnAnnulla_Click(sender As Object, e As EventArgs) Handles BtnAnnulla.Click
         parete = Nothing
-        Hide()
+        DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 End Class

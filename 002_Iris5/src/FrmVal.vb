@@ -13,10 +13,10 @@ Public Class FrmVal
     Dim Tan2(9) As Double       'Vettore soluzioni analitiche caso 2
 
     ''' <summary>
-    ''' Activated fires every time the form regains focus, so the grid is recomputed each time. Both
+    ''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains focus, so the grid is recomputed each time. Both
     ''' panels are hidden first so that only the current case shows.
     ''' </summary>
-    Private Sub FrmVal_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub FrmVal_Activated(sender As Object, e As EventArgs) Handles Me.Load, Me.Activated
         ' IDpon is used here as a one-based index.
         ponte = prog.ponti(IDpon - 1)
         pnlCaso1.Visible = False

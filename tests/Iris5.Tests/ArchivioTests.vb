@@ -135,7 +135,7 @@ Public Class ArchivioTests
     End Sub
 
     ' The main window open without its start, which reads the command line (here the test host's).
-    Private Class FinestraPrincipale
+    Friend Class FinestraPrincipale
         Inherits FrmMainIris
         Protected Overrides Sub OnLoad(e As EventArgs)
         End Sub

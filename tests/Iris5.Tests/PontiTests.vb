@@ -219,11 +219,22 @@ Public Class PontiTests
         For k As Integer = 0 To tab.TabCount - 1
             tab.SelectedIndex = k
         Next
+        ' "Dettagli calcolo Psi" as FrmRis shows it: what it holds is read while it is open, then OK.
+        Dim letti As New List(Of String)
+        Dim dett As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler dett.Tick, Sub()
+                                  Dim psi = Windows.Forms.Application.OpenForms.OfType(Of Iris5.FrmCalcPsi).FirstOrDefault(Function(f) f.Visible)
+                                  If psi Is Nothing Then Exit Sub
+                                  For Each lbl As String In {"LblFlusso", "LblL2d"}
+                                      letti.Add(GetType(Iris5.FrmCalcPsi).GetProperty(lbl, flags).GetValue(psi).Text)
+                                  Next
+                                  GetType(Iris5.FrmCalcPsi).GetMethod("BtnOK_Click", flags).Invoke(psi, {psi, EventArgs.Empty})
+                              End Sub
+        dett.Start()
+        GetType(Iris5.FrmRis).GetMethod("BtnCalcPsi_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
+        dett.Stop()
+        Assert.Equal({pon.FlussoInt.ToString("0.000"), pon.L2d.ToString("0.000")}, letti)
         frm.Close()
-        Dim psi As New Iris5.FrmCalcPsi
-        GetType(Iris5.FrmCalcPsi).GetMethod("FrmCalcPsi_Activated", flags).Invoke(psi, {psi, EventArgs.Empty})
-        Assert.Equal(pon.L2d.ToString("0.000"), GetType(Iris5.FrmCalcPsi).GetProperty("LblL2d", flags).GetValue(psi).Text)
-        psi.Dispose()
         Dim xml As String = IO.Path.GetTempFileName()
         asm.GetType("Iris5.ModXml").GetMethod("ScriviXmlOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {pon, xml})
         Dim doc As XElement = XElement.Load(xml)
@@ -307,6 +318,36 @@ Public Class PontiTests
         Assert.Equal({1, 2, 3, 4}, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) CInt(n.Tag)))
         Prog.ponti.Clear()
         carica.Invoke(main, Nothing)
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' T4: two bridges added one after the other with "Aggiungi nuovo", each by its category and
+    ''' first thumbnail in FrmNuovoPonte, are both in the project, and each dialog leaves the main
+    ''' window enabled.
+    ''' </summary>
+    <Fact>
+    Public Sub AggiungiNuovoDueVolte()
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim t As Type = GetType(Iris5.FrmNuovoPonte)
+        Dim main As New ArchivioTests.FinestraPrincipale
+        main.Show()
+        Dim frm As New Iris5.FrmPonti
+        Dim scelta As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler scelta.Tick, Sub()
+                                    Dim dlg = Windows.Forms.Application.OpenForms.OfType(Of Iris5.FrmNuovoPonte).FirstOrDefault(Function(f) f.Visible)
+                                    If dlg Is Nothing Then Exit Sub
+                                    t.GetMethod("Lbl_Click", flags).Invoke(dlg, {t.GetProperty("lblCa", flags).GetValue(dlg), EventArgs.Empty})
+                                    CType(t.GetProperty("lvwPonti", flags).GetValue(dlg), Windows.Forms.ListView).Items(0).Selected = True
+                                End Sub
+        scelta.Start()
+        For i As Integer = 1 To 2
+            GetType(Iris5.FrmPonti).GetMethod("BtnAgg_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
+            Assert.True(main.Enabled)
+        Next
+        scelta.Stop()
+        Assert.Equal({"Nuovo ponte Ca", "Nuovo ponte Ca"}, Prog.ponti.Select(Function(p) p.descr))
+        main.Dispose()
         frm.Dispose()
     End Sub
 
