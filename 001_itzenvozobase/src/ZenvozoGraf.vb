@@ -177,7 +177,7 @@ Public NotInheritable Class ZenvozoGraf
     End Function
 
     Public Shared Function RidFoto(foto As String, w As Double, maxH As Double) As String
-        Dim sNewFoto As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\foto" & CStr(Now.ToBinary) & "Rid.png"
+        Dim sNewFoto As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "foto" & CStr(Now.ToBinary) & "Rid.png")
         Dim Img As Image
         Try
             Img = Image.FromFile(foto)

@@ -213,7 +213,7 @@ Public Class FrmPonti
     Private Sub BtnSu_Click(sender As Object, e As EventArgs) Handles BtnSu.Click
 
         If IDpon <= 1 Then Exit Sub
-        Dim pon = prog.ponti(IDpon - 1).Clone
+        Dim pon = prog.ponti(IDpon - 1)
         prog.ponti.RemoveAt(IDpon - 1)
         prog.ponti.Insert(IDpon - 2, pon)
         Aggiorna()
@@ -234,7 +234,7 @@ Public Class FrmPonti
 
         ' IDpon = 0 means no row has been selected yet.
         If IDpon = 0 Or IDpon >= prog.ponti.Count Then Exit Sub
-        Dim pon = prog.ponti(IDpon - 1).Clone
+        Dim pon = prog.ponti(IDpon - 1)
         prog.ponti.RemoveAt(IDpon - 1)
         prog.ponti.Insert(IDpon, pon)
         Aggiorna()
@@ -259,6 +259,7 @@ Public Class FrmPonti
         finx.Filter = "File XML (*.xml)|*.xml;*.elx"
         If finx.ShowDialog(FrmMainIris) = Windows.Forms.DialogResult.Cancel Then Exit Sub
         Dim pon = ImportaXML(finx.FileName)
+        If pon Is Nothing Then MsgBox("Impossibile leggere il file XML") : Exit Sub
         prog.ponti.Add(pon)
         Dim nd = FrmMainIris.trvPonti.Nodes(0).Nodes(2)
         If nd.Nodes.Count < prog.ponti.Count Then

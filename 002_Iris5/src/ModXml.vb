@@ -1,12 +1,11 @@
 Module ModXml
     Function ImportaXML(ByVal XmlFile As String) As ClsPonte
         Dim xmlIn As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(XmlFile)
-        ' Drops the last four characters and every folder, so "C:\dati\ponte1.xml" gives "ponte1".
-        Dim desc As String = XmlFile.Substring(0, XmlFile.Length - 4)
-        Do While desc.IndexOf("\") <> -1
-            desc = desc.Substring(desc.IndexOf("\") + 1)
-        Loop
+        ' Drops the extension and every folder, so "C:\dati\ponte1.xml" gives "ponte1".
+        Dim desc As String = IO.Path.GetFileNameWithoutExtension(XmlFile)
         Dim txLoc As String = EstraiDato(xmlIn, "localita")
+        ' A file without the tags gives no bridge.
+        If txLoc Is Nothing Then Return Nothing
         'test localita
         If Not modIris.prog.clima.Istat Like "*" & txLoc Then
             If MessageBox.Show("Località non coincidente. Modificare la località di progetto?", "Località", MessageBoxButtons.YesNo) = DialogResult.Yes Then
@@ -260,13 +259,14 @@ Module ModXml
     ''' <summary>
     ''' Reads forward until a line whose first "&lt;" opens this tag. The value is taken from the
     ''' same line, up to the first "&lt;/". Every call consumes lines, so tags must be requested in
-    ''' the order they appear in the file.
+    ''' the order they appear in the file. At the end of the file it gives Nothing.
     ''' </summary>
     Private Function EstraiDato(ByRef f As System.IO.StreamReader, ByVal tag As String) As String
         Dim tg As String = ""
         Dim strIn As String = ""
         Do While tg <> "<" & tag & ">"
             strIn = f.ReadLine
+            If strIn Is Nothing Then Return Nothing
             Try
                 tg = strIn.Substring(strIn.IndexOf("<"), tag.Length + 2)
             Catch ex As Exception
@@ -288,18 +288,18 @@ Module ModXml
         If fis = "" Then Exit Sub
         ' The folder is reused across exports, and the files below are overwritten each time.
         ' CreateFromDirectory archives everything in it, including anything else left there.
-        Dim fold As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\IrisEC"
+        Dim fold As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "IrisEC")
         If Not My.Computer.FileSystem.DirectoryExists(fold) Then
             My.Computer.FileSystem.CreateDirectory(fold)
         End If
-        Dim xmlFile As String = fold & "\Iris.xml"
+        Dim xmlFile As String = IO.Path.Combine(fold, "Iris.xml")
         'esporta XML
         ScriviXmlOut(po, xmlFile)
         'esporta immagini
         gra.DisegnaRis(600, 600, 0, 0, po.TMaxScala, po.TMinScala)
-        gra.img.Save(fold & "\Iris_0.png")
+        gra.img.Save(IO.Path.Combine(fold, "Iris_0.png"))
         gra.DisegnaRis(600, 600, 1, 0, po.FMax, po.FMin)
-        gra.img.Save(fold & "\Iris_1.png")
+        gra.img.Save(IO.Path.Combine(fold, "Iris_1.png"))
 
         'archivio finale
         Try

@@ -34,6 +34,29 @@ Public Class PontiTests
     End Function
 
     ''' <summary>
+    ''' Runs azione answering its file dialog (Mono's) with file as the user types it and confirms, and
+    ''' closing its message boxes; gives their texts.
+    ''' </summary>
+    Private Shared Function Rispondi(file As String, azione As Action) As List(Of String)
+        Dim testi As New List(Of String)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                     If f.GetType.Name = "MessageBoxForm" Then testi.Add(f.GetType.GetField("msgbox_text", flags).GetValue(f)) : f.Close()
+                                     If f.GetType.Name <> "DialogForm" Then Continue For
+                                     Dim fd As Object = f.GetType.GetField("owner", flags).GetValue(f)
+                                     GetType(Windows.Forms.FileDialog).GetField("fileNameComboBox", flags).GetValue(fd).Text = file
+                                     GetType(Windows.Forms.FileDialog).GetField("openSaveButton", flags).GetValue(fd).PerformClick()
+                                 Next
+                             End Sub
+        tmr.Start()
+        azione()
+        tmr.Stop()
+        Return testi
+    End Function
+
+    ''' <summary>
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
     ''' FrmDefPonte.5 assigns it (horizontal row, then the other row; BW2 shows only the second).
     ''' As BtnCalc, ValidaMat is asked and the cell it points at is given a material until it passes;
@@ -196,8 +219,8 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' T7: FrmRis shows every tab of a calculated corner, FrmCalcPsi its L2D, and the XML of "Esporta XML" (ModXml) holds
-    ''' its type and external Psi with a dot separator.
+    ''' T7: FrmRis shows every tab of a calculated corner, FrmCalcPsi its L2D, and the zip of "Esporta XML" (ModXml.CreaZip)
+    ''' holds the two maps and the XML with its type and external Psi with a dot separator.
     ''' </summary>
     <Fact>
     Public Sub RisultatiEXml()
@@ -215,18 +238,24 @@ Public Class PontiTests
         asm.GetType("Iris5.modIris").GetField("IDpon").SetValue(Nothing, 1)
         Dim frm As New Iris5.FrmRis
         frm.Show()
+        GetType(Iris5.FrmRis).GetMethod("FrmRis_Activated", flags).Invoke(frm, {frm, EventArgs.Empty})
         Dim tab As Windows.Forms.TabControl = GetType(Iris5.FrmRis).GetProperty("tabGraf", flags).GetValue(frm)
         For k As Integer = 0 To tab.TabCount - 1
             tab.SelectedIndex = k
         Next
+        Dim zip As String = IO.Path.Combine(IO.Path.GetTempPath(), "ris_" & Guid.NewGuid.ToString("N") & ".zip")
+        Dim inizio As Date = Now.AddSeconds(-2)
+        Assert.Equal({"Esportazione completata"}, Rispondi(zip, Sub() GetType(Iris5.FrmRis).GetMethod("BtnExp_Click", flags).Invoke(frm, {frm, EventArgs.Empty})))
         frm.Close()
         Dim psi As New Iris5.FrmCalcPsi
         GetType(Iris5.FrmCalcPsi).GetMethod("FrmCalcPsi_Activated", flags).Invoke(psi, {psi, EventArgs.Empty})
         Assert.Equal(pon.L2d.ToString("0.000"), GetType(Iris5.FrmCalcPsi).GetProperty("LblL2d", flags).GetValue(psi).Text)
         psi.Dispose()
-        Dim xml As String = IO.Path.GetTempFileName()
-        asm.GetType("Iris5.ModXml").GetMethod("ScriviXmlOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {pon, xml})
-        Dim doc As XElement = XElement.Load(xml)
+        Dim doc As XElement
+        Using z As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(zip)
+            Assert.All({"Iris.xml", "Iris_0.png", "Iris_1.png"}, Sub(n) Assert.True(z.GetEntry(n).LastWriteTime > inizio, n))
+            doc = XElement.Load(z.GetEntry("Iris.xml").Open())
+        End Using
         Assert.Equal("Ca1", doc.Element("tipo").Value)
         Assert.Equal(pon.PsiEst, Double.Parse(doc.Element("psi").Value, Globalization.CultureInfo.InvariantCulture), 6)
     End Sub
@@ -254,7 +283,9 @@ Public Class PontiTests
     ''' <summary>
     ''' A corner Ca1 from a file is the corner of type 1 with the file's wall turned inside out
     ''' (InvertiEstInt), the plaster's λ from its resistance and μ made positive, and it calculates
-    ''' to a finite Psi. A "C" at position 2 is the corner of type 6 and takes the file's two walls.
+    ''' to a finite Psi, named after the file. A "C" at position 2 is the corner of type 6 and takes the
+    ''' file's two walls. A file without the import tags (as "Esporta XML" writes it) ends the reading in
+    ''' time, and "Importa da XML" says it could not read it and adds no bridge.
     ''' </summary>
     <Fact>
     Public Sub ImportaXmlAngolo()
@@ -263,6 +294,7 @@ Public Class PontiTests
         Prog.ponti.Add(pon)
         pon.CalcSpess()
         Assert.Equal({"C", "1", "Intonaco", "10"}, {pon.Cat, pon.Tipo.ToString, pon.ParInf.materiali(0).Descr, pon.ParInf.materiali(0).Mu.ToString})
+        Assert.StartsWith("Ca1_", pon.descr)
         Assert.Equal(0.8, pon.ParInf.materiali(0).Lambda, 6)
         Assert.Equal(0.32, pon.ParInf.Spess, 6)
         Assert.Equal({-1, -1, -1}, pon.ValidaMat)
@@ -273,18 +305,31 @@ Public Class PontiTests
         c.CalcSpess()
         Assert.Equal(6, c.Tipo)
         Assert.Equal({0.32, 0.32}, {Math.Round(c.ParInf.Spess, 6), Math.Round(c.ParSup.Spess, 6)})
+        Dim senza As String = IO.Path.Combine(IO.Path.GetTempPath(), "senza_" & Guid.NewGuid.ToString("N") & ".xml")
+        IO.File.WriteAllText(senza, "<Iris>" & vbCrLf & vbTab & "<tipo>Ca1</tipo>" & vbCrLf & "</Iris>")
+        Dim lettura = Threading.Tasks.Task.Run(Function() imp.Invoke(Nothing, {senza}))
+        Assert.True(lettura.Wait(10000))
+        Assert.Null(lettura.Result)
+        Dim frm As New Iris5.FrmPonti
+        Dim clic As Reflection.MethodInfo = GetType(Iris5.FrmPonti).GetMethod("BtnXML_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal({"Impossibile leggere il file XML"}, Rispondi(senza, Sub() clic.Invoke(frm, {frm, EventArgs.Empty})))
+        Assert.Equal(1, Prog.ponti.Count)
+        frm.Dispose()
     End Sub
 
     ''' <summary>
     ''' Duplica on the first row appends its copy to the list and the tree; Giù then moves the first
-    ''' bridge to second place and Su the third one back to second: the list, the grid and the tree
-    ''' nodes of FrmMainIris (texts and Tags 1..4) follow.
+    ''' bridge, calculated, to second place and Su the third one back to second: the list, the grid and
+    ''' the tree nodes of FrmMainIris (texts and Tags 1..4) follow, and the moved bridge keeps its Psi.
     ''' </summary>
     <Fact>
     Public Sub DuplicaESposta()
         For Each d As String In {"Uno", "Due", "Tre"}
-            Prog.ponti.Add(New Iris5.ClsPonteC(1) With {.descr = d})
+            Prog.ponti.Add(New Iris5.ClsPonteC(1) With {.descr = d, .ParInf = Parete()})
         Next
+        Prog.ponti(0).CalcSpess()
+        Prog.ponti(0).Calcola()
+        Dim psi As String = Prog.ponti(0).PsiInt.ToString("0.000")
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim t As Type = GetType(Iris5.FrmPonti)
         Dim frm As New Iris5.FrmPonti
@@ -303,6 +348,7 @@ Public Class PontiTests
         Dim nodi As Windows.Forms.TreeNodeCollection = trv.Nodes(0).Nodes("ndPonti").Nodes
         Assert.Equal(attesi, Prog.ponti.Select(Function(p) p.descr))
         Assert.Equal(attesi, grd.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+        Assert.Equal({"0.000", "0.000", psi, "0.000"}, grd.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
         Assert.Equal(attesi, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) n.Text))
         Assert.Equal({1, 2, 3, 4}, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) CInt(n.Tag)))
         Prog.ponti.Clear()
