@@ -61,13 +61,8 @@ Public Class FinestraTests
     Public Sub Readme_FinestraSalvataERiaperta()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "finestra" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
-        ' The pane factors Fw come from the shared database connection (an empty Fw table leaves 1).
-        Using c As New SQLiteConnection("Data Source=" & IO.Path.Combine(dir, "fw.db"))
-            c.Open()
-            Call New SQLiteCommand("CREATE TABLE Fw (ID INTEGER, vetri INTEGER, mese INTEGER, o0 DOUBLE, o1 DOUBLE, o2 DOUBLE, o3 DOUBLE, o4 DOUBLE, o5 DOUBLE, o6 DOUBLE, o7 DOUBLE, o8 DOUBLE)", c).ExecuteNonQuery()
-        End Using
-        ZenvozoIO.conn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & IO.Path.Combine(dir, "fw.db"))
-        ZenvozoIO.conn.Open()
+        ' The pane factors Fw come from the shipped DATI\zenvozo.mdb, opened as the program opens it.
+        ZenvozoIO.ImpostaDB()
         Dim archivio As String = IO.Path.Combine(dir, "archivio.db")
         ' --- README.finestra.md ---
         Dim fin As New ClsFinestra(New ClsClimaOra(45.46, 9.19)) With {.Descr = "Finestra 120x150", .Lw = 1.2, .Hw = 1.5}
@@ -91,10 +86,9 @@ Public Class FinestraTests
             copia.Apri(cnn, 1)
         End Using
         ' ---
-        ZenvozoIO.conn.Close()
         ' Ug 1.13 by EN 673, ψ 0.08 (wood frame, low-e double glazing).
         Assert.Equal((1.44 * 1.126 + 0.36 * 1.4 + 4.8 * 0.08) / 1.8, Uw, 2)
-        Assert.Equal(0.6 * 0.8 * 1.8, Asol(1), 6)
+        Assert.Equal(0.6 * 0.9 * 0.8 * 1.8, Asol(1), 6)
         Assert.Equal(Uw, copia.U, 6)
     End Sub
 End Class

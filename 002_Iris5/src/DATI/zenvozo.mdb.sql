@@ -3,6 +3,8 @@
 -- materiali: rho kg/m3, lambda W/mK, C J/kgK, mu; MUR/SOL rows also spess m, massaSup kg/m2, res m2K/W.
 -- 10456 rows: UNI EN ISO 10456 design values (table of generic materials); 6946 rows: UNI EN ISO 6946
 -- unventilated air layers, horizontal heat flow (lambda = spess/res).
+-- Fw: correction factor of the glazing's g for non-normal incidence, by panes (1-3), month (1-12) and the nine
+-- orientations o0..o8; no monthly table was at hand, so every row holds the simplified F_w = 0.9 of EN ISO 13790.
 BEGIN;
 CREATE TABLE legenda (ID INTEGER PRIMARY KEY, descr TEXT);
 
@@ -116,4 +118,9 @@ INSERT INTO paretiMat11552 VALUES
  (5,1,1,'CLS','Calcestruzzo di media densità 2000 kg/m3',0.20,1.35,2000,1000,100,0),
  (5,2,39,'ISO','Polistirene espanso estruso (XPS)',0.08,0.034,35,1450,150,0),
  (5,3,12,'INT','Intonaco di cemento e sabbia',0.05,1.0,1800,1000,10,0);
+
+CREATE TABLE Fw (ID INTEGER, vetri INTEGER, mese INTEGER, o0 DOUBLE, o1 DOUBLE, o2 DOUBLE, o3 DOUBLE, o4 DOUBLE,
+ o5 DOUBLE, o6 DOUBLE, o7 DOUBLE, o8 DOUBLE);
+WITH RECURSIVE n(i) AS (SELECT 0 UNION ALL SELECT i + 1 FROM n WHERE i < 35)
+INSERT INTO Fw SELECT i + 1, i / 12 + 1, i % 12 + 1, 0.9, 0.9, 0.9, 0.9, 0.9, 0.9, 0.9, 0.9, 0.9 FROM n;
 COMMIT;
