@@ -183,6 +183,33 @@ Public Class ProgettoTests
     End Sub
 
     <Fact>
+    Public Sub ManualeDelSoftwareApreIlPdf()
+        ' In place of a viewer, an xdg-open first in PATH writes down what it is handed.
+        Dim cartella As String = IO.Path.Combine(IO.Path.GetTempPath(), "xdg_" & Guid.NewGuid.ToString("N"))
+        Dim passato As String = IO.Path.Combine(cartella, "passato")
+        IO.Directory.CreateDirectory(cartella)
+        IO.File.WriteAllText(IO.Path.Combine(cartella, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > ""$0.tmp"" && mv ""$0.tmp"" """ & passato & """" & vbLf)
+        Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("chmod", "+x " & cartella & "/xdg-open") With {.UseShellExecute = False}).WaitForExit()
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", cartella & ":" & path)
+        Dim aperto As String
+        Try
+            Dim frm As New Iris5.FrmMainIris
+            Membro(frm, "GuidaMenuItem_Click", frm, EventArgs.Empty)
+            For i As Integer = 1 To 50
+                If IO.File.Exists(passato) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            aperto = IO.File.ReadAllText(passato)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+            IO.Directory.Delete(cartella, True)
+        End Try
+        Assert.Equal(IO.Path.Combine(IO.Path.GetDirectoryName(Programma.Location), "MANUALE", "ManualeIRIS5.pdf"), aperto)
+        Assert.True(IO.File.Exists(aperto))
+    End Sub
+
+    <Fact>
     Public Sub EsciChiudeIDatabase()
         NuovoProg()
         Dim frm As New Iris5.FrmMainIris

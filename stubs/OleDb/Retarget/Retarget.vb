@@ -1,8 +1,9 @@
 ' Post-build step for the OleDb stand-in (stubs/OleDb), which replaces the Jet OLE DB provider that
 ' can't be had off Windows. Usage: dotnet OleDb.Retarget.dll <output folder | assembly> <stand-in dll>
 ' In the given assembly, or in every assembly of the folder (where the stand-in is copied), the type
-' references [System.Data]System.Data.OleDb.* are pointed at the stand-in. Assemblies already pointed at
-' it hold no such references any more and are left untouched, so running it again is cheap.
+' references [System.Data]System.Data.OleDb.* are pointed at the stand-in, and in the assembly given alone
+' (just compiled) also the calls of Process.Start(String), at ProcessoStandIn.Processo.Start (xdg-open).
+' Assemblies already pointed at it hold no such references any more and are left untouched.
 Module Retarget
 
     Function Main(args As String()) As Integer
@@ -35,14 +36,14 @@ Module Retarget
         Dim errori As Integer = 0
         For Each f In files
             If String.Equals(f, dest, StringComparison.OrdinalIgnoreCase) Then Continue For
-            ' Cheap first look: an assembly without the namespace name in its bytes has nothing to do.
-            If Not Contiene(File.ReadAllBytes(f), chiave) Then Continue For
-            errori += Ritarga(f, {cartella, Path.GetDirectoryName(sostituto)}, nomeSost, tipiSost)
+            ' Cheap first look in a folder: an assembly without the namespace name in its bytes has nothing to do.
+            If dest <> "" AndAlso Not Contiene(File.ReadAllBytes(f), chiave) Then Continue For
+            errori += Ritarga(f, {cartella, Path.GetDirectoryName(sostituto)}, nomeSost, tipiSost, dest = "")
         Next
         Return If(errori > 0, 1, 0)
     End Function
 
-    Private Function Ritarga(f As String, cartelle As String(), nomeSost As AssemblyNameDefinition, tipiSost As HashSet(Of String)) As Integer
+    Private Function Ritarga(f As String, cartelle As String(), nomeSost As AssemblyNameDefinition, tipiSost As HashSet(Of String), conStart As Boolean) As Integer
         Dim pdb As String = Path.ChangeExtension(f, ".pdb")
         Dim res As New DefaultAssemblyResolver
         For Each d In cartelle
@@ -69,7 +70,9 @@ Module Retarget
         End Try
         Using m
             Dim tr = m.GetTypeReferences().Where(Function(t) DaRitargare(t)).ToList
-            If tr.Count = 0 Then Return 0
+            Dim chiamate = If(conStart, m.GetTypes().SelectMany(Function(t) t.Methods).
+                Where(Function(md) md.HasBody).SelectMany(Function(md) md.Body.Instructions).Where(Function(i) ChiamaStart(i.Operand)).ToList, New List(Of Cil.Instruction))
+            If tr.Count = 0 AndAlso chiamate.Count = 0 Then Return 0
 
             Dim rif = m.AssemblyReferences.FirstOrDefault(Function(a) a.Name = nomeSost.Name)
             If rif Is Nothing Then
@@ -77,6 +80,14 @@ Module Retarget
                 m.AssemblyReferences.Add(rif)
             End If
             Dim errori As Integer = 0
+            If chiamate.Count > 0 Then
+                Dim orig As MethodReference = chiamate(0).Operand
+                Dim sost As New MethodReference("Start", orig.ReturnType, New TypeReference("ProcessoStandIn", "Processo", m, rif))
+                sost.Parameters.Add(New ParameterDefinition(orig.Parameters(0).ParameterType))
+                For Each i In chiamate
+                    i.Operand = sost
+                Next
+            End If
             For Each t In tr
                 If t.DeclaringType Is Nothing Then
                     If Not tipiSost.Contains(t.FullName) Then
@@ -102,7 +113,7 @@ Module Retarget
             Next
             Dim wp As New WriterParameters With {.WriteSymbols = rp.ReadSymbols}
             m.Write(f, wp)
-            Console.WriteLine("OleDb stand-in: {0} retargeted ({1} types)", Path.GetFileName(f), tr.Count)
+            Console.WriteLine("OleDb stand-in: {0} retargeted ({1} types, {2} calls of Process.Start)", Path.GetFileName(f), tr.Count, chiamate.Count)
             Return errori
         End Using
     End Function
@@ -118,6 +129,13 @@ Module Retarget
             i = Array.IndexOf(dati, chiave(0), i + 1)
         End While
         Return False
+    End Function
+
+    ' A call of System.Diagnostics.Process::Start(System.String).
+    Private Function ChiamaStart(op As Object) As Boolean
+        Dim mr = TryCast(op, MethodReference)
+        Return mr IsNot Nothing AndAlso mr.Name = "Start" AndAlso mr.DeclaringType.FullName = "System.Diagnostics.Process" AndAlso
+            mr.Parameters.Count = 1 AndAlso mr.Parameters(0).ParameterType.FullName = "System.String"
     End Function
 
     ' A type reference in [System.Data] under System.Data.OleDb (nested ones follow their outer type).
