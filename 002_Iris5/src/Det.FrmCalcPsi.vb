@@ -19,8 +19,8 @@ Public Class FrmCalcPsi
 	End Sub
 
 	''' <summary>
-	''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains focus, so every header, cell and label is rewritten on
-	''' each call rather than added to.
+	''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains
+	''' focus, so every header, cell and label is rewritten on each call rather than added to.
 	''' </summary>
 	Private Sub FrmCalcPsi_Activated(sender As Object, e As EventArgs) Handles MyBase.Load, MyBase.Activated
 

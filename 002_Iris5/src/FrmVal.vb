@@ -13,8 +13,9 @@ Public Class FrmVal
     Dim Tan2(9) As Double       'Vettore soluzioni analitiche caso 2
 
     ''' <summary>
-    ''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains focus, so the grid is recomputed each time. Both
-    ''' panels are hidden first so that only the current case shows.
+    ''' This runs on Load (Mono raises no Activated for a dialog) and every time the form regains
+    ''' focus, so the grid is recomputed each time. Both panels are hidden first so that only the
+    ''' current case shows.
     ''' </summary>
     Private Sub FrmVal_Activated(sender As Object, e As EventArgs) Handles Me.Load, Me.Activated
         ' IDpon is used here as a one-based index.
