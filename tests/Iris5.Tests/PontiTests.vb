@@ -57,6 +57,20 @@ Public Class PontiTests
     End Function
 
     ''' <summary>
+    ''' Runs azione and, while a dialog of type T that it shows is open, acts on it as the user does.
+    ''' </summary>
+    Private Shared Sub ConDialogo(Of T As Windows.Forms.Form)(suDialogo As Action(Of T), azione As Action)
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Windows.Forms.Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+                                 If dlg IsNot Nothing Then suDialogo(dlg)
+                             End Sub
+        tmr.Start()
+        azione()
+        tmr.Stop()
+    End Sub
+
+    ''' <summary>
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
     ''' FrmDefPonte.5 assigns it (horizontal row, then the other row; BW2 shows only the second).
     ''' As BtnCalc, ValidaMat is asked and the cell it points at is given a material until it passes;
@@ -245,18 +259,13 @@ Public Class PontiTests
         Next
         ' "Dettagli calcolo Psi" as FrmRis shows it: what it holds is read while it is open, then OK.
         Dim letti As New List(Of String)
-        Dim dett As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler dett.Tick, Sub()
-                                  Dim psi = Windows.Forms.Application.OpenForms.OfType(Of Iris5.FrmCalcPsi).FirstOrDefault(Function(f) f.Visible)
-                                  If psi Is Nothing Then Exit Sub
-                                  For Each lbl As String In {"LblFlusso", "LblL2d"}
-                                      letti.Add(GetType(Iris5.FrmCalcPsi).GetProperty(lbl, flags).GetValue(psi).Text)
-                                  Next
-                                  GetType(Iris5.FrmCalcPsi).GetMethod("BtnOK_Click", flags).Invoke(psi, {psi, EventArgs.Empty})
-                              End Sub
-        dett.Start()
-        GetType(Iris5.FrmRis).GetMethod("BtnCalcPsi_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
-        dett.Stop()
+        ConDialogo(Of Iris5.FrmCalcPsi)(Sub(psi)
+                                            For Each lbl As String In {"LblFlusso", "LblL2d"}
+                                                letti.Add(GetType(Iris5.FrmCalcPsi).GetProperty(lbl, flags).GetValue(psi).Text)
+                                            Next
+                                            GetType(Iris5.FrmCalcPsi).GetMethod("BtnOK_Click", flags).Invoke(psi, {psi, EventArgs.Empty})
+                                        End Sub,
+                                        Sub() GetType(Iris5.FrmRis).GetMethod("BtnCalcPsi_Click", flags).Invoke(frm, {frm, EventArgs.Empty}))
         Assert.Equal({pon.FlussoInt.ToString("0.000"), pon.L2d.ToString("0.000")}, letti)
         Dim zip As String = IO.Path.Combine(IO.Path.GetTempPath(), "ris_" & Guid.NewGuid.ToString("N") & ".zip")
         Dim inizio As Date = Now.AddSeconds(-2)
@@ -379,19 +388,14 @@ Public Class PontiTests
         Dim main As New ArchivioTests.FinestraPrincipale
         main.Show()
         Dim frm As New Iris5.FrmPonti
-        Dim scelta As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler scelta.Tick, Sub()
-                                    Dim dlg = Windows.Forms.Application.OpenForms.OfType(Of Iris5.FrmNuovoPonte).FirstOrDefault(Function(f) f.Visible)
-                                    If dlg Is Nothing Then Exit Sub
-                                    t.GetMethod("Lbl_Click", flags).Invoke(dlg, {t.GetProperty("lblCa", flags).GetValue(dlg), EventArgs.Empty})
-                                    CType(t.GetProperty("lvwPonti", flags).GetValue(dlg), Windows.Forms.ListView).Items(0).Selected = True
-                                End Sub
-        scelta.Start()
         For i As Integer = 1 To 2
-            GetType(Iris5.FrmPonti).GetMethod("BtnAgg_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
+            ConDialogo(Of Iris5.FrmNuovoPonte)(Sub(dlg)
+                                                   t.GetMethod("Lbl_Click", flags).Invoke(dlg, {t.GetProperty("lblCa", flags).GetValue(dlg), EventArgs.Empty})
+                                                   CType(t.GetProperty("lvwPonti", flags).GetValue(dlg), Windows.Forms.ListView).Items(0).Selected = True
+                                               End Sub,
+                                               Sub() GetType(Iris5.FrmPonti).GetMethod("BtnAgg_Click", flags).Invoke(frm, {frm, EventArgs.Empty}))
             Assert.True(main.Enabled)
         Next
-        scelta.Stop()
         Assert.Equal({"Nuovo ponte Ca", "Nuovo ponte Ca"}, Prog.ponti.Select(Function(p) p.descr))
         main.Dispose()
         frm.Dispose()
