@@ -49,6 +49,7 @@ Public Class ClsOscur
                     End With
                     exeCom.ExecuteNonQuery()
                 Catch
+                    Throw ex
                 End Try
             End If
         End Try
