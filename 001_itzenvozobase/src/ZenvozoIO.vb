@@ -191,6 +191,7 @@ Public NotInheritable Class ZenvozoIO
         ' from the default folder when present. Otherwise the empty template is copied.
         If Not My.Computer.FileSystem.FileExists(percorsoDb & "\ECHO\CERTIFICATI\dbAcuFreq.mdb") Then
             If My.Computer.FileSystem.FileExists(old_percorsoDb & "\ECHO\CERTIFICATI\dbAcuFreq.mdb") Then
+                Directory.CreateDirectory(percorsoDb & "\ECHO")
                 CopyFolder(old_percorsoDb & "\ECHO", percorsoDb & "\ECHO")
             Else
                 My.Computer.FileSystem.CopyFile(percorsoAppl & "\DATI\dbAcuFreq.mdb", percorsoDb & "\ECHO\CERTIFICATI\dbAcuFreq.mdb")
@@ -515,6 +516,7 @@ Public NotInheritable Class ZenvozoIO
                 .Item(.Count - 1).Cells(3).Value = CDbl(dr("g"))
             End While
         End With
+        dr.Close()
         grd.CurrentCell = Nothing
         grd.ClearSelection()
     End Sub
