@@ -41,6 +41,7 @@ Public MustInherit Class ClsElFin2D
     Protected mSpessY() As Double
     Protected mSpessY1() As Double, mB0() As Integer, mB1() As Integer, mNl() As Integer
     Public annulla As Byte
+    Private mErrRisolvi As Boolean
     Public MustOverride Function IndToCoord(indice As Integer) As Double()
     Public MustOverride Function VtoEF(x As Double, y As Double, bTipo As Byte) As StrVettToMat
     Protected MustOverride Sub CalcSpess()
@@ -127,6 +128,7 @@ Public MustInherit Class ClsElFin2D
         ScriviMat(0)
         ScriviTn(te)
         Risolvi()
+        If mErrRisolvi Then Return 1
         For i = 0 To mNmat
             temp(i) = tn(i)
         Next
@@ -146,6 +148,7 @@ Public MustInherit Class ClsElFin2D
         ScriviMat(1)
         ScriviTn(pr)
         Risolvi()
+        If mErrRisolvi Then Return 1
         For i = 0 To mNmat
             press(i) = tn(i)
         Next
@@ -197,10 +200,11 @@ Public MustInherit Class ClsElFin2D
                 Exit Do
             End Try
         Loop
+        Dim bNoPassi As Boolean = (j = 0)
         If j = 0 Then j = 1
         If j + sX >= delta.Length Then j = delta.Length - sX - 1
         Dim d As Double = delta(j + sX)
-        xAbs -= d
+        If Not bNoPassi Then xAbs -= d
         If xAbs < 0 Then xAbs = 0
         Return {j, xAbs, d}
     End Function
@@ -405,6 +409,7 @@ Public MustInherit Class ClsElFin2D
         ' only entries with column not above row are read. Then L y = tn is solved forward and L^T
         ' x = y backward, leaving the result in tn. Unknowns 0 to mNmat-1 are solved; entry mNmat
         ' of tn keeps the value ScriviTn gave it.
+        mErrRisolvi = False
         VerMat()
         FrmMainIris.prbCalc.Maximum = 6 * mNmat
         FrmMainIris.prbCalc.Value = 0
@@ -416,9 +421,9 @@ Public MustInherit Class ClsElFin2D
                     s += mat(i, k) * mat(j, k)
                 Next
                 ' A zero pivot shows a dialog. OK carries on with the division, while Cancel
-                ' leaves mat and tn partly processed and Calcola still copies tn.
+                ' stops the solve and Calcola returns 1 without copying tn.
                 If mat(j, j) = 0 Then
-                    If MessageBox.Show(j & " - " & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then Exit Sub
+                    If MessageBox.Show(j & " - " & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then mErrRisolvi = True : Exit Sub
                 End If
                 mat(i, j) = (mat(i, j) - s) / mat(j, j)
             Next
@@ -429,7 +434,7 @@ Public MustInherit Class ClsElFin2D
             ' If OK is chosen here, Math.Sqrt of a negative value gives NaN, which then spreads
             ' into every later unknown.
             If mat(i, i) - s < 0 Then
-                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then Exit Sub
+                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then mErrRisolvi = True : Exit Sub
             End If
             mat(i, i) = Math.Sqrt(mat(i, i) - s)
             ' DoEvents keeps the window repainting during the solve, but it also lets other UI
@@ -449,7 +454,7 @@ Public MustInherit Class ClsElFin2D
                 s += mat(i, j) * tn(j)
             Next
             If mat(i, i) = 0 Then
-                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then Exit Sub
+                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then mErrRisolvi = True : Exit Sub
             End If
             tn(i) = (tn(i) - s) / mat(i, i)
             My.Application.DoEvents()
@@ -467,7 +472,7 @@ Public MustInherit Class ClsElFin2D
                 s += mat(j, i) * tn(j)
             Next
             If mat(i, i) = 0 Then
-                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then Exit For
+                If MessageBox.Show(i & "-" & s, "Errore", MessageBoxButtons.OKCancel) = DialogResult.Cancel Then mErrRisolvi = True : Exit For
             End If
             tn(i) = (tn(i) - s) / mat(i, i)
             My.Application.DoEvents()

@@ -708,7 +708,7 @@ Public MustInherit Class ClsPonte
         FrmMainIris.lblIter.Text = "Iterazione 1"
         mNfix = 7
         Dim fl0 As Double = 0.0#
-        CalcPonte()
+        If CalcPonte() = 1 Then FrmMainIris.lblIter.Visible = False : Exit Sub
         Dim fl As Double = FlussoEst + FlussoInt
         Dim ef As Double = Math.Abs(FlussoEst - FlussoInt)
         ' fl0 is 0 on the first pass, so delta is 1 whenever the flux is non-zero. This forces at
