@@ -37,7 +37,7 @@ Public Class ClsElFinA
 
         mNl(3) = N(1) + N(2) + N(3) + N(4) + N(5) + N(9) + N(10)
         mNl(4) = N(0) + N(1) + N(2) + N(3) + N(4) + N(5) + N(9)
-        mNl(5) = N(1) + N(2) + N(3) + N(4) + N(5) + N(10) + N(6)
+        mNl(5) = N(1) + N(9) + N(2) + N(3) + N(4) + N(5) + N(10) + N(6)
         mNl(6) = N(0) + N(1) + N(2) + N(3) + N(4) + N(5) + N(6) + N(9) + N(10)
         mNl(7) = N(7) + N(8) + N(9) + N(3) + N(10) + N(11)
         ' The N(4) columns count in band 7 only when N(11) is nonzero. ScriviTn and
@@ -2556,7 +2556,7 @@ Public Class ClsElFinA
             Vett.dy = val(2)
 
         ElseIf y >= mSpessY(4) And y <= mSpessY1(5) Then
-            nlargh = N(1) + N(9) + N(2) + N(3) + N(4) + N(10) + N(5) + N(12)
+            nlargh = N(1) + N(9) + N(2) + N(3) + N(4) + N(10) + N(5) + N(6)
             Vett.nLargh = nlargh
             Vett.b0 = mB0(4)
             Vett.b1 = mB1(4)
@@ -3014,7 +3014,7 @@ Public Class ClsElFinA
             FlInt2 = New ClsFlusso(tsup - tinf, qPar(0), lPar(0), Upar, beta, 0, 0)
             FlInt1 = New ClsFlusso(tsup - tinf, qSol(0), lSol(0), Usol2, beta2, 0, 0)
             FlEst2 = New ClsFlusso(tsup - tinf, -qPar(1) - qSol(1) - qSol(2), lPar(0) + qSolM2, Upar, beta, 0, 0)
-            FlEst1 = New ClsFlusso(tsup - tinf, -qPar(3) - qSol(3) - qPar(2), lSol(1) + qParM, Usol2, beta2, 0, 0)
+            FlEst1 = New ClsFlusso(tsup - tinf, -qPar(3) - qSol(3) - qPar(2), lSol(0) + qParM, Usol2, beta2, 0, 0)
 
         End If
         '' fine settima regione
