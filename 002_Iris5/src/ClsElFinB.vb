@@ -20,52 +20,52 @@ Public Class ClsElFinB
 
         Dim i, j, Largh As Integer
         Select Case indice
-            ' Each range shares its end point with the next Case, and the first match wins, so
-            ' index iK is resolved with band K's formulas. Example: with N(6)+N(7) = 4 (five nodes
+            ' Each range ends one index before the next band starts, so index iK is resolved with
+            ' the formulas of the band that begins there. Example: with N(6)+N(7) = 4 (five nodes
             ' per row) and N(0)+N(1)+N(2) = 3, index 7 is row 1, column 2 + 3 = 5.
-            Case 0 To i0
+            Case 0 To i0 - 1
                 Largh = (N(6) + N(7) + 1)
                 ' Largh is the node count of one row of this band. The quotient is the row inside
                 ' the band, and the remainder plus the band's starting column is the global
                 ' column.
                 i = indice \ Largh
                 j = indice - i * Largh + N(0) + N(1) + N(2)
-            Case i0 + 1 To i1
+            Case i0 To i1 - 1
                 Largh = (N(6) + N(7) + N(8) + N(9) + 1)
                 i = (indice - i0) \ Largh
                 j = indice - i0 - i * Largh + N(0) + N(1) + N(2)
                 i = i + M(0)
-            Case i1 + 1 To i2
+            Case i1 To i2 - 1
                 Largh = (N(2) + N(6) + N(7) + 1)
                 i = (indice - i1) \ Largh
                 j = indice - i1 - i * Largh + N(0) + N(1)
                 i = i + M(0) + M(1)
-            Case i2 + 1 To i3
+            Case i2 To i3 - 1
                 Largh = (N(1) + N(2) + N(6) + N(7) + N(8) + N(9) + 1)
                 i = (indice - i2) \ Largh
                 j = indice - i2 - i * Largh + N(0)
                 i = i + M(0) + M(1) + M(2)
-            Case i3 + 1 To i4
+            Case i3 To i4 - 1
                 Largh = (N(1) + N(2) + N(6) + N(7) + N(8) + N(9) + N(10) + 1)
                 i = (indice - i3) \ Largh
                 j = indice - i3 - i * Largh + N(0)
                 i = i + M(0) + M(1) + M(2) + M(3)
-            Case i4 + 1 To i5
+            Case i4 To i5 - 1
                 Largh = (N(0) + N(1) + N(2) + N(6) + N(7) + N(8) + N(9) + N(10) + 1)
                 i = (indice - i4) \ Largh
                 j = indice - i4 - i * Largh
                 i = i + M(0) + M(1) + M(2) + M(3) + M(4)
-            Case i5 + 1 To i6
+            Case i5 To i6 - 1
                 Largh = (N(4) + N(5) + N(6) + N(7) + N(8) + N(9) + N(10) + 1)
                 i = (indice - i5) \ Largh
                 j = indice - i5 - i * Largh + N(3)
                 ' The extra +1 skips band 5's additional node row.
                 i = i + M(0) + M(1) + M(2) + M(3) + M(4) + M(5) + 1
-            Case i6 + 1 To i7
+            Case i6 To i7 - 1
                 Largh = (N(5) + N(6) + N(8) + 1)
                 i = (indice - i6) \ Largh
                 j = indice - i6 - i * Largh + N(3) + N(4)
-                i = i + M(0) + M(1) + M(2) + M(3) + M(4) + M(5) + M(7) + 1
+                i = i + M(0) + M(1) + M(2) + M(3) + M(4) + M(5) + M(6) + 1
             Case Else
                 Largh = (N(6) + N(8) + 1)
                 i = (indice - i7) \ Largh
