@@ -100,11 +100,11 @@ Public Class ClsElFinBW1
                 indX = (nodoDaVerificare - vetPart(3)) - (indY * nColonne) + N(0) + N(2)
                 indY += M(0) + M(1) + M(2) + M(3)
             Case vetPart(4) + 1 To vetPart(5) 'siamo nella quinta parte
-                nColonne = N(0) + N(1) + N(2) + N(3) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(4)) \ nColonne
+                nColonne = N(0) + N(1) + N(2) + nTot + N(dimN - 1) + N(dimN) + 1
+                indY = (nodoDaVerificare - vetPart(4) - 1) \ nColonne
                 ' Band 5 spans every column. Its offsets, counted from vetPart(4), start at 1, and
                 ' the -1 makes them start at column 0.
-                indX = (nodoDaVerificare - vetPart(4)) - (indY * nColonne) - 1
+                indX = (nodoDaVerificare - vetPart(4) - 1) - (indY * nColonne)
                 indY += M(0) + M(1) + M(2) + M(3) + M(4)
             Case vetPart(5) + 1 To vetPart(6) 'siamo nella sesta parte
                 nColonne = N(4) + N(5) + nTot + N(dimN - 1) + N(dimN) + 1
@@ -386,9 +386,9 @@ Public Class ClsElFinBW1
                     lPar(1) += deltaY(M(0) + i)
                 Next
                 If M(3) = 0 Then
-                    cont1 += N(2) + nTot + 1
-                Else
                     cont1 += N(1) + N(2) + nTot + 1
+                Else
+                    cont1 += N(2) + nTot + 1
                 End If
                 mTempSup(1, cont0 + M(2)) = temp(cont1)
                 mXsup(1, cont0 + M(2)) = mXsup(1, cont0 + M(2) - 1) + deltaY(M(0) + M(2))
@@ -1608,7 +1608,7 @@ Public Class ClsElFinBW1
         ElseIf y >= mSpessY1(3) And y <= mSpessY(3) Then
             sTemp.nLargh = N(1) + N(2) + nTot + N(dimN - 1)
 
-            sTemp.b0 = nTot * M(0) + (nTot + N(dimN - 1)) * M(1) + (N(1) + N(2) + nTot) * M(2) + (N(2) + nTot + N(dimN - 1)) * (M(3) - 1)
+            sTemp.b0 = nTot * M(0) + (nTot + N(dimN - 1)) * M(1) + (N(2) + nTot) * M(2) + (N(2) + nTot + N(dimN - 1)) * (M(3) - 1)
             sTemp.b1 = (nTot + 1) * M(0) + (nTot + N(dimN - 1) + 1) * M(1) + (N(2) + nTot + 1) * M(2) + (N(2) + nTot + N(dimN - 1) + 1) * (M(3) - 1)
 
             vet = XtoJ(x, mSpessX(2), N(2) + nTot + N(dimN - 1), N(0) + N(1), deltaX)
