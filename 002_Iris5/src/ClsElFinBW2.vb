@@ -92,7 +92,7 @@ Public Class ClsElFinBW2
                 cont = Ntot + N(dimN) + 1
                 yy = CInt(Fix((indice - aa(dimMsotto + 1)) / cont))
                 xx = indice - aa(dimMsotto + 1) - yy * cont + N(0)
-                yy = yy + MtotSotto + M(0) + M(1)
+                yy = yy + MtotSotto + M(0) + M(1) + 1
             Case Else
                 'tratto relativo a sezioni intermedie della sezione sopra del condotto.
                 ii = Ntot
