@@ -70,7 +70,7 @@ Public Class ClsElFinC
         mTempSup(1, 0) = temp(i)
         mXsup(1, 0) = 0
         If cliBint(1) = 2 Then
-            mTempSupIntMin = mTempSup(1, 0) : mIndTempSupMin = 0
+            mTempSupIntMin = mTempSup(1, 0) : mIndTempSupMin = i
         End If
         ' Adding one full row of nodes moves i straight up one row in the same column.
         For j As Integer = 1 To M(0)
@@ -166,18 +166,18 @@ Public Class ClsElFinC
         psi4(0) = (cliTemp(0) * lSol(0) - sSol(0)) * hv(0)
         psi2(1) = (cliTemp(1) * lPar(1) - sPar(1)) * hv(1)
         psi4(1) = (cliTemp(1) * lSol(1) - sSol(1)) * hv(1)
-        ' The side whose code is 2 decides the sign. The temperature difference and the flows
-        ' are flipped together between the two branches.
+        ' The side whose code is 2 feeds FlInt with its own flows and lengths, and the other side
+        ' feeds FlEst with its flows negated; the temperature difference is the first minus the second.
         If cliBint(1) = 2 Then
             FlInt1 = New ClsFlusso(cliTemp(1) - cliTemp(0), psi2(1), lPar(1), Upar, 1, 0, 0)
             FlInt2 = New ClsFlusso(cliTemp(1) - cliTemp(0), psi4(1), lSol(1), Upar2, 1, 0, 0)
             FlEst1 = New ClsFlusso(cliTemp(1) - cliTemp(0), -psi2(0), lPar(0), Upar, 1, 0, 0)
             FlEst2 = New ClsFlusso(cliTemp(1) - cliTemp(0), -psi4(0), lSol(0), Upar2, 1, 0, 0)
         Else
-            FlInt1 = New ClsFlusso(cliTemp(0) - cliTemp(1), -psi2(1), lPar(0), Upar, 1, 0, 0)
-            FlInt2 = New ClsFlusso(cliTemp(0) - cliTemp(1), -psi4(1), lSol(0), Upar2, 1, 0, 0)
-            FlEst1 = New ClsFlusso(cliTemp(0) - cliTemp(1), psi2(0), lPar(1), Upar, 1, 0, 0)
-            FlEst2 = New ClsFlusso(cliTemp(0) - cliTemp(1), psi4(0), lSol(1), Upar2, 1, 0, 0)
+            FlInt1 = New ClsFlusso(cliTemp(0) - cliTemp(1), psi2(0), lPar(0), Upar, 1, 0, 0)
+            FlInt2 = New ClsFlusso(cliTemp(0) - cliTemp(1), psi4(0), lSol(0), Upar2, 1, 0, 0)
+            FlEst1 = New ClsFlusso(cliTemp(0) - cliTemp(1), -psi2(1), lPar(1), Upar, 1, 0, 0)
+            FlEst2 = New ClsFlusso(cliTemp(0) - cliTemp(1), -psi4(1), lSol(1), Upar2, 1, 0, 0)
         End If
     End Sub
 
