@@ -78,7 +78,7 @@ Public Class ClsElFinGF
         mTempSup(1, 0) = temp(ind)
         mXsup(1, 0) = 0
         mTempSupIntMin = mTempSup(1, 0)
-        mIndTempSupMin = 0
+        mIndTempSupMin = ind
         'Disegno la parete più bassa
         'alla fine i = N(2) e ind = (N(0) + N(1) + N(2) + 1) * (M(0) + 1)
 
@@ -493,19 +493,19 @@ Public Class ClsElFinGF
         ncR = (N(0) + N(1) + N(2) + 1)  'blocco di riferimento
 
         Select Case indice
-            Case 0 To ncF1
+            Case 0 To ncF1 - 1
                 jper = ncR
                 ind = indice \ jper
                 x = indice - ind * jper
             ' Within a block, integer division by the row width gives the row, and the
             ' remainder gives the column, shifted by the block's first column and first row.
             ' Example: width 4, N(0) = 1, M(0) = 2, index ncF1 + 5 gives row 4, column 2.
-            Case ncF1 + 1 To ncF1 + ncF2
+            Case ncF1 To ncF1 + ncF2 - 1
                 jper = N(1) + N(2) + 1
                 ind = (indice - ncF1) \ jper
                 x = indice - ncF1 - ind * jper + N(0)
                 ind = ind + (M(0) + 1)
-            Case ncF1 + ncF2 + 1 To ncF1 + ncF2 + ncF3
+            Case ncF1 + ncF2 To ncF1 + ncF2 + ncF3 - 1
                 jper = N(0) + N(1) + 1
                 ind = (indice - ncF1 - ncF2) \ jper
                 x = indice - ncF1 - ncF2 - ind * jper
