@@ -247,14 +247,14 @@ Public Class ClsElFinIW
 
             lbound = cliTemp(0)
             Ubound = System.Math.Max(cliTemp(2), cliTemp(1))
-            FlInt1 = New ClsFlusso(Ubound - lbound, FluPar(1) + FluSol(1), lSol(2), Usol2, psiHor, 0.0, 0.0)
-            FlInt2 = New ClsFlusso(Ubound - lbound, FluPar(2) + FluSol(2), lSol(1), Usol, psiVer, 0.0, 0.0)
+            FlInt1 = New ClsFlusso(Ubound - lbound, FluPar(1) + FluSol(1), lSol(1), Usol2, psiHor, 0.0, 0.0)
+            FlInt2 = New ClsFlusso(Ubound - lbound, FluPar(2) + FluSol(2), lSol(2), Usol, psiVer, 0.0, 0.0)
             ' The top face above the stem is shared: half of its flow and half of its length go to
             ' each outer flow.
             FlEst1 = New ClsFlusso(Ubound - lbound, -0.5 * FluPar(0) - FluSol(0),
-                               lSol(3) + 0.5 * lPar(0), Usol2, psiHor, 0.0, 0.0)
+                               lSol(0) + 0.5 * lPar(0), Usol2, psiHor, 0.0, 0.0)
             FlEst2 = New ClsFlusso(Ubound - lbound, -0.5 * FluPar(0) - FluSol(3),
-                               lSol(0) + 0.5 * lPar(0), Usol, psiVer, 0.0, 0.0)
+                               lSol(3) + 0.5 * lPar(0), Usol, psiVer, 0.0, 0.0)
 
         End If
 
@@ -380,12 +380,12 @@ Public Class ClsElFinIW
         nodi1 = (N(1) + 1) * M(0)
 
         Select Case indice
-            ' Index nodi1 is caught here but still gives row M(0), column 0, the same as the
-            ' second branch would. For example, with N(1)=2 and M(0)=3: 9/3 = 3, remainder 0.
-            Case 0 To nodi1
+            ' Stem nodes run from 0 to nodi1 - 1; their columns are offset by N(0). Index nodi1
+            ' is column 0 of row M(0) and goes to the second branch.
+            Case 0 To nodi1 - 1
                 di = N(1) + 1
                 i = CInt(Fix(indice / di))
-                j = (indice - i * di)
+                j = (indice - i * di) + N(0)
             Case Else
                 di = N(0) + N(1) + N(2) + 1
                 i = CInt(Fix((indice - nodi1) / di))
