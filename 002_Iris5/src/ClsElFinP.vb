@@ -17,11 +17,11 @@ Public Class ClsElFinP
         Dim XC As Double, YC As Double
 
         Select Case indice
-            Case 0 To kmin1            '---sopra parabola
+            Case 0 To kmin1 - 1        '---sopra parabola
                 Ncol = N(1) + 1
                 Jind = indice \ Ncol
                 Iind = indice - Jind * Ncol + N(0)
-            Case kmin1 + 1 To kmin2          '---in mezzo parabola
+            Case kmin1 To kmin2 - 1          '---in mezzo parabola
                 Ncol = N(0) + N(1) + N(2) + 1
                 Jind = (indice - kmin1) \ Ncol
                 Iind = indice - kmin1 - Jind * Ncol
@@ -32,7 +32,7 @@ Public Class ClsElFinP
                 Jind = (indice - kmin2) \ Ncol
                 Iind = indice - kmin2 - Jind * Ncol + N(3)
 
-                Jind = Jind + M(0) + M(1)
+                Jind = Jind + M(0) + M(1) + 1
         End Select
 
         ' deltaX(0) and deltaY(0) are never read. Coordinates start at 0, and deltaX(i) is the
@@ -105,7 +105,7 @@ Public Class ClsElFinP
             mXsup(1, 0) = 0
             If cliBint(1) = 2 Then
                 mTempSupIntMin = temp(Jstart)
-                mIndTempSupMin = 0
+                mIndTempSupMin = Jstart
             End If
 
             For j = 1 To N(0)
@@ -429,11 +429,11 @@ Public Class ClsElFinP
                 lSol(1) += lPar(0) / 2
             End If
 
-            FlInt1 = New ClsFlusso(cliTemp(0) - cliTemp(1), Entalpia1, lPar(1), Upar, 1, 0, 0)
-            FlInt2 = New ClsFlusso(cliTemp(0) - cliTemp(1), Entalpia2, lSol(1), Upar2, 1, 0, 0)
+            FlInt1 = New ClsFlusso(cliTemp(0) - cliTemp(1), Entalpia1, lPar(3), Upar, 1, 0, 0)
+            FlInt2 = New ClsFlusso(cliTemp(0) - cliTemp(1), Entalpia2, lSol(3), Upar2, 1, 0, 0)
 
-            FlEst1 = New ClsFlusso(cliTemp(0) - cliTemp(1), PortataM1, lPar(3), Upar, 1, 0, 0)
-            FlEst2 = New ClsFlusso(cliTemp(0) - cliTemp(1), PortataM2, lSol(3), Upar2, 1, 0, 0)
+            FlEst1 = New ClsFlusso(cliTemp(0) - cliTemp(1), PortataM1, lPar(1), Upar, 1, 0, 0)
+            FlEst2 = New ClsFlusso(cliTemp(0) - cliTemp(1), PortataM2, lSol(1), Upar2, 1, 0, 0)
 
         End If
         
