@@ -24,7 +24,7 @@ Public Class ClsElFinPP
                 ix = N(0) + 1
                 yy = CInt(Fix((indice - k2) / ix))
                 xx = indice - k2 - yy * ix
-                yy = yy + M(0) + M(1)
+                yy = yy + M(0) + M(1) + 1
         End Select
         x = 0.0
         y = 0.0
@@ -59,7 +59,7 @@ Public Class ClsElFinPP
         mTempSup(1, 0) = temp(i)
         mXsup(1, 0) = 0.0
         mTempSupIntMin = mTempSup(1, 0)
-        mIndTempSupMin = 0
+        mIndTempSupMin = i
         For j = 1 To M(2) - 1
             i = i - (N(0) + 1)
             mTempSup(1, j) = temp(i)
