@@ -40,29 +40,29 @@ Public Class ClsElFinR
         Area4 = Area3 + (N(0) + N(1) + N(2) + N(3) + N(4) + 1) * (M(3) + 1)
         Area5 = Area4 + (N(1) + N(2) + N(3) + N(4) + 1) * M(4)
         Select Case indice
-            Case 0 To Area1
+            Case 0 To Area1 - 1
                 SpazI = N(1) + N(2) + 1
                 jj = indice \ SpazI
                 ' ii is the global column: the offset inside the row plus N(0). With N(1)+N(2) =
                 ' 3, index 5 gives jj = 1 and ii = 1 + N(0).
                 ii = indice - jj * SpazI + N(0)
-            Case Area1 + 1 To Area2
+            Case Area1 To Area2 - 1
                 SpazI = N(1) + N(2) + N(3) + 1
                 jj = (indice - Area1) \ SpazI
                 ii = indice - Area1 - jj * SpazI + N(0)
                 jj = jj + M(0)
-            Case Area2 + 1 To Area3
+            Case Area2 To Area3 - 1
                 SpazI = N(1) + N(2) + N(3) + N(4) + 1
                 jj = (indice - Area2) \ SpazI
                 ii = indice - Area2 - jj * SpazI + N(0)
                 jj = jj + M(0) + M(1)
-            Case Area3 + 1 To Area4
+            Case Area3 To Area4 - 1
                 SpazI = N(0) + N(1) + N(2) + N(3) + N(4) + 1
                 jj = (indice - Area3) \ SpazI
                 ' No N(0) offset here, because band 3 rows begin at column 0.
                 ii = indice - Area3 - jj * SpazI
                 jj = jj + M(0) + M(1) + M(2)
-            Case Area4 + 1 To Area5
+            Case Area4 To Area5 - 1
                 SpazI = N(1) + N(2) + N(3) + N(4) + 1
                 jj = (indice - Area4) \ SpazI
                 ii = indice - Area4 - jj * SpazI + N(0)
@@ -70,9 +70,9 @@ Public Class ClsElFinR
                 jj = jj + M(0) + M(1) + M(2) + M(3) + 1
             Case Else
                 SpazI = N(1) + 1
-                jj = (indice - Area4) \ SpazI
-                ii = indice - Area4 - jj * SpazI + N(0)
-                jj = jj + M(0) + M(1) + M(2) + M(3) + M(4)
+                jj = (indice - Area5) \ SpazI
+                ii = indice - Area5 - jj * SpazI + N(0)
+                jj = jj + M(0) + M(1) + M(2) + M(3) + M(4) + 1
         End Select
         ' deltaX and deltaY are 1-based, so deltaX(a) is the width of column a and column 0 sits
         ' at 0. With widths 0.1 and 0.2, column 2 lies at x = 0.3.
