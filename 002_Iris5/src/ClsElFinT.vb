@@ -179,7 +179,7 @@ Public Class ClsElFinT
                 k = mB1(3) - mNl(5) - 1
                 ScriviMatInt(1, 1, mNl(5), mNl(5) + N(3), mNl(5), N(0), i, k, j, hv(0), hv(1), bTipo)
             Else
-                k = k - (mNl(5) + 1)
+                k = k - (mNl(4) + 1)
                 ScriviMatSopraInt(N(1), N(2) + N(3), N(0), i, k, j, ho(0), hv(0), hv(0), hv(1), bTipo)
                 i = i + 1
                 j = mB0(3)
@@ -265,6 +265,7 @@ Public Class ClsElFinT
             If i = 1 And M(2) = 0 Then k = k + N(4)
             tn(k) = hv(0) * val(0) * (deltaY(d + i) + deltaY(d + i + 1)) / 2
         Next
+        If M(3) = 1 And M(2) = 0 Then k = k + N(4)
         d = d + M(3)
 
         ' The node where band 3 meets band 5 is outside both loops, which stop at M − 1, so it is
@@ -1041,8 +1042,8 @@ Public Class ClsElFinT
             ' cliTemp = {0, 5, 20}, finf = 0, bt1 = 1 and bt2 = 0.75.
             bt2 = (cliTemp(2) - cliTemp(1)) / (cliTemp(2) - finf)
             bt1 = (cliTemp(2) - cliTemp(0)) / (cliTemp(2) - finf)
-            FlInt1 = New ClsFlusso((fsup - finf), phi2(2), lSol(4) + lSol(3) / 2, Usol2, bt1, 0, 0)
-            FlInt2 = New ClsFlusso((fsup - finf), phi2(3), lSol(2) + lSol(3) / 2, Usol, bt2, 0, 0)
+            FlInt1 = New ClsFlusso((fsup - finf), phi2(2), lSol(2) + lSol(3) / 2, Usol2, bt1, 0, 0)
+            FlInt2 = New ClsFlusso((fsup - finf), phi2(3), lSol(4) + lSol(3) / 2, Usol, bt2, 0, 0)
             ' When sides 0 and 1 differ in type, both vertical flows phi1 are booked to the side
             ' whose type is not 0.
             If cliBint(0) = cliBint(1) Then
@@ -1064,7 +1065,7 @@ Public Class ClsElFinT
             bt0 = (cliTemp(1) - cliTemp(0)) / (cliTemp(1) - finf)
             FlInt1 = New ClsFlusso((fsup - finf), phi1(1), lPar(1), Upar, bt0, 0, 0)
             FlInt2 = New ClsFlusso((fsup - finf), phi2(1), lSol(1), Usol, bt2, 0, 0)
-            FlEst1 = New ClsFlusso((fsup - finf), -phi1(0), lPar(1) + e1, Upar, bt0, 0, 0)
+            FlEst1 = New ClsFlusso((fsup - finf), -phi1(0), lPar(0) + e1, Upar, bt0, 0, 0)
             FlEst2 = New ClsFlusso((fsup - finf), -phi2(2) - phi2(3) - phi2(0), lSol(3) + lSol(4), Usol, bt2, 0, 0)
         End If
 
