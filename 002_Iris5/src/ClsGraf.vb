@@ -358,6 +358,7 @@ Public MustInherit Class ClsGraf
             Dim ScalaX As Single = (dimX - alt - larg) / x
             Dim ScalaY As Single = (dimY - top - bas) / (Tmax - Tmin)
 
+            font.Dispose()
             font = New Drawing.Font("Microsoft sans serif", 8)
             ' Five divisions with four labelled inner lines. From 20 down to 10 the labels are 18,
             ' 16, 14, 12.
@@ -368,8 +369,8 @@ Public MustInherit Class ClsGraf
                 g.DrawString(zz.ToString("0.0°C"), font, Drawing.Brushes.Black, 0, top + (dy * i) - 4)
             Next
             If x > 0 Then
-                g.DrawLine(Drawing.Pens.Blue, alt * ScalaX, top, alt * ScalaX, dimY - bas)
-                g.DrawString("0", font, Drawing.Brushes.Black, alt * ScalaX - 5, dimY - 25)
+                g.DrawLine(Drawing.Pens.Blue, alt, top, alt, dimY - bas)
+                g.DrawString("0", font, Drawing.Brushes.Black, alt - 5, dimY - 25)
 
             End If
             penR = New Drawing.Pen(Drawing.Color.Blue, 2)
@@ -381,7 +382,6 @@ Public MustInherit Class ClsGraf
             penG = New Drawing.Pen(Drawing.Color.Green, 2)
             penG1 = New Drawing.Pen(Drawing.Color.LimeGreen, 2)
             penG2 = New Drawing.Pen(Drawing.Color.LawnGreen, 2)
-            cpen = New Drawing.Pen(Drawing.Color.Black)
             For j = 0 To 3
 
                 ' Colours are picked for all four surfaces before the bVis test, so each surface
@@ -460,7 +460,18 @@ Public MustInherit Class ClsGraf
                     End If
                 End If
             Next
+            penR.Dispose()
+            penR1.Dispose()
+            penR2.Dispose()
+            penB.Dispose()
+            penB1.Dispose()
+            penB2.Dispose()
+            penG.Dispose()
+            penG1.Dispose()
+            penG2.Dispose()
+            font.Dispose()
         End If
+        g.Dispose()
 
     End Sub
 
@@ -759,8 +770,9 @@ Public MustInherit Class ClsGraf
     ''' The square is drawn with its corner one pixel up and left of (x, y).
     ''' </summary>
     Private Sub DisegnaPunto(g As Drawing.Graphics, x As Single, y As Single, spess As Integer, c As Drawing.Color)
-        Dim br As New Drawing.SolidBrush(c)
-        g.FillRectangle(br, x - 1, y - 1, spess, spess)
+        Using br As New Drawing.SolidBrush(c)
+            g.FillRectangle(br, x - 1, y - 1, spess, spess)
+        End Using
     End Sub
 
     ''' <summary>
@@ -975,6 +987,10 @@ Public MustInherit Class ClsGraf
         Dim flusso As Double = 1000
         If Not VerBordo(p.X, p.Y) Then
             Dim pFis As Double() = CoordGrafToFis(p)
+            If mPonte.Cat = "GF" Then
+                pFis(0) += DirectCast(mPonte, ClsPonteGF).terreno.larghEst - LarghGF
+                pFis(1) += DirectCast(mPonte, ClsPonteGF).terreno.profond - LarghGF
+            End If
             Dim Vmat As StrVettToMat = mPonte.VtoEF(pFis(0), pFis(1), 0)
             temp = mPonte.TempXY(pFis(0), pFis(1), Vmat)
             flusso = ZenvozoUtil.Modulo(mPonte.FluXY(pFis(0), pFis(1), Vmat)(0), mPonte.FluXY(pFis(0), pFis(1), Vmat)(1))
