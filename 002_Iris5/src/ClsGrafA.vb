@@ -36,6 +36,7 @@ Public Class ClsGrafA
                 x1 = x0 + mPonte.ParInf.materiali(k).Spess * mScala
                 sb = New SolidBrush(mPonte.ParInf.materiali(k).Colore)
                 DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                sb.Dispose()
                 x0 = x1
             Next
             y1 = y0
@@ -50,6 +51,7 @@ Public Class ClsGrafA
                     x1 = x0 + .mat(0, .N + .Nadd + i).Spess * mScala
                     sb = New SolidBrush(.mat(.M + r, .N + .Nadd + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli struttura inf
@@ -57,6 +59,7 @@ Public Class ClsGrafA
                     x1 = x0 + mPonte.ParInf.materiali(k).Spess * mScala
                     sb = New SolidBrush(.mat(.M + r, k).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli additizi sx
@@ -64,6 +67,7 @@ Public Class ClsGrafA
                     x1 = x0 + .mat(0, .N + i).Spess * mScala
                     sb = New SolidBrush(.mat(.M + r, .N + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 y1 = y0
@@ -78,12 +82,14 @@ Public Class ClsGrafA
                 x1 = nx(0)
                 sb = New SolidBrush(mPonte.SolSx.materiali(h).Colore)
                 DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                sb.Dispose()
                 x0 = x1
                 'prima gli additizi dx
                 For i As Integer = .Nadd1 - 1 To 0 Step -1
                     x1 = x0 + .mat(0, .N + .Nadd + i).Spess * mScala
                     sb = New SolidBrush(.mat(h, .N + .Nadd + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli struttura inf
@@ -91,6 +97,7 @@ Public Class ClsGrafA
                     x1 = x0 + mPonte.ParInf.materiali(k).Spess * mScala
                     sb = New SolidBrush(.mat(h, k).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli additizi sx
@@ -98,6 +105,7 @@ Public Class ClsGrafA
                     x1 = x0 + .mat(0, .N + i).Spess * mScala
                     sb = New SolidBrush(.mat(h, .N + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 ' The right slab band runs to the frame's right edge and absorbs whatever width
@@ -105,6 +113,7 @@ Public Class ClsGrafA
                 x1 = Me.x0 + wPix
                 sb = New SolidBrush(mPonte.SolDx.materiali(h).Colore)
                 DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                sb.Dispose()
                 y1 = y0
             Next h
 
@@ -117,6 +126,7 @@ Public Class ClsGrafA
                     x1 = x0 + .mat(0, .N + .Nadd + i).Spess * mScala
                     sb = New SolidBrush(.mat(.M + .Madd + r, .N + .Nadd + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli struttura inf
@@ -124,6 +134,7 @@ Public Class ClsGrafA
                     x1 = x0 + mPonte.ParInf.materiali(k).Spess * mScala
                     sb = New SolidBrush(.mat(.M + .Madd + r, k).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next
                 'poi gli additizi dx
@@ -131,6 +142,7 @@ Public Class ClsGrafA
                     x1 = x0 + .mat(0, .N + i).Spess * mScala
                     sb = New SolidBrush(.mat(.M + .Madd + r, .N + i).Colore)
                     DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+                    sb.Dispose()
                     x0 = x1
                 Next i
                 y1 = y0
@@ -145,6 +157,7 @@ Public Class ClsGrafA
             x1 = x0 + mPonte.ParInf.materiali(k).Spess * mScala
             sb = New SolidBrush(mPonte.ParSup.materiali(k).Colore)
             DisegnaMat(g, bCol, sb, x0, x1, y0, y1)
+            sb.Dispose()
             x0 = x1
         Next
         ' Runs after every fill, so its output lies over the colours.
@@ -244,6 +257,8 @@ Public Class ClsGrafA
 
             Dim pen As Pen = New Pen(Color.Black, 3)
             g.DrawRectangle(pen, x0, y0, x1 - x0, y1 - y0)
+            pen.Dispose()
+            g.Dispose()
         End If
     End Sub
 
@@ -477,6 +492,7 @@ Public Class ClsGrafA
                 x0 = x1
             Next
         End With
+        fnt.Dispose()
         ScriviNumStrutt(g)
         ScriviNumAmb(g, 20)
     End Sub
@@ -519,6 +535,7 @@ Public Class ClsGrafA
                     g.DrawString("B", fnt, cb, x, y)
             End Select
         Next
+        fnt.Dispose()
     End Sub
 
     Protected Overrides Sub ScriviNumAmb(ByRef g As Graphics, ByVal AltFont As Integer)
@@ -554,6 +571,7 @@ Public Class ClsGrafA
             End Select
             g.DrawString(CStr(i + 1), fnt, cb, x, y)
         Next
+        fnt.Dispose()
     End Sub
 
     Protected Overrides Sub ScriviNumStrutt(ByRef g As Graphics)
@@ -579,6 +597,7 @@ Public Class ClsGrafA
             End Select
             g.DrawString(CStr(i + 1), fnt, cb, x, y)
         Next
+        fnt.Dispose()
     End Sub
 
 
@@ -834,6 +853,9 @@ Public Class ClsGrafA
         y0Int = Me.y0 - Me.hPix
         y1Int = Me.y0 - Me.hPix
         g.DrawLine(penRe, x0Int, y0Int, x1Int, y1Int)
+        penK.Dispose()
+        penB.Dispose()
+        penRe.Dispose()
     End Sub
     ''' <summary>
     ''' Fills the 13 grid lines nx(0..12) and ny(0..12) in pixels. ny subtracts because screen y
