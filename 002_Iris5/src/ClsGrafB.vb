@@ -134,6 +134,7 @@ Public Class ClsGrafB
             x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
             br = New SolidBrush(mPonte.ParInf.materiali(i).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             x1 = x2
         Next
         ' Qua disegno i pilastri della struttura e i materiali del front
@@ -149,18 +150,21 @@ Public Class ClsGrafB
                 x2 = x1 + n.mat(0, n.N + n.Nadd + i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.N - 1
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.Nadd - 1
                 x2 = x1 + n.mat(0, n.N + i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, n.N + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y2 = y1
@@ -177,6 +181,7 @@ Public Class ClsGrafB
                 x2 = x1 + n.mat(0, n.N + n.Nadd + i).Spess * mScala
                 br = New SolidBrush(n.mat(j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             'disegno il lato orizzontale
@@ -184,18 +189,21 @@ Public Class ClsGrafB
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.Nadd - 1
                 x2 = x1 + n.mat(0, n.N + i).Spess * mScala
                 br = New SolidBrush(n.mat(j, n.N + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             'solaio superiore lato dx
             x2 = x0 + Wpix
             br = New SolidBrush(mPonte.SolDx.materiali(j).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             y2 = y1
 
         Next
@@ -208,6 +216,7 @@ Public Class ClsGrafB
 
                 br = New SolidBrush(n.mat(n.M + n.Madd + j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.N - 1
@@ -215,6 +224,7 @@ Public Class ClsGrafB
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + n.Madd + j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y2 = y1
@@ -226,6 +236,7 @@ Public Class ClsGrafB
             x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
             br = New SolidBrush(mPonte.ParSup.materiali(i).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             x1 = x2
         Next
         n = Nothing
@@ -345,7 +356,7 @@ Public Class ClsGrafB
 
             x1 = nx(5)
             x2 = x0 + Wpix
-            y1 = ny(3)
+            y1 = ny(6)
             y2 = y1
             g.DrawLine(pen, x1, y1, x2, y2)
 
@@ -749,6 +760,8 @@ Public Class ClsGrafB
         nod = Nothing
         Dim PenE As Pen = New Pen(Color.Black, 3)
         g.DrawRectangle(PenE, x_1, y_1, x_2 - x_1, y_2 - y_1)
+        PenE.Dispose()
+        g.Dispose()
 
 
     End Sub
