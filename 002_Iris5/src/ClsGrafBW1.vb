@@ -212,8 +212,8 @@ Public Class ClsGrafBW1
             Next
             ys = yp
         Next
-        ' Skipped when there is no width left of nx(5). In that case the Madd rows below start
-        ' from the ys the Madd1 loop left.
+        ' Skipped when there is no width left of nx(5). In that case ys is set straight to the
+        ' lower face of the slab.
         If nx(5) - x0 > 0 Then
             ys = ny(6)
             For i As Integer = 0 To CType(mPonte.SolDx, ClsPareteBase).materiali.Count - 1
@@ -227,6 +227,8 @@ Public Class ClsGrafBW1
                 Next
                 ys = yp
             Next
+        Else
+            ys = ny(6) + CType(mPonte.SolDx, ClsPareteBase).Spess * mScala
         End If
         ' Madd rows continue downward from the current ys. Rows of zero height are skipped and do
         ' not advance ys.
@@ -427,6 +429,7 @@ Public Class ClsGrafBW1
         xp = x0 + wPix : xs = xp
         yp = y0 - hPix + SpM1 * mScala : ys = y0 - (mPonte.ParInf.Lungh + SpMm) * mScala
         g.DrawLine(pn, xp, yp, xs, ys)
+        pn.Dispose() : penR.Dispose() : penB.Dispose()
 
     End Sub
 
@@ -772,6 +775,7 @@ Public Class ClsGrafBW1
         nd = Nothing
         Dim pn As New Pen(Color.Black, 3)
         g.DrawRectangle(pn, xp, yp, xs - xp, ys - yp)
+        pn.Dispose() : g.Dispose()
     End Sub
 
     ''' <summary>
