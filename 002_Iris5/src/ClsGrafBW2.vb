@@ -34,6 +34,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 			g.DrawString((i + 1).ToString, font, black, x, y)
 
 		Next
+		font.Dispose()
 	End Sub
 
 	''' <summary>
@@ -161,6 +162,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 				newx = oldx + nod.mat(0, i).Spess * mScala
 				b = New SolidBrush(nod.mat(nod.M + nod.Madd + j, i).Colore)
 				Me.DisegnaMat(g, bCol, b, oldx, newx, oldy, newy)
+				b.Dispose()
 				oldx = newx
 			Next
 			oldy = newy
@@ -176,17 +178,20 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 				newx = oldx + nod.mat(0, nod.Nadd + i).Spess * mScala
 				b = New SolidBrush(nod.mat(j, nod.Nadd + i).Colore)
 				Me.DisegnaMat(g, bCol, b, oldx, newx, oldy, newy)
+				b.Dispose()
 				oldx = newx
 			Next
 			For i As Integer = 0 To nod.Nadd - 1
 				newx = oldx + nod.mat(0, i).Spess * mScala
 				b = New SolidBrush(nod.mat(j, i).Colore)
 				Me.DisegnaMat(g, bCol, b, oldx, newx, oldy, newy)
+				b.Dispose()
 				oldx = newx
 			Next
 			newx = x0 + wPix
 			b = New SolidBrush(CType(mPonte.SolDx, ClsPareteBase).materiali(j).Colore)
 			Me.DisegnaMat(g, bCol, b, oldx, newx, oldy, newy)
+			b.Dispose()
 			oldy = newy
 		Next
 
@@ -199,6 +204,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 				newx = oldx + nod.mat(0, i).Spess * mScala
 				b = New SolidBrush(nod.mat(nod.M + j, i).Colore)
 				Me.DisegnaMat(g, bCol, b, oldx, newx, oldy, newy)
+				b.Dispose()
 			Next
 			oldy = newy
 		Next
@@ -350,6 +356,9 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 		' to y0 - Hsin.
 		y1 = y0 - hPix + Hdex * mScala : y2 = y0 - Hsin * mScala
 		g.DrawLine(pP, x1, y1, x2, y2)
+		pP.Dispose()
+		pSin.Dispose()
+		pDx.Dispose()
 
 	End Sub
 
@@ -628,6 +637,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 		' Label 3 reuses the x of label 2, one hPix higher.
 		y = y0 - hPix
 		g.DrawString("3", f, bru, x, y)
+		f.Dispose()
 
 	End Sub
 
@@ -719,6 +729,8 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 			Dim p As New Pen(Color.Black, 3)
 
 			grafico.DrawRectangle(p, xsin, yalto, xdx - xsin, ybasso - yalto)
+			p.Dispose()
+			grafico.Dispose()
 
 		End If
 
@@ -826,9 +838,9 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 						hloc = h + .mat(.M + .Madd, 0).Spess
 						iy = .Madd1 - 1
 						Do While pt(1) > hloc
-							iy -= 1
 							' Stops at 0, so iy never goes negative in this branch.
 							If iy = 0 Then Exit Do
+							iy -= 1
 							hloc += .mat(.M + .Madd + .Madd1 - iy - 1, 0).Spess
 						Loop
 				End Select
