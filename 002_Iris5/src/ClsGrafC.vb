@@ -69,6 +69,9 @@ Public Class ClsGrafC
         yp1 = y0 - hPix
         yp2 = yp1 + mPonte.ParSup.Spess * mScala
         g.DrawLine(pen3, xp1, yp1, xp2, yp2)
+        Pen1.Dispose()
+        Pen2.Dispose()
+        pen3.Dispose()
     End Sub
 
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As Graphics)
@@ -118,6 +121,7 @@ Public Class ClsGrafC
                 xp2 = xp1 + (mPonte.ParInf.materiali.Item(i).Spess * mScala)
                 pennello = New System.Drawing.SolidBrush(mPonte.ParInf.materiali.Item(i).Colore)
                 DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                pennello.Dispose()
                 xp1 = xp2
             Catch ex As Exception
                 ' A layer whose data throws is left unpainted and takes no width, so the next
@@ -141,6 +145,7 @@ Public Class ClsGrafC
                     xp2 = xp1 + (mPonte.ParInf.materiali.Item(j).Spess * mScala)
                     pennello = New System.Drawing.SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + i, j).Colore)
                     DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                    pennello.Dispose()
                     xp1 = xp2
                 Catch ex As Exception
                     xp2 = xp1
@@ -153,6 +158,7 @@ Public Class ClsGrafC
                     xp2 = xp1 + (mPonte.nodo.mat(0, mPonte.nodo.N + j).Spess * mScala)
                     pennello = New System.Drawing.SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + i, mPonte.nodo.N + j).Colore)
                     DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                    pennello.Dispose()
                     xp1 = xp2
                 Catch ex As Exception
                     xp2 = xp1
@@ -177,6 +183,7 @@ Public Class ClsGrafC
                     xp2 = xp1 + (mPonte.ParInf.materiali.Item(j).Spess * mScala)
                     pennello = New System.Drawing.SolidBrush(mPonte.nodo.mat(i, j).Colore)
                     DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                    pennello.Dispose()
                     xp1 = xp2
                 Catch ex As Exception
                     xp2 = xp1
@@ -188,6 +195,7 @@ Public Class ClsGrafC
                     xp2 = xp1 + (mPonte.nodo.mat(0, mPonte.nodo.N + j).Spess * mScala)
                     pennello = New System.Drawing.SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + j).Colore)
                     DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                    pennello.Dispose()
                     xp1 = xp2
                 Catch ex As Exception
                     xp2 = xp1
@@ -198,6 +206,7 @@ Public Class ClsGrafC
             Try
                 pennello = New System.Drawing.SolidBrush(mPonte.ParSup.materiali.Item(i).Colore)
                 DisegnaMat(g, bCol, pennello, xp1, xp2, yp1, yp2)
+                pennello.Dispose()
             Catch ex As Exception
 
             End Try
@@ -260,6 +269,8 @@ Public Class ClsGrafC
 
         Dim edpen As New Pen(Color.Black, 3)
         g.DrawRectangle(edpen, vai, hbs, vtf - vai, hbi - hbs)
+        edpen.Dispose()
+        g.Dispose()
     End Sub
 
 
@@ -335,6 +346,7 @@ Public Class ClsGrafC
                     rowind = mPonte.ParSup.materiali.Count - 1
 
                     Do While pReal(1) > [stop]
+                        If rowind = 0 Then Exit Do
                         rowind -= 1
                         [stop] += mPonte.ParSup.materiali.Item(rowind).Spess
                     Loop
@@ -387,6 +399,7 @@ Public Class ClsGrafC
             g.DrawString((i + 1).ToString, fontnum, Brushes.Black, (xp1 + xp2) / 2 - fontnum.Size / 2, yp1)
             xp1 = xp2
         Next
+        fontnum.Dispose()
         ScriviNumStrutt(g)
         ScriviNumAmb(g, 20)
     End Sub
@@ -459,6 +472,7 @@ Public Class ClsGrafC
                     g.DrawString("B", fontlett, brush, xp, yp)
             End Select
         Next
+        fontlett.Dispose()
     End Sub
 
 
@@ -489,6 +503,7 @@ Public Class ClsGrafC
                 brush = Brushes.Red
         End Select
         g.DrawString("2", fonttemp, brush, xp, yp)
+        fonttemp.Dispose()
     End Sub
 
     Protected Overrides Sub CalcDim(ByVal bDef As Byte)
@@ -580,5 +595,6 @@ Public Class ClsGrafC
             End Select
             g.DrawString((i + 1).ToString, fontnum, brush, xs, ys)
         Next
+        fontnum.Dispose()
     End Sub
 End Class
