@@ -337,6 +337,8 @@ Public Class ClsGrafGF
     p = New Pen(Color.Black, 3)
 
     gr.DrawRectangle(p, x1, y1, x2 - x1, y2 - y1)
+    p.Dispose()
+    gr.Dispose()
   End Sub
 
   Public Overrides Function PuntoToInd(p As System.Drawing.Point) As Integer()
