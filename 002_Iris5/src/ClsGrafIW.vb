@@ -179,7 +179,7 @@ Public Class ClsGrafIW
         ' DX
         If mPonte.cli.Bint(0) <> 0 And Not mPonte.cli.Bint(0) = 10 Then
             x = x0 : y = y0 - hPix
-            lun = wPix - x0
+            lun = wPix
             DisegnaLinee(lun, x, y, 1, g)
         End If
         'SX
@@ -230,25 +230,30 @@ Public Class ClsGrafIW
             ' SolDx.materiali.
             solidBrush = New SolidBrush(mPonte.SolSx.materiali(j).Colore)
             DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+            solidBrush.Dispose()
             For k As Integer = mPonte.nodo.Nadd1 - 1 To 0 Step -1
                 xi = xf : xf = xi + mPonte.nodo.mat(0, mPonte.nodo.N + mPonte.nodo.Nadd + k).Spess * mScala
                 solidBrush = New SolidBrush(mPonte.nodo.mat(j, mPonte.nodo.N + mPonte.nodo.Nadd + k).Colore)
                 DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+                solidBrush.Dispose()
             Next
             '' Int
             For k As Integer = 0 To mPonte.ParInf.materiali.Count - 1
                 xi = xf : xf = xi + mPonte.ParInf.materiali(k).Spess * mScala
                 solidBrush = New SolidBrush(mPonte.nodo.mat(j, k).Colore)
                 DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+                solidBrush.Dispose()
             Next
             For k As Integer = 0 To mPonte.nodo.Nadd - 1
                 xi = xf : xf = xi + mPonte.nodo.mat(0, mPonte.nodo.N + k).Spess * mScala
                 solidBrush = New SolidBrush(mPonte.nodo.mat(j, mPonte.nodo.N + k).Colore)
                 DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+                solidBrush.Dispose()
             Next
             xi = xf : xf = x0 + wPix
             solidBrush = New SolidBrush(mPonte.SolDx.materiali(j).Colore)
             DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+            solidBrush.Dispose()
         Next
         '--------------------
         ' PARAMENTO INFERIORE
@@ -265,6 +270,7 @@ Public Class ClsGrafIW
                 xf = xi + mPonte.ParInf.materiali(j).Spess * mScala
                 solidBrush = New SolidBrush(mPonte.nodo.mat(i, j).Colore)
                 DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+                solidBrush.Dispose()
             Next
         Next
         ' The last band reaches down to y0 and uses ParInf's own colours rather than nodo.mat
@@ -276,6 +282,7 @@ Public Class ClsGrafIW
             xf = xi + mPonte.ParInf.materiali(j).Spess * mScala
             solidBrush = New SolidBrush(mPonte.ParInf.materiali(j).Colore)
             DisegnaMat(g, bCol, solidBrush, xi, xf, yp, ya)
+            solidBrush.Dispose()
         Next
         '-----
         CompletaGraf(bCol, g)
@@ -347,6 +354,8 @@ Public Class ClsGrafIW
         End Select
         Dim pen As New Pen(Color.Black, 3)
         graf.DrawRectangle(pen, X, Y, X2 - X, Y2 - Y)
+        pen.Dispose()
+        graf.Dispose()
     End Sub
 
 
@@ -413,7 +422,7 @@ Public Class ClsGrafIW
                 Case Else
                     Dim lim As Double = mPonte.SpessY(1) + mPonte.SolDx.materiali(mPonte.SolDx.materiali.Count - 1).Spess
                     ind(0) = mPonte.SolDx.materiali.Count - 1
-                    While pb(1) > lim
+                    While pb(1) > lim AndAlso ind(0) > 0
                         ind(0) -= 1
                         lim += mPonte.SolDx.materiali(ind(0)).Spess
                     End While
@@ -450,7 +459,7 @@ Public Class ClsGrafIW
         ' DX
         x = x0 + mPonte.SolSx.Lungh * mScala
         For i = 0 To mPonte.nodo.Nadd1 - 1
-            x2 = x + mPonte.nodo.mat(0, mPonte.nodo.N + mPonte.nodo.Nadd + i).Spess * mScala
+            x2 = x + mPonte.nodo.mat(0, mPonte.nodo.N + mPonte.nodo.Nadd + mPonte.nodo.Nadd1 - 1 - i).Spess * mScala
             g.DrawString((i + 1).ToString, gotgf, Brushes.Black, (x + x2) / 2 - gotgf.Size / 2, y)
             x = x2
         Next
@@ -485,7 +494,7 @@ Public Class ClsGrafIW
         ' Boundary 1 is the top edge of the slab. Boundaries 2 and 3 each have a vertical along
         ' the stem and a horizontal under the slab, drawn one pixel above ny(0).
         x = x0 : y = y0 - hPix
-        lun = wPix - x0
+        lun = wPix
         g.DrawLine(koPen, x, y, x + lun, y)
         'DX
         'Verticale
