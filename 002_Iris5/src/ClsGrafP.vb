@@ -82,6 +82,7 @@ Public Class ClsGrafP
             y2 = ny(1)
         End If
         g.DrawLine(pnever, l, y1, l, y2)
+        pnever.Dispose()
     End Sub
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As Graphics)
         Dim y As Single
@@ -129,7 +130,7 @@ Public Class ClsGrafP
 
             'interfaccia.int(1).a verso giu            
             x = ny(1) - ny(2)
-            Call DisegnaLinee(x, nx(4), y, 2, g)
+            Call DisegnaLinee(x, nx(4), y, -2, g)
         End If
 
 
@@ -151,6 +152,7 @@ Public Class ClsGrafP
             l = x + mPonte.ParInf.Lungh * mScala
             sb = New SolidBrush(mPonte.ParInf.materiali(i).Colore)
             Call DisegnaMat(g, bCol, sb, x, l, sng1, y2)
+            sb.Dispose()
 
             For j As Integer = 0 To mPonte.nodo.Nadd - 1
                 x = l
@@ -159,12 +161,14 @@ Public Class ClsGrafP
                 l = x + mPonte.nodo.mat(0, j).Spess * mScala
                 sb = New SolidBrush(mPonte.nodo.mat(i, j).Colore)
                 Call DisegnaMat(g, bCol, sb, x, l, sng1, y2)
+                sb.Dispose()
             Next
             x = l
             ' The upper flange takes whatever width is left up to the right edge.
             l = Me.x0 + wPix
             sb = New SolidBrush(mPonte.ParSup.materiali(i).Colore)
             Call DisegnaMat(g, bCol, sb, x, l, sng1, y2)
+            sb.Dispose()
 
             y2 = sng1
             x = Me.x0
@@ -213,6 +217,8 @@ Public Class ClsGrafP
         yStop = yStart - mPonte.ParInf.materiali(indY).Spess * mScala
         Dim pen As New Pen(Color.Black, 3)
         g.DrawRectangle(pen, xStart, yStop, xStop - xStart, yStart - yStop)
+        pen.Dispose()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -292,6 +298,7 @@ Public Class ClsGrafP
 
         Call ScriviNumStrutt(g)
         Call ScriviNumAmb(g, 20)
+        f.Dispose()
     End Sub
 
 
@@ -376,6 +383,7 @@ Public Class ClsGrafP
                     g.DrawString("B", f, bru, x, y)
             End Select
         Next
+        f.Dispose()
     End Sub
     Protected Overrides Sub ScriviNumAmb(ByRef g As Graphics, AltFont As Integer)
         Dim f As Font
@@ -385,7 +393,7 @@ Public Class ClsGrafP
         f = New Font("Microsoft sans serif", AltFont, FontStyle.Bold)
         bru = Brushes.Black
 
-        x = (Me.x0 + Me.wPix) / 2 - 0.5 * f.Size
+        x = Me.x0 + Me.wPix / 2 - 0.5 * f.Size
         y = Me.y0 - Me.hPix - 2 * f.Size
         ' Interface types not listed here leave the label black.
         Select Case mPonte.cli.Bint(0)
@@ -407,6 +415,7 @@ Public Class ClsGrafP
                 bru = Brushes.Red
         End Select
         g.DrawString("2", f, bru, x, y)
+        f.Dispose()
     End Sub
     Protected Overrides Sub CalcDim(ByVal bDef As Byte)
         ReDim nx(5)
@@ -499,6 +508,7 @@ Public Class ClsGrafP
             g.DrawString((i + 1).ToString, f, b, x, y)
 
         Next
+        f.Dispose()
 
     End Sub
 
