@@ -242,6 +242,8 @@ Public Class ClsGrafPP
         ''coordinate terminate
         Dim pen As New Pen(Color.Black, 3)
         g.DrawRectangle(pen, x1, y1, x2 - x1, y2 - y1)
+        pen.Dispose()
+        g.Dispose()
     End Sub
     Public Overrides Function PuntoToInd(ByVal p As System.Drawing.Point) As Integer()
         ''metodo che ritorna la riga e la colonna del punto cliccato sullo schema dei ponti a pi' campate
@@ -457,6 +459,7 @@ Public Class ClsGrafPP
         g.DrawString("1", ft, col, x, y)
         ''LATO B
         x = Me.x0 + mScala * (mPonte.ParInf.Spess + 0.5) + ft.Size
+        col = Brushes.Black
 
         Select Case Me.mPonte.cli.Bint(1)
             ''VERIFICA ATTIVA O MENO
