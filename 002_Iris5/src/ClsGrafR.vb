@@ -21,6 +21,7 @@ Public Class ClsGrafR
 			End Select
 			g.DrawString((i + 1).ToString, f, br, xx, yy)
 		Next
+		f.Dispose()
 	End Sub
 
 	Protected Overrides Sub DisegnaLineeFlusso(ByRef g As System.Drawing.Graphics)
@@ -100,6 +101,7 @@ Public Class ClsGrafR
 			x2 = x1 + mPonte.ParInf.materiali(j).Spess * mScala
 			ss = New SolidBrush(mPonte.ParInf.materiali(j).Colore)
 			DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+			ss.Dispose()
 			x1 = x2
 		Next
 		y1 = y2
@@ -112,12 +114,14 @@ Public Class ClsGrafR
 				x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + k, i).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 			For i As Integer = 0 To mPonte.nodo.Nadd - 1
 				x2 = x1 + mPonte.nodo.mat(0, mPonte.nodo.N + i).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + k, mPonte.nodo.N + i).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 			y1 = y2
@@ -132,6 +136,7 @@ Public Class ClsGrafR
 				x2 = x1 + mPonte.nodo.mat(0, mPonte.nodo.N + mPonte.nodo.Nadd + i).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(j, mPonte.nodo.N + mPonte.nodo.Nadd + i).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 
@@ -139,6 +144,7 @@ Public Class ClsGrafR
 				x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(j, i).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 
@@ -146,12 +152,14 @@ Public Class ClsGrafR
 				x2 = x1 + mPonte.nodo.mat(0, mPonte.nodo.N + i).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(j, mPonte.nodo.N + i).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 			' Whatever is left up to the right edge is filled with the SolDx layer colour.
 			x2 = x0 + wPix
 			ss = New SolidBrush(mPonte.SolDx.materiali(j).Colore)
 			DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+			ss.Dispose()
 			y1 = y2
 		Next
 
@@ -163,6 +171,7 @@ Public Class ClsGrafR
 				x2 = x1 + mPonte.ParInf.materiali(j).Spess * mScala
 				ss = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + mPonte.nodo.Madd + k, j).Colore)
 				DisegnaMat(g, bCol, ss, x1, x2, y2, y1)
+				ss.Dispose()
 				x1 = x2
 			Next
 			y1 = y2
@@ -225,6 +234,9 @@ Public Class ClsGrafR
 		y1 = ny(4)
 		y2 = ny(1)
 		g.DrawLine(penArancio, x1, y1, x2, y2)
+		penRosso.Dispose()
+		penBlu.Dispose()
+		penArancio.Dispose()
 	End Sub
 
 
@@ -244,7 +256,7 @@ Public Class ClsGrafR
 			g.DrawString((k + 1).ToString, f, Brushes.Black, x1, (y1 + y2) / 2 - f.Size)
 			y1 = y2
 		Next
-		y1 = y2 + mPonte.SolDx.Spess * mScala
+		y1 = y1 + mPonte.SolDx.Spess * mScala
 		For k As Integer = 0 To mPonte.nodo.Madd - 1
 			y2 = y1 + mPonte.nodo.mat(mPonte.nodo.M + k, 0).Spess * mScala
 			g.DrawString((mPonte.SolDx.materiali.Count + mPonte.nodo.Madd1 + 1 + k).ToString, f, Brushes.Black, x1, (y1 + y2) / 2 - f.Size)
@@ -268,7 +280,7 @@ Public Class ClsGrafR
 			g.DrawString((k + 1).ToString, f, Brushes.Black, (x1 + x2) / 2 - f.Size / 2, y1)
 			x1 = x2
 		Next
-		x1 = x2 + mPonte.ParInf.Spess * mScala
+		x1 = x1 + mPonte.ParInf.Spess * mScala
 		For k As Integer = 0 To mPonte.nodo.Nadd - 1
 			x2 = x1 + mPonte.nodo.mat(0, mPonte.nodo.N + k).Spess * mScala
 			g.DrawString((mPonte.nodo.N + mPonte.nodo.Nadd1 + 1 + k).ToString, f, Brushes.Black, (x1 + x2) / 2 - f.Size / 2, y1)
@@ -287,6 +299,7 @@ Public Class ClsGrafR
 		Next
 
 		ScriviNumAmb(g, 20)
+		f.Dispose()
 	End Sub
 
 	Protected Overrides Sub DisegnaBordi(ByRef g As System.Drawing.Graphics)
@@ -365,6 +378,7 @@ Public Class ClsGrafR
 					g.DrawString("B", f, colore, x1, y1)
 			End Select
 		Next
+		f.Dispose()
 	End Sub
 
 
@@ -400,6 +414,7 @@ Public Class ClsGrafR
 				ss = Brushes.Red
 		End Select
 		g.DrawString("2", f, ss, xx, yy)
+		f.Dispose()
 	End Sub
 
 	''' <summary>
@@ -476,6 +491,8 @@ Public Class ClsGrafR
 		End With
 		Dim penNero As Pen = New Pen(Color.Black, 3)
 		gT.DrawRectangle(penNero, x1, y1, x2 - x1, y2 - y1)
+		penNero.Dispose()
+		gT.Dispose()
 	End Sub
 
 	''' <summary>
