@@ -86,8 +86,9 @@ Public Class ClsGrafSN
                 ' grid.
                 xp = xs + CSng(mPonte.nodo.mat(0, i).Spess * mScala)
                 Try
-                    Dim brushS As New SolidBrush(mPonte.nodo.mat(j, i).Colore)
-                    DisegnaMat(g, bCol, brushS, xs, xp, ys, yp)
+                    Using brushS As New SolidBrush(mPonte.nodo.mat(j, i).Colore)
+                        DisegnaMat(g, bCol, brushS, xs, xp, ys, yp)
+                    End Using
                 Catch ex As Exception
                 End Try
             Next
@@ -117,6 +118,7 @@ Public Class ClsGrafSN
         w = xp - xs
         h = ys - yp
         g.DrawRectangle(p, xs, yp, w, h)
+        g.Dispose()
     End Sub
 
     Public Overrides Function PuntoToInd(p As Point) As Integer()
