@@ -110,7 +110,7 @@ Public Class ClsGrafT
         '	SOLETTA DESTRA
         For i As Integer = 0 To mPonte.SolDx.materiali.Count - 1
             y2 = y1
-            y1 = y2 + mScala * mPonte.SolSx.materiali(i).Spess
+            y1 = y2 + mScala * mPonte.SolDx.materiali(i).Spess
             x1 = x0
             x2 = x1 + mScala * mPonte.SolSx.Lungh
 
@@ -239,6 +239,8 @@ Public Class ClsGrafT
             Dim p As Pen = New Pen(Color.Black, 3)
 
             g.DrawRectangle(p, x1, y1, x2 - x1, y2 - y1)
+            p.Dispose()
+            g.Dispose()
         End With
     End Sub
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As System.Drawing.Graphics)
@@ -699,7 +701,7 @@ Public Class ClsGrafT
                     ii = mPonte.nodo.Nadd1 + mPonte.nodo.N + 1
                     While k1(0) > sp1
                         ii = ii + 1
-                        sp1 = sp1 + mPonte.nodo.mat(0, ii - mPonte.nodo.Nadd1 - mPonte.nodo.N - 1).Spess
+                        sp1 = sp1 + mPonte.nodo.mat(0, ii - mPonte.nodo.Nadd1 - 1).Spess
                     End While
                 End If
 
