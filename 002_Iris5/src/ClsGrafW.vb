@@ -28,6 +28,7 @@ Public Class ClsGrafW
             End Select
             g.DrawString((nn + 1).ToString, fnt, brs, x, y)
         Next
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
@@ -74,6 +75,9 @@ Public Class ClsGrafW
         yy1 = yy
         g.DrawLine(pOran, xx, yy, xx1, yy1)
 
+        pBlu.Dispose()
+        pRed.Dispose()
+        pOran.Dispose()
     End Sub
 
     ''' <summary>
@@ -176,6 +180,7 @@ Public Class ClsGrafW
             x2 = x1 + mPonte.ParInf.materiali(j).Spess * mScala
             brs = New SolidBrush(mPonte.ParInf.materiali(j).Colore)
             DisegnaMat(g, bCol, brs, x1, x2, y1, y2)
+            brs.Dispose()
             x1 = x2
         Next
 
@@ -193,6 +198,7 @@ Public Class ClsGrafW
                 If i < .Madd Then
                     brs = New SolidBrush(.mat(i, .N + 1).Colore)
                     DisegnaMat(g, bCol, brs, x1, x2, y1, y2)
+                    brs.Dispose()
                 End If
                 'disegna colonne
                 For j = 0 To mPonte.ParInf.materiali.Count - 1
@@ -202,6 +208,7 @@ Public Class ClsGrafW
 
                     brs = New SolidBrush(.mat(i, j).Colore)
                     DisegnaMat(g, bCol, brs, x1, x2, y1, y2)
+                    brs.Dispose()
                 Next
 
                 If i < .Madd Then
@@ -209,6 +216,7 @@ Public Class ClsGrafW
                     x2 = x1 + .mat(0, .N).Spess * mScala
                     brs = New SolidBrush(.mat(i, .N).Colore)
                     DisegnaMat(g, bCol, brs, x1, x2, y1, y2)
+                    brs.Dispose()
                 End If
             Next
         End With
@@ -279,6 +287,8 @@ Public Class ClsGrafW
 
         Dim pn As New Pen(Color.Black, 3)
         g.DrawRectangle(pn, x1, y1, x2 - x1, y2 - y1)
+        pn.Dispose()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -341,6 +351,7 @@ Public Class ClsGrafW
                     ' gives indY 0 (row 1).
                     Do While yy > hL
                         indY -= 1
+                        If indY < 0 Then Exit Do
                         hL += .mat(.Madd + .Madd1 - 1 - indY, 0).Spess
                     Loop
                 End If
@@ -396,6 +407,7 @@ Public Class ClsGrafW
 
         ScriviNumAmb(g, 20) 'A e B
         ScriviNumStrutt(g)
+        fnt.Dispose()
 
     End Sub
 
@@ -557,6 +569,7 @@ Public Class ClsGrafW
 
         Next
 
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
@@ -594,6 +607,7 @@ Public Class ClsGrafW
         xx = (x0 + wPix) + 2 * fnt.Size
 
         g.DrawString("2", fnt, brsCol, xx, yy)
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
