@@ -413,7 +413,7 @@ Public Class ClsPonteA
                                     nodo.mat(0, nodo.N).Spess = 0
                                     Exit Sub
                                 End If
-                                For i = indOrizz - nodo.Nadd1 To nodo.N + nodo.Nadd - 2
+                                For i = indOrizz - nodo.Nadd1 - 1 To nodo.N + nodo.Nadd - 2
                                     For j = 0 To nodo.M - 1
                                         nodo.mat(j, i) = nodo.mat(j, i + 1).Clone
                                     Next
@@ -425,10 +425,10 @@ Public Class ClsPonteA
                     Case nodo.Nadd1 + nodo.N + nodo.Nadd + 1
 
                         If MessageBox.Show("Eliminare " & Me.Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
-                            ' Mirror for the mSolDx side, tested against mSolDx; with one row left
+                            ' Mirror for the mSolDx side, tested against mSolSx; with one row left
                             ' only mSolDx(0) is annulled.
                             If Me.Best(1, 1, indVert - nodo.Madd1 - 1) Or Me.Best(1, -1, indVert - nodo.Madd1 - 1) Then
-                                If mSolDx.materiali(indVert - nodo.Madd1 - 1).Lambda = 0 Then
+                                If mSolSx.materiali(indVert - nodo.Madd1 - 1).Lambda = 0 Then
                                     If nodo.M = 1 Then
                                         mSolDx.materiali(0).Annulla()
                                         Exit Sub
