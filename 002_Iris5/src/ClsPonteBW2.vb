@@ -512,7 +512,7 @@ Public Class ClsPonteBW2
                                 "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No)
                         If ris Then
                             For I = nodo.Madd1 + nodo.M + nodo.Madd - 1 - indVert To nodo.Madd1 + nodo.M + nodo.Madd - 2
-                                For J = 0 To nodo.Nadd
+                                For J = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                     nodo.mat(I, J) = nodo.mat(I + 1, J).Clone
                                 Next
                             Next
