@@ -614,7 +614,7 @@ Public Class ClsPonteGF
                         If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) <> DialogResult.No Then
                             'Aria Interna
                             For j As Integer = nodo.M + nodo.Madd + nodo.Madd1 - indVert To nodo.M + nodo.Madd + nodo.Madd1 - 2
-                                For i As Integer = 0 To nodo.N
+                                For i As Integer = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                     nodo.mat(j, i) = nodo.mat(j + 1, i).Clone()
 
                                 Next
