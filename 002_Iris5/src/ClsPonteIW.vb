@@ -393,7 +393,7 @@ Public Class ClsPonteIW
                 nodo.N += 1
 
                 For j As Integer = 0 To nodo.M + nodo.Madd - 1
-                    For i As Integer = nodo.N - 1 To indOrizz - nodo.Nadd Step -1
+                    For i As Integer = nodo.N - 1 To indOrizz - nodo.Nadd1 Step -1
                         nodo.mat(j, i) = nodo.mat(j, i - 1).Clone
                     Next
                 Next
@@ -449,10 +449,10 @@ Public Class ClsPonteIW
                             ' The last left added column is kept with zero thickness instead of
                             ' being removed, so Nadd1 never drops below 1.
                             If nodo.Nadd1 = 1 Then
-                                nodo.mat(0, nodo.N + nodo.Nadd + nodo.Nadd1 - indOrizz + 1).Spess = 0
+                                nodo.mat(0, nodo.N + nodo.Nadd + nodo.Nadd1 - indOrizz).Spess = 0
                                 Exit Sub
                             End If
-                            For i = nodo.N + nodo.Nadd + nodo.Nadd1 - indOrizz To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
+                            For i = nodo.N + nodo.Nadd + nodo.Nadd1 - indOrizz + 1 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                 For j = 0 To nodo.M
                                     ' Column 0 of nodo.mat carries the heights of the added rows
                                     ' in its Spess values. A column moving into column 0 brings
