@@ -142,7 +142,7 @@ Public Class ClsPonteP
 					Loop
 					If jj = nodo.Nadd Then
 						If mParSup.materiali(bDir).Lambda = 0 Then res = True
-					ElseIf nodo.mat(bDir, jj - 1).Lambda = 0 Then
+					ElseIf nodo.mat(bDir, jj).Lambda = 0 Then
 						res = True
 					End If
 				End If
@@ -673,7 +673,7 @@ Public Class ClsPonteP
 									For jcol As Integer = icol + 1 To nodo.Nadd - 1
 										If nodo.mat(0, jcol).Spess > 0 Then
 											If nodo.mat(iRie, jcol).Lambda = 0 Then
-												res(1) = jcol
+												res(1) = jcol + 1
 												res(2) = iRie
 												Return res
 											End If
@@ -697,7 +697,7 @@ Public Class ClsPonteP
 									For jcol As Integer = icol - 1 To 0 Step -1
 										If nodo.mat(0, jcol).Spess > 0 Then
 											If nodo.mat(iRie, jcol).Lambda = 0 Then
-												res(1) = jcol
+												res(1) = jcol + 1
 												res(2) = iRie
 												Return res
 											End If
