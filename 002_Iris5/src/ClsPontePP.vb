@@ -320,7 +320,7 @@ Public Class ClsPontePP
                 nodo.mat(nodo.M + nodo.Madd + nodo.Madd1 - indVert, 0).Spess = 0.5 * nodo.mat(nodo.M + nodo.Madd + nodo.Madd1 - indVert, 0).Spess
                 nodo.Madd1 += 1
                 'sposta i dati verso il basso partendo dall'indice indirizz
-                For j = nodo.Madd1 - 1 To indVert Step -1
+                For j = nodo.Madd1 - 1 To nodo.Madd1 - indVert Step -1
                     For k = 0 To nodo.N - 1
                         nodo.mat(nodo.M + nodo.Madd + j, k) = nodo.mat(nodo.M + nodo.Madd + j - 1, k).Clone
                     Next k
@@ -385,7 +385,7 @@ Public Class ClsPontePP
                     Else
                         mParInf.materiali.RemoveAt(indOrizz)
                         For i As Integer = indOrizz + 1 To nodo.N - 1
-                            For j As Integer = 0 To nodo.M + 3
+                            For j As Integer = 0 To nodo.M + nodo.Madd + nodo.Madd1 - 1
                                 ' Row thickness is stored in column 0, so when column 1 moves into
                                 ' column 0 the old thickness is kept.
                                 If i = 1 Then 'var spess è in 0
@@ -414,7 +414,7 @@ Public Class ClsPontePP
                         Next
                         nodo.Madd1 -= 1
                     End If
-                Case nodo.Madd1 + 1 To nodo.Madd1 + nodo.N
+                Case nodo.Madd1 + 1 To nodo.Madd1 + nodo.M
 
                     'parete sx inferiore
                     Select Case indOrizz
@@ -438,9 +438,9 @@ Public Class ClsPontePP
                                 mSolDx.materiali(0).Lambda = 0
                                 mSolDx.materiali(0).cat = ""
                             Else
-                                mSolDx.materiali.RemoveAt(indOrizz - 3)
-                                For i As Integer = indOrizz - 2 To nodo.M - 1
-                                    For j As Integer = 0 To nodo.N + 4
+                                mSolDx.materiali.RemoveAt(indVert - nodo.Madd1 - 1)
+                                For i As Integer = indVert - nodo.Madd1 To nodo.M - 1
+                                    For j As Integer = 0 To nodo.N + nodo.Nadd - 1
                                         ' Column thickness is stored in row 0, so the same rule
                                         ' keeps it when row 1 moves into row 0.
                                         If i = 1 Then 'var spess è in 0
@@ -661,7 +661,7 @@ Public Class ClsPontePP
         Next
 
         'solaio sup
-        For j = 0 To mSolDx.materiali.Count - 1 Step 2
+        For j = 0 To mSolDx.materiali.Count - 1
             If mSolDx.materiali(j).Spess > 0 Then
                 'ex 4: manca lambda in elemento j solaio sup
                 If mSolDx.materiali(j).Lambda = 0 Then
@@ -681,7 +681,7 @@ Public Class ClsPontePP
                     If mParInf.materiali(i).Spess > 0 Then
                         If nodo.mat(j, i).Lambda = 0 Then
                             err(1) = i
-                            err(2) = j + nodo.Madd + 1
+                            err(2) = j + nodo.Madd1 + 1
                             Return err
                         End If
                     End If
