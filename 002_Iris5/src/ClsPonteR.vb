@@ -200,8 +200,8 @@ Inherits ClsPonte
 
                     For ii = k + 1 To k + nodo.mat(0, h).nX
                         c += 1
-                        elFin.lambda(c) = nodo.mat(nodo.M, h).Lambda
-                        elFin.mu1(c) = 1 / nodo.mat(nodo.M, h).Mu
+                        elFin.lambda(c) = nodo.mat(nodo.M + nodo.Madd - 1 - s, h).Lambda
+                        elFin.mu1(c) = 1 / nodo.mat(nodo.M + nodo.Madd - 1 - s, h).Mu
                     Next
                     k += nodo.mat(0, h).nX
 
@@ -441,7 +441,7 @@ Inherits ClsPonte
                         nodo.mat(nodo.M + nodo.Madd + nodo.Madd1 - 1 - indVert, 0).Spess = 0
                         Exit Sub
                     End If
-                    For i As Int32 = nodo.M + nodo.Madd + nodo.Madd1 - indVert To nodo.M + nodo.Madd + nodo.Madd1 - 2
+                    For i As Int32 = nodo.M + nodo.Madd + nodo.Madd1 - 1 - indVert To nodo.M + nodo.Madd + nodo.Madd1 - 2
                         For j As Int32 = 0 To nodo.N
                             nodo.mat(i, j) = nodo.mat(i + 1, j).Clone()
                         Next
@@ -873,7 +873,7 @@ Inherits ClsPonte
                     For j = nodo.N + nodo.Nadd + 1 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                         If nodo.mat(0, j).Spess > 0 AndAlso nodo.mat(index, j).Lambda = 0 Then
                             err(1) = nodo.N + nodo.Nadd + nodo.Nadd1 - 1 - j
-                            err(2) = nodo.Madd1
+                            err(2) = index + nodo.Madd1
                             Return err
                         End If
                     Next
