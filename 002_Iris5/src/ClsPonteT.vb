@@ -49,19 +49,19 @@ Public Class ClsPonteT
         Select Case Index
             Case 0
                 If cli.Bint(0) = 0 Then
-                    mParSup.Rse = elFin.Rse
+                    mParInf.Rse = elFin.Rse
                     mSolSx.Rse = elFin.Rse
                 Else
-                    mParSup.Rse = elFin.RsiV
+                    mParInf.Rse = elFin.RsiV
                     ' Here a tie between Temper(0) and Temper(2) picks RsiOb.
                     If cli.Temper(0) >= cli.Temper(2) Then mSolSx.Rse = elFin.RsiOb Else mSolSx.Rse = elFin.RsiOa
                 End If
             Case 1
                 If cli.Bint(1) = 0 Then
-                    mParSup.Rsi = elFin.Rse
+                    mParInf.Rsi = elFin.Rse
                     mSolDx.Rse = elFin.Rse
                 Else
-                    mParSup.Rsi = elFin.RsiV
+                    mParInf.Rsi = elFin.RsiV
                     If cli.Temper(1) >= cli.Temper(2) Then mSolDx.Rse = elFin.RsiOb Else mSolDx.Rse = elFin.RsiOa
                 End If
             Case 2
@@ -74,7 +74,7 @@ Public Class ClsPonteT
                     If cli.Temper(1) > cli.Temper(2) Then mSolDx.Rsi = elFin.RsiOb Else mSolDx.Rsi = elFin.RsiOa
                 End If
         End Select
-        mParSup.CalcU()
+        mParInf.CalcU()
         mSolDx.CalcU()
         mSolSx.CalcU()
     End Sub
@@ -454,7 +454,7 @@ Public Class ClsPonteT
     ''' </summary>
     Protected Overrides Sub DefDeltaElFin()
         Dim Nx As Integer
-        elFin.MeshGeom(5, mNfix, mSolDx.Lungh, elFin.deltaX, 0, True)
+        elFin.MeshGeom(5, mNfix, mSolSx.Lungh, elFin.deltaX, 0, True)
         Nx = mNfix
         For i As Integer = 0 To nodo.Nadd1 - 1
             Dim i1 As Integer = Nx + 1
@@ -614,7 +614,7 @@ Public Class ClsPonteT
                 If nodo.mat(0, nodo.N + nodo.Nadd + i1).Spess > 0 Then
                     For i = 0 To nodo.M - 1
                         If nodo.mat(i, nodo.N + nodo.Nadd + i1).Lambda = 0 And mSolSx.materiali(i).Lambda > 0 Then
-                            inderr(1) = nodo.Nadd - i1
+                            inderr(1) = nodo.Nadd1 - i1
                             inderr(2) = i + nodo.Madd + 1
                             Return inderr
                         End If
