@@ -171,7 +171,7 @@ Public Class ClsPonteW
         i = nodo.Madd + nodo.Madd1 - 1
         Do While nodo.mat(i, 0).Spess = 0
             i -= 1
-            If i = 4 Or i = -1 Then
+            If i = -1 Then
                 Exit Do
             End If
         Loop
@@ -753,7 +753,7 @@ Public Class ClsPonteW
                     Loop
                 End If
                 If k < mParInf.materiali.Count Then
-                    indErrato(1) = k
+                    indErrato(1) = k + 1
                     indErrato(2) = nodo.Madd + nodo.Madd1 - 1 - i
                     Return indErrato
                 End If
