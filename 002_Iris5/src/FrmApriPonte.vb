@@ -44,13 +44,14 @@ Public Class FrmApriPonte
         Try
             reader = cmd.ExecuteReader
         Catch ex As Exception
-            ' A missing table is created and the same command retried; any other error leaves an
-            ' empty grid.
+            ' A missing table is created and the same command retried; any other error is shown
+            ' in the count label and leaves an empty grid.
             If ex.Message Like "*no such table*" Then
                 CreaTabPontiIris(connUte)
                 reader = cmd.ExecuteReader
             Else
                 GrdPon.Rows.Clear()
+                lblNrElem.Text = ex.Message
                 Exit Sub
             End If
         End Try
@@ -70,7 +71,7 @@ Public Class FrmApriPonte
         Loop
         GrdLoc = Nothing
         reader.Close()
-        If i >= iIni + nRec Then
+        If i > iIni + nRec Then
             btnSucc.Enabled = True
             iFin = iIni + nRec
         Else
