@@ -286,8 +286,9 @@ Public Class FrmArchMat
 
     Private Sub FrmArch_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Dim cmd As New SQLiteCommand("SELECT DISTINCT azienda FROM materiali ORDER BY azienda", connUte)
+        Dim dr As SQLiteDataReader = Nothing
         Try
-            Dim dr As SQLiteDataReader = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader()
             With CboAziende
                 .Items.Clear()
                 .Items.Add("Tutte le aziende")
@@ -306,6 +307,9 @@ Public Class FrmArchMat
         Catch ex As Exception
             ' If the source query fails, the source filter is hidden.
             PnlAziende.Visible = False
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            cmd.Dispose()
         End Try
     End Sub
 
