@@ -77,6 +77,7 @@ Public Class FrmClimaEst
                 cboProv.Items.Add([it])
             End While
         End If
+        Datar.Close()
         MesiGrd(grdCli, 0)
         With grdUrif
             .Rows.Add()
@@ -133,7 +134,7 @@ Public Class FrmClimaEst
             sigleConf.Add(Datar("siglaConf").ToString)
         End While
         Datar.Close()
-        ss = ss.Substring(0, ss.Length - 1)
+        If ss.Length > 0 Then ss = ss.Substring(0, ss.Length - 1)
         ' The confProv query above reuses the @sigla parameter added for the comuni query, so
         ' clearing must come only after it has run.
         Cmd.Parameters.Clear()
@@ -142,13 +143,15 @@ Public Class FrmClimaEst
             ' order as the placeholders.
             Cmd.Parameters.AddWithValue("@p" & Cmd.Parameters.Count.ToString, siglaConf)
         Next
-        Cmd.CommandText = "SELECT sigla, prov FROM prov WHERE sigla IN ( " + ss + " ) " +
-                          "ORDER BY sigla"
-        Datar = Cmd.ExecuteReader
-        While Datar.Read
-            cboProv2.Items.Add(Datar("sigla").ToString + " - " + Datar("prov").ToString)
-        End While
-        Datar.Close()
+        If ss.Length > 0 Then
+            Cmd.CommandText = "SELECT sigla, prov FROM prov WHERE sigla IN ( " + ss + " ) " +
+                              "ORDER BY sigla"
+            Datar = Cmd.ExecuteReader
+            While Datar.Read
+                cboProv2.Items.Add(Datar("sigla").ToString + " - " + Datar("prov").ToString)
+            End While
+            Datar.Close()
+        End If
         cboProv2.SelectedIndex = 0
 
     End Sub
