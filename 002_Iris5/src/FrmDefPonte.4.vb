@@ -86,6 +86,7 @@ Partial Public Class FrmDefPonte
             CboBtr2.Items.Add(el)
             CboBtr3.Items.Add(el)
         Loop
+        dtr.Close()
     End Sub
 
     Private Sub FrmParete_Activated(sender As Object, e As System.EventArgs) Handles MyBase.Activated
@@ -333,6 +334,7 @@ Partial Public Class FrmDefPonte
         Wimg = PnlGraf.Width * Nzoom0
         Himg = PnlGraf.Height * Nzoom0
         BtnZoomMeno.Enabled = False
+        BtnZoomPiu.Enabled = True
         If Not grafica Is Nothing Then
             Call AggPonte()
         End If
