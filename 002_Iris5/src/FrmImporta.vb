@@ -155,6 +155,7 @@ Public Class FrmImporta
                         mat(j).Apri(rdr)
                         j = j + 1
                     End While
+                    rdr.Close()
                     ' All parts of one material share this new ID, and new IDs continue after the
                     ' archive's current maximum. With a maximum of 40, three selected materials
                     ' become 41, 42 and 43.
@@ -172,6 +173,7 @@ Public Class FrmImporta
                         Next
                     End If
 
+                    .Dispose()
                 End With
             End If
             ' A stop takes effect only between materials, so each saved material is complete, and
