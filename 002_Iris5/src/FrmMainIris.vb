@@ -115,8 +115,8 @@ Public Class FrmMainIris
     Private Sub SalvaConNomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalvaConNomeToolStripMenuItem.Click
         Dim savFile As New SaveFileDialog()
         savFile.Filter = "File Iris (*.iris)|*.iris"
-        ' When the dialog is cancelled FileName is empty, so nothing is saved.
-        savFile.ShowDialog(Me)
+        ' When the dialog is cancelled nothing is saved and the current path is kept.
+        If savFile.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
         sFile = savFile.FileName
         If sFile <> "" Then modIO.Salva(0)
     End Sub
