@@ -151,8 +151,10 @@ Public Class FrmNuovoPonte
     ''' Hiding keeps the form instance, so every new showing starts with no category and an empty
     ''' list. A SelectedIndex of -1 leaves SelectedItem as Nothing, so no bridges are loaded.
     ''' </summary>
-    Private Sub FrmNuovoPonte_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        cboCat.SelectedIndex = -1
-        Me.lvwPonti.Items.Clear()
+    Private Sub FrmNuovoPonte_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then
+            cboCat.SelectedIndex = -1
+            Me.lvwPonti.Items.Clear()
+        End If
     End Sub
 End Class
