@@ -130,6 +130,11 @@ Public Class FrmPonti
                             End If
                         Next
                         nd = Nothing
+                        IDpon = 0
+                        BtnSu.Enabled = False
+                        BtnSu.Image = My.Resources.frecciaSuN
+                        BtnGiu.Enabled = False
+                        BtnGiu.Image = My.Resources.frecciaGiuN
                     End If
 
                 Case 9
@@ -139,7 +144,7 @@ Public Class FrmPonti
                     db = New SQLite.SQLiteCommand("SELECT * FROM ponti WHERE descr=@descr", connUte)
                     db.Parameters.AddWithValue("@descr", pon.descr)
                     ' A missing table is created and the query retried once. Any other error
-                    ' leaves dbr as Nothing, and the bridge is then saved with ID 1.
+                    ' is shown and nothing is saved.
                     Try
                         dbr = db.ExecuteReader
                     Catch ex As Exception
@@ -147,7 +152,8 @@ Public Class FrmPonti
                             CreaTabPontiIris(connUte)
                             dbr = db.ExecuteReader
                         Else
-                            dbr = Nothing
+                            MessageBox.Show(ex.Message, "Salva")
+                            Exit Sub
                         End If
                     End Try
 
