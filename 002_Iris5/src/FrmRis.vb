@@ -342,7 +342,7 @@ Public Class FrmRis
             Else
                 .Rows(1).Cells(0).Style.BackColor = Color.Red
             End If
-            .Rows(1).Cells(0).Style.SelectionBackColor = .Rows(0).Cells(0).Style.BackColor
+            .Rows(1).Cells(0).Style.SelectionBackColor = .Rows(1).Cells(0).Style.BackColor
         End With
 
     End Sub
