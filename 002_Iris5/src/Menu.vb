@@ -267,6 +267,7 @@ Public Class ClsPareteIris
         result.Yie = mYie
         result.ChiInt = mChiInt
         result.SupEst = SupEst.Clone
+        result.mLungh = mLungh
 
         Return (result)
     End Function
