@@ -218,10 +218,11 @@ Module modIO
             rsProg = cmd.ExecuteReader
         Catch ex As System.Exception
             MessageBox.Show(ex.Message)
+            Exit Sub
         End Try
         Do While rsProg.Read()
             Dim pon As ClsPonte = ApriPonte(CInt(rsProg("ID")), cnn)
-            prog.ponti.Add(pon)
+            If pon IsNot Nothing Then prog.ponti.Add(pon)
         Loop
         rsProg.Close()
 
@@ -701,6 +702,13 @@ Module modIO
 
         If pon.Cat = "GF" Then
             With CType(pon, ClsPonteGF).terreno
+                cmd.CommandText = "DELETE FROM terreno WHERE IDponte=@ID"
+                cmd.Parameters.AddWithValue("@ID", ID)
+                Try
+                    cmd.ExecuteNonQuery()
+                Catch
+                End Try
+                cmd.Parameters.Clear()
                 cmd.CommandText = "INSERT INTO terreno (IDponte,IDterr,lambda,mu) VALUES (" &
                     ID & "," & .Terra.ID & "," & ZenvozoUtil.VirgPunto(.Terra.Lambda.ToString) & "," & ZenvozoUtil.VirgPunto(.Terra.Mu.ToString) & ")"
                 Try
@@ -819,7 +827,10 @@ Module modIO
 
         If rsPonti Is Nothing Then Return Nothing
         If rsPonti.IsClosed Then Return Nothing
-        If rsPonti.HasRows = False Then Return Nothing
+        If rsPonti.HasRows = False Then
+            rsPonti.Close()
+            Return Nothing
+        End If
 
         rsPonti.Read()
         ' Several category codes share one class: B, IF, NF and SF build ClsPonteB, and S and P
@@ -855,6 +866,7 @@ Module modIO
                 pon = Nothing
         End Select
         If pon Is Nothing Then
+            rsPonti.Close()
             ApriPonte = Nothing
             Exit Function
         End If
@@ -900,6 +912,7 @@ Module modIO
                 Case "T"
                     pon.nodo.Madd = 1 : pon.nodo.Nadd = 1 : pon.nodo.Madd1 = 1 : pon.nodo.Nadd1 = 0
                 Case Else
+                    rsPonti.Close()
                     Return Nothing
             End Select
         End Try
@@ -1349,11 +1362,14 @@ Module modIO
             If ex.Message Like "*Caratteri*" Then
                 MessageBox.Show("sFile=" & sFile & " sTemp=" & sTemp)
             End If
+            Application.UseWaitCursor = False
+            Exit Sub
         End Try
         Dim cnn As New SQLiteConnection
         cnn.ConnectionString = "Data Source=" & sTemp & ";"
 
         cnn.Open()
+        Try
         With FrmMainIris
             .Text = "IRIS 5 - " & sFile
             .prbCalc.Visible = True
@@ -1369,6 +1385,14 @@ Module modIO
             .lblIDpon.Visible = False
 
         End With
+        Catch
+            cnn.Close()
+            cnn.Dispose()
+            FrmMainIris.prbCalc.Visible = False
+            FrmMainIris.lblIDpon.Visible = False
+            Application.UseWaitCursor = False
+            Throw
+        End Try
 
         cnn.Close()
         cnn.Dispose()
@@ -1470,10 +1494,15 @@ Module modIO
 
         Application.UseWaitCursor = True
 
-        ApriProg(cnn)
-
-        cnn.Close()
-        cnn.Dispose()
+        Try
+            ApriProg(cnn)
+        Catch
+            Application.UseWaitCursor = False
+            Throw
+        Finally
+            cnn.Close()
+            cnn.Dispose()
+        End Try
 
         FrmMainIris.Text = "IRIS 5 - " & sFile
 
@@ -1538,6 +1567,7 @@ Module modIO
                     .Close()
                     .Dispose()
                     If bProgb < 0 Then
+                        rsPon.Close()
                         Return bProgb
                     End If
                 End With
