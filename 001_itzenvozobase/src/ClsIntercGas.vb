@@ -72,14 +72,15 @@ Public Class ClsIntercGas
                     CreaTab(cnn) : .ExecuteNonQuery()
                 Else
                     ' Any error other than a missing table is taken as the old column name IDfin.
-                    ' The column is renamed to ID and the insert is run once more, and any error
-                    ' from this retry is ignored.
+                    ' The column is renamed to ID and the insert is run once more; if that fails
+                    ' too, the first error is raised.
                     Try
                         With New SQLiteCommand("ALTER TABLE finInterc RENAME COLUMN IDfin TO ID", cnn)
                             .ExecuteNonQuery()
                         End With
                         .ExecuteNonQuery()
                     Catch
+                        Throw ex
                     End Try
                 End If
             End Try
