@@ -406,6 +406,7 @@ Public Class ClsGrafP
         End Select
         g.DrawString("1", f, bru, x, y)
         y = Me.y0 + f.Size
+        bru = Brushes.Black
         Select Case mPonte.cli.Bint(1)
             Case TipoIntfB.Rigido
                 bru = Brushes.Blue
