@@ -162,6 +162,7 @@ Public Class ClsGrafBW1
             yp = ys + CType(mPonte.SolDx, ClsPareteBase).materiali(i).Spess * mScala
             mt = New SolidBrush(CType(mPonte.SolDx, ClsPareteBase).materiali(i).Colore)
             DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+            mt.Dispose()
             ys = yp
         Next
 
@@ -178,6 +179,7 @@ Public Class ClsGrafBW1
                 xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
                 mt = New SolidBrush(nd.mat(j, i).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             ys = yp
@@ -200,6 +202,7 @@ Public Class ClsGrafBW1
                 xs = xp + nd.mat(0, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Spess * mScala
                 mt = New SolidBrush(nd.mat(nd.M + nd.Madd + i, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             'parinf parinf          SUD
@@ -208,6 +211,7 @@ Public Class ClsGrafBW1
                 xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
                 mt = New SolidBrush(nd.mat(nd.M + nd.Madd + i, j).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             ys = yp
@@ -223,6 +227,7 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + j).Spess * mScala
                     mt = New SolidBrush(nd.mat(i, nd.N + j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 ys = yp
@@ -242,6 +247,7 @@ Public Class ClsGrafBW1
                     xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                     xp = xs
                 Next
                 'rivest verticale    o  connessione
@@ -249,6 +255,7 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, nd.N + j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 'solSol                   Nord
@@ -257,6 +264,7 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 ys = yp
@@ -270,6 +278,7 @@ Public Class ClsGrafBW1
             xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
             mt = New SolidBrush(CType(mPonte.ParInf, ClsPareteBase).materiali(j).Colore)
             DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+            mt.Dispose()
             xp = xs
         Next
         'rivestVert              est Colore
@@ -282,6 +291,7 @@ Public Class ClsGrafBW1
                     yp = ys + CType(mPonte.SolDx, ClsPareteBase).materiali(j).Spess * mScala
                     mt = New SolidBrush(nd.mat(j, nd.N + i).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                     ys = yp
                 Next
                 'connessione
@@ -289,6 +299,7 @@ Public Class ClsGrafBW1
                     yp = ys + nd.mat(nd.M, 0).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M, nd.N + i).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                 End If
                 xp = xs
             End If

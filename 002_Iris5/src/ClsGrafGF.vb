@@ -123,6 +123,7 @@ Public Class ClsGrafGF
       y1 = ny(2)
       sb = New SolidBrush(Color.SandyBrown)
       g.FillRectangle(sb, x1, y1, x2, hPix)
+      sb.Dispose()
     End If
 
     x1 = nx(1)
@@ -134,6 +135,7 @@ Public Class ClsGrafGF
       x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
       sb = New SolidBrush(CType(mPonte.ParInf, ClsPareteBase).materiali(i).Colore)
       DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+      sb.Dispose()
       x1 = x2
     Next
     y2 = y1
@@ -149,6 +151,7 @@ Public Class ClsGrafGF
         x2 = nx(0)
         sb = New SolidBrush(CType(.mat(.M + .Madd + j, .N + .Nadd + .Nadd1 - 1), ClsMateriale).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
         x1 = x2
         'est-ingr
         For i As Integer = .Nadd1 - 2 To 0 Step -1
@@ -157,6 +160,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + .Madd + j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'interni
@@ -164,6 +168,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + .Madd + j, i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         y2 = y1
@@ -177,11 +182,13 @@ Public Class ClsGrafGF
         x2 = nx(0)
         sb = New SolidBrush(CType(.mat(j, .N + .Nadd + .Nadd1 - 1), ClsMateriale).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
         x1 = x2
         For i As Integer = .Nadd1 - 2 To 0 Step -1
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'INTERNI
@@ -189,6 +196,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(.mat(j, i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'Intermedi
@@ -196,12 +204,14 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + i).Spess * mScala
           sb = New SolidBrush(.mat(j, .N + i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'parete SX
         x2 = nx(4)
         sb = New SolidBrush(CType(mPonte.SolDx, ClsPareteBase).materiali(j).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
 
         y2 = y1
       Next j
@@ -215,6 +225,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'INTERNO
@@ -222,6 +233,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(.mat(.M + j, i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
 
@@ -230,6 +242,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + i).Spess * mScala
           sb = New SolidBrush(.mat(.M + j, .N + i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
 

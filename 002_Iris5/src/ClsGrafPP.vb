@@ -103,6 +103,7 @@ Public Class ClsGrafPP
             x2 = x1 + mPonte.ParInf.materiali(s).Spess * Me.mScala
             br = New SolidBrush(mPonte.ParInf.materiali(s).Colore)
             Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             x1 = x2
         Next
         y1 = y2
@@ -119,6 +120,7 @@ Public Class ClsGrafPP
                 x2 = x1 + Me.mScala * mPonte.ParInf.materiali(j).Spess
                 br = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + mPonte.nodo.Madd + mPonte.nodo.Madd1 - 1 - i, j).Colore)
                 Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y1 = y2
@@ -133,6 +135,7 @@ Public Class ClsGrafPP
                 x2 = x1 + Me.mScala * mPonte.ParInf.materiali(j).Spess
                 br = New SolidBrush(mPonte.nodo.mat(i, j).Colore)
                 Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             ''BINT
@@ -142,12 +145,14 @@ Public Class ClsGrafPP
                 x2 = x1 + Me.mScala * mPonte.nodo.mat(0, mPonte.nodo.N + j).Spess
                 br = New SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + j).Colore)
                 Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             ''MAT. CAP.
             x2 = Me.x0 + Me.wPix
             br = New SolidBrush(mPonte.SolDx.materiali(i).Colore)
             Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             y1 = y2
         Next
         ''MAT. ADD X LETTO INT INF
@@ -159,6 +164,7 @@ Public Class ClsGrafPP
                 x2 = x1 + Me.mScala * mPonte.ParInf.materiali(j).Spess
                 br = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + i, j).Colore)
                 Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             ''MAT ADD 
@@ -166,6 +172,7 @@ Public Class ClsGrafPP
                 x2 = x1 + Me.mScala * mPonte.nodo.mat(0, mPonte.nodo.N + j).Spess
                 br = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + i, mPonte.nodo.N + j).Colore)
                 Me.DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y1 = y2

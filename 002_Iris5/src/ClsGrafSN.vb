@@ -118,6 +118,7 @@ Public Class ClsGrafSN
         w = xp - xs
         h = ys - yp
         g.DrawRectangle(p, xs, yp, w, h)
+        p.Dispose()
         g.Dispose()
     End Sub
 

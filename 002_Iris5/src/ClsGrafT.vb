@@ -66,6 +66,7 @@ Public Class ClsGrafT
             sBrush = New SolidBrush(mPonte.ParInf.materiali(i).Colore)
 
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
 
             x1 = x2
         Next
@@ -86,6 +87,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, mPonte.nodo.N + mPonte.nodo.Nadd + i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   inferiore 
@@ -95,6 +97,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   soletta interna
@@ -104,6 +107,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, mPonte.nodo.N + i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
         Next
 
@@ -117,6 +121,7 @@ Public Class ClsGrafT
             '   soletta interna
             sBrush = New SolidBrush(mPonte.SolSx.materiali(i).Colore)
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
             '   ambiente ausiliario
             For k As Integer = mPonte.nodo.Nadd1 - 1 To 0 Step -1
                 x1 = x2
@@ -124,6 +129,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + mPonte.nodo.Nadd + k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   nodo orizzontale 
@@ -134,6 +140,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
             '   - rettangolo
             For k As Integer = 0 To mPonte.nodo.Nadd - 1
@@ -142,6 +149,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
             '   - triangolo rettangolo verticale
             x1 = x2
@@ -150,6 +158,7 @@ Public Class ClsGrafT
             x2 = x0 + wPix
             sBrush = New SolidBrush(mPonte.SolDx.materiali(i).Colore)
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
         Next
 
         CompletaGraf(bCol, g)
