@@ -30,6 +30,7 @@ Public Class ClsGrafB
 
             g.DrawString((indStrutt + 1).ToString, fo, br, x1, y1)
         Next
+        fo.Dispose()
     End Sub
     ''' <summary>
     ''' Flow lines are drawn only for a boundary whose Bint is 1 or more. Each pair of calls follows
@@ -419,6 +420,9 @@ Public Class ClsGrafB
         y1 = ny(6)
         y2 = ny(3)
         g.DrawLine(penD, x1, y1, x2, y2)
+        pen.Dispose()
+        penB.Dispose()
+        penD.Dispose()
 
     End Sub
     ''' <summary>
@@ -501,6 +505,7 @@ Public Class ClsGrafB
             y2 -= 10
             g.DrawString((i + ind.Nadd1 + 1).ToString, Fo, Brushes.Black, (xPrec + x1) / 2 - Fo.Size / 2, y2)
         Next
+        Fo.Dispose()
 
         ind = Nothing
         ScriviNumStrutt(g)
@@ -540,6 +545,7 @@ Public Class ClsGrafB
             End Select
             g.DrawString((ind + 1).ToString, Fo, br, x1, y1)
         Next
+        Fo.Dispose()
     End Sub
     ''' <summary>
     ''' Each boundary gets its pen from DefColPenna for its Bint. ScriviAB runs last, so the letters
@@ -658,6 +664,7 @@ Public Class ClsGrafB
             End Select
 
         Next
+        Fo.Dispose()
 
     End Sub
 #End Region

@@ -30,6 +30,7 @@ Public Class ClsGrafBW1
             End Select
             g.DrawString((i + 1).ToString, fn, col, xp, yp)
         Next
+        fn.Dispose()
     End Sub
 
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As Graphics)
@@ -514,6 +515,7 @@ Public Class ClsGrafBW1
             g.DrawString((i + nd.Nadd1 + 1).ToString, fn, Brushes.Black, (xp + xs) / 2 - fn.Size / 2, ys)
             xp = xs
         Next
+        fn.Dispose()
         nd = Nothing
         ScriviNumStrutt(g)
         ScriviNumAmb(g, 20)
@@ -676,6 +678,7 @@ Public Class ClsGrafBW1
                     g.DrawString("A", fn, col, xp, yp)
             End Select
         Next
+        fn.Dispose()
     End Sub
 
     ''' <summary>
@@ -708,6 +711,7 @@ Public Class ClsGrafBW1
             End Select
             g.DrawString((i + 1).ToString, fn, col, xp, yp)
         Next
+        fn.Dispose()
     End Sub
 
     ''' <summary>

@@ -436,6 +436,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 				x = x1
 			Next
 		End With
+		f.Dispose()
 		' Structure numbers and side numbers are drawn after the layer numbers, so they appear on
 		' top.
 		ScriviNumStrutt(g)
@@ -586,6 +587,7 @@ Public Class ClsGrafBW2 : Inherits ClsGraf
 			End Select
 
 		Next
+		TextFont.Dispose()
 
 	End Sub
 

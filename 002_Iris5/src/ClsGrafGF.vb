@@ -22,6 +22,7 @@ Public Class ClsGrafGF
       End Select
       g.DrawString((i + 1).ToString, f, p, x, y)
     Next i
+    f.Dispose()
 
   End Sub
 
@@ -84,6 +85,9 @@ Public Class ClsGrafGF
     y2 = y0
 
     g.DrawLine(penInt, x1, y1, x2, y2)
+    pen.Dispose()
+    penDef.Dispose()
+    penInt.Dispose()
   End Sub
 
   Protected Overrides Sub DisegnaLineeFlusso(ByRef g As System.Drawing.Graphics)
@@ -540,6 +544,7 @@ Public Class ClsGrafGF
 
 
     End With
+    f.Dispose()
     'Aggiunge numeri ambiente
     ScriviNumAmb(g, 20)
     'numeri campata
@@ -596,6 +601,7 @@ Public Class ClsGrafGF
     xx = nx(2)
     yy = y0 - hPix
     g.DrawString("B", f, p, xx, yy)
+    f.Dispose()
   End Sub
 
   Protected Overrides Sub ScriviNumAmb(ByRef g As Graphics, AltFont As Integer)
@@ -624,6 +630,7 @@ Public Class ClsGrafGF
     End If
 
     g.DrawString("2", f, p, x, y)
+    f.Dispose()
   End Sub
 
   Protected Overrides Sub CalcDim(bDef As Byte)

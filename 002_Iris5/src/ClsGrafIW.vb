@@ -30,6 +30,7 @@ Public Class ClsGrafIW
             End Select
             g.DrawString((i + 1).ToString, myfontaccesso, coBru, X, Y)
         Next
+        myfontaccesso.Dispose()
     End Sub
 
     Protected Overrides Sub DisegnaEstInt(ByRef g As Graphics)
@@ -166,6 +167,9 @@ Public Class ClsGrafIW
         yp = y0
         y2p = yp
         g.DrawLine(tboaPen, xp, yp, x2p, y2p)
+        penTrave.Dispose()
+        penPilastro.Dispose()
+        tboaPen.Dispose()
 
     End Sub
 
@@ -480,6 +484,7 @@ Public Class ClsGrafIW
             g.DrawString((i + mPonte.nodo.Nadd1 + 1).ToString, gotgf, Brushes.Black, (x + x2) / 2 - gotgf.Size / 2, y)
             x = x2
         Next
+        gotgf.Dispose()
         ScriviNumStrutt(g)
         ScriviNumAmb(g, 20)
     End Sub
@@ -555,6 +560,7 @@ Public Class ClsGrafIW
                     g.DrawString("B", myfontaccesso, solidBrush, X, Y)
             End Select
         Next i
+        myfontaccesso.Dispose()
     End Sub
     Protected Overrides Sub ScriviNumAmb(ByRef g As Graphics, ByVal AltFont As Integer)
         Dim myfontaccesso As New Font("Microsoft sans serif", AltFont, FontStyle.Bold)
@@ -599,6 +605,7 @@ Public Class ClsGrafIW
                 solidBrush = Brushes.Red
         End Select
         g.DrawString("3", myfontaccesso, solidBrush, x, y)
+        myfontaccesso.Dispose()
 
     End Sub
 

@@ -39,6 +39,7 @@ Public Class ClsGrafT
             s = (i + 1).ToString
             g.DrawString(s, sFont, sBrush, xx, yy)
         Next
+        sFont.Dispose()
     End Sub
     Public Sub New(ByRef po As ClsPonte)
         MyBase.New(po)
@@ -375,6 +376,7 @@ Public Class ClsGrafT
                 g.DrawString((i + .Nadd1 + 1).ToString, grSt, Brushes.Black, (xx + x2) / 2 - grSt.Size / 2, yy)
                 xx = x2
             Next
+            grSt.Dispose()
         End With
 
         ' The zone and structure numbers are drawn after the layer numbers, so they lie on top.
@@ -470,6 +472,7 @@ Public Class ClsGrafT
                     g.DrawString("B", f, sBrush, x, y)
             End Select
         Next
+        f.Dispose()
     End Sub
     Protected Overrides Sub ScriviNumAmb(ByRef g As System.Drawing.Graphics, ByVal AltFont As Integer)
         Dim xx, yy As Single
@@ -507,6 +510,7 @@ Public Class ClsGrafT
             g.DrawString(s, sFont, sBrush, xx, yy)
 
         Next
+        sFont.Dispose()
     End Sub
     Protected Overrides Sub DisegnaEstInt(ByRef g As System.Drawing.Graphics)
         Dim p As Pen
@@ -528,6 +532,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
@@ -558,6 +563,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -579,6 +585,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -591,6 +598,7 @@ Public Class ClsGrafT
             x2 = nx(2)
             y1 = y0
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -601,6 +609,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -613,6 +622,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = ny(1)
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -623,6 +633,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -635,12 +646,14 @@ Public Class ClsGrafT
             x2 = x0 + wPix
             y1 = y0
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
@@ -651,6 +664,7 @@ Public Class ClsGrafT
             g.DrawLine(p, x1, y1, x2, y2)
         End If
 
+        p.Dispose()
         ' The orange edges are drawn in every case, after the coloured ones, so they lie on top of
         ' them.
         p = New Pen(Color.Orange, 2)
@@ -670,6 +684,7 @@ Public Class ClsGrafT
         y1 = y0 - hPix
         y2 = y1
         g.DrawLine(p, x1, y1, x2, y2)
+        p.Dispose()
     End Sub
     Public Overrides Function PuntoToInd(ByVal p As System.Drawing.Point) As Integer()
         Dim k1 As Double() = CoordGrafToFis(p)
