@@ -160,7 +160,8 @@ Public Class PontiTests
 
     ''' <summary>
     ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
-    ''' drawing the highlighted cell fills the gap.
+    ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
+    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -174,6 +175,19 @@ Public Class PontiTests
         Dim err() As Integer = pon.ValidaMat
         pon.Mtrl(err(1), err(2)) = New ClsMateriale With {.Descr = "Muratura", .Lambda = 0.5, .Mu = 10}
         Assert.Equal(0.5, pon.ParSup.materiali(0).Lambda)
+
+        Dim pp As New Iris5.ClsPontePP(1)
+        For k As Integer = 1 To 20
+            err = pp.ValidaMat
+            If err(1) = -1 Then Exit For
+            pp.Mtrl(err(1), err(2)) = New ClsMateriale With {.Descr = "Muratura", .Lambda = 0.5, .Mu = 10}
+        Next
+        pp.DivStrato(2, 2)
+        pp.SolDx.materiali(1).Lambda = 0
+        Assert.Equal({-1, 2, 3}, pp.ValidaMat)
+        Rispondi("", Sub() pp.ElimStrato(2, 3))
+        Assert.Equal(1, pp.SolDx.materiali.Count)
+        Assert.Equal({-1, -1, -1}, pp.ValidaMat)
     End Sub
 
     ''' <summary>
@@ -341,6 +355,7 @@ Public Class PontiTests
     ''' Duplica on the first row appends its copy to the list and the tree; Giù then moves the first
     ''' bridge, calculated, to second place and Su the third one back to second: the list, the grid and
     ''' the tree nodes of FrmMainIris (texts and Tags 1..4) follow, and the moved bridge keeps its Psi.
+    ''' Elimina on the last row leaves nothing for Su to move, and a copied wall keeps its length.
     ''' </summary>
     <Fact>
     Public Sub DuplicaESposta()
@@ -371,6 +386,24 @@ Public Class PontiTests
         Assert.Equal({"0.000", "0.000", psi, "0.000"}, grd.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
         Assert.Equal(attesi, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) n.Text))
         Assert.Equal({1, 2, 3, 4}, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) CInt(n.Tag)))
+
+        ' Elimina on the last row, answered Sì, then Su: nothing is left selected to move.
+        Dim si As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler si.Tick, Sub()
+                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                    If f.GetType.Name = "MessageBoxForm" Then f.DialogResult = Windows.Forms.DialogResult.Yes
+                                Next
+                            End Sub
+        si.Start()
+        clic.Invoke(frm, {grd, New Windows.Forms.DataGridViewCellEventArgs(8, 3)})
+        si.Stop()
+        t.GetMethod("BtnSu_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
+        Assert.Equal({"Due", "Tre", "Uno"}, Prog.ponti.Select(Function(p) p.descr))
+
+        Dim spessa As Iris5.ClsPareteIris = Parete()
+        spessa.materiali(0).Spess = 0.45
+        spessa.CalcTot()
+        Assert.Equal(spessa.Lungh, spessa.Clone.Lungh, 6)
         Prog.ponti.Clear()
         carica.Invoke(main, Nothing)
         frm.Dispose()

@@ -180,6 +180,20 @@ Public Class ProgettoTests
                 Assert.Equal(0.8, .ponti(0).ParInf.materiali(0).Lambda)
             End With
         Next
+
+        ' A floor on the ground saved twice, its soil changed between the saves, is reopened with
+        ' the soil of the second save.
+        Dim gf As New Iris5.ClsPonteGF(1) With {.descr = "Pavimento", .ParInf = Prog.ponti(0).ParInf}
+        Prog.ponti.Add(gf)
+        ok.Start()
+        For Each lambda As Double In {1.5, 2.5}
+            gf.terreno.Terra.Lambda = lambda
+            ModIO("Salva", 2)
+        Next
+        ok.Stop()
+        Prog = New Iris5.ClsProgIris
+        ModIO("Apri", file)
+        Assert.Equal(2.5, CType(Prog.ponti(1), Iris5.ClsPonteGF).terreno.Terra.Lambda)
     End Sub
 
     <Fact>
