@@ -69,7 +69,7 @@ Public Class ArchivioTests
                 Esegui(frm, "BtnSalva_Click", frm, EventArgs.Empty)
                 Dim grd = Ctl(Of Windows.Forms.DataGridView)(frm, "GrdMat")
                 Assert.Equal("Elementi 1-3 di 3", Ctl(Of Windows.Forms.Label)(frm, "LblNrElem").Text)
-                ' rigDin does not tick the Elimina box (GAPS S12).
+                ' rigDin does not tick the Elimina box.
                 Assert.False(CBool(If(grd.Rows(0).Cells(9).Value, False)))
                 Esegui(frm, "GrdMat_CellClick", grd, New Windows.Forms.DataGridViewCellEventArgs(1, 1))
                 Assert.Equal("Blocco", Ctl(Of Windows.Forms.TextBox)(frm, "TxtDescr").Text)

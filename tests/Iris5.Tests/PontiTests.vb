@@ -191,7 +191,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' M5: PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
+    ''' PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
     ''' within the standard's 0.1 K. The solver runs at a fixed mesh (mNfix 40): on this case the
     ''' imposed 20/0 °C corner keeps the total flow from settling, so Calcola refines on.
     ''' </summary>
@@ -215,7 +215,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' P4: a calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
+    ''' A calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
     ''' ApriPonte, as FrmApriPonte adds it back, is the same bridge.
     ''' </summary>
     <Fact>
@@ -247,7 +247,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' T7: FrmRis shows every tab of a calculated corner, FrmCalcPsi opened from it its flow and L2D, and the zip of "Esporta XML" (ModXml.CreaZip)
+    ''' FrmRis shows every tab of a calculated corner, FrmCalcPsi opened from it its flow and L2D, and the zip of "Esporta XML" (ModXml.CreaZip)
     ''' holds the two maps and the XML with its type and external Psi with a dot separator.
     ''' </summary>
     <Fact>
@@ -410,7 +410,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' T4: two bridges added one after the other with "Aggiungi nuovo", each by its category and
+    ''' Two bridges added one after the other with "Aggiungi nuovo", each by its category and
     ''' first thumbnail in FrmNuovoPonte, are both in the project, and each dialog leaves the main
     ''' window enabled.
     ''' </summary>

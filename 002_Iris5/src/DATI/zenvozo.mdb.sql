@@ -1,5 +1,5 @@
 -- DATI\zenvozo.mdb: standard data read through OleDb (here an SQLite file made at build time, see
--- Directory.Build.targets). Tables and columns as the code reads them (DATA.md 4.2).
+-- Directory.Build.targets). Tables and columns as the code reads them.
 -- materiali: rho kg/m3, lambda W/mK, C J/kgK, mu; MUR/SOL rows also spess m, massaSup kg/m2, res m2K/W.
 -- 10456 rows: UNI EN ISO 10456 design values (table of generic materials); 6946 rows: UNI EN ISO 6946
 -- unventilated air layers, horizontal heat flow (lambda = spess/res).

@@ -1,5 +1,5 @@
 -- PROG\prog.iris: empty project (SQLite) that modIO.Salva copies and fills. prog and anagr hold one row
--- with every column modIO writes and reads; the bridge tables are created empty (DATA.md 4.4).
+-- with every column modIO writes and reads; the bridge tables are created empty.
 BEGIN;
 CREATE TABLE prog (descr TEXT, IDcom INTEGER, alt DOUBLE, sigla VARCHAR(2), siglaRif VARCHAR(2),
  tipoCondInt TINYINT DEFAULT 1, indClass TINYINT DEFAULT 0, Tint DOUBLE DEFAULT 20, PhiI DOUBLE DEFAULT 65,
