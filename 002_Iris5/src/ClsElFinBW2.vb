@@ -46,16 +46,16 @@ Public Class ClsElFinBW2
         For j2 = 1 To dimMsotto
             aa0 = aa0 + N(j2)
         Next j2
-        ' Select Case tests the ranges in order and takes the first match. The upper bound aa(k)
-        ' belongs to band k, and band k+1 starts at aa(k)+1. Fix on a non-negative quotient is
+        ' Select Case tests the ranges in order and takes the first match. aa(k) is the first
+        ' index of band k+1, so each range ends one index before it. Fix on a non-negative quotient is
         ' integer division: yy is the row inside the band and the remainder is the column.
         Select Case indice
-            Case 0 To aa(0)
+            Case 0 To aa(0) - 1
                 'tratto relativo alla prima sezione di alette
                 cont = N(dimMsotto + 1) + 1
                 yy = CInt(Fix(indice / cont))
                 xx = indice - yy * cont + N(0) + aa0
-            Case aa(0) + 1 To aa(dimMsotto - 1)
+            Case aa(0) To aa(dimMsotto - 1) - 1
                 'tratto relativo alle sezioni intermedie della parte sotto del condotto, esclusa la prima sezione di alette
                 cont = N(dimMsotto + 1)
                 ' cont1 and aa0 change before the range test. When the test hits, they already
@@ -67,7 +67,7 @@ Public Class ClsElFinBW2
                     ' Lower bands grow leftwards, so the left edge moves left by the fin width of
                     ' each band passed.
                     aa0 = aa0 - N(dimMsotto + 1 - j2)
-                    If indice > aa((j2 - 1)) And indice <= aa(j2) Then
+                    If indice >= aa((j2 - 1)) And indice < aa(j2) Then
                         i1 = cont + 1
                         yy = CInt(Fix((indice - aa(j2 - 1)) / i1))
                         xx = indice - aa(j2 - 1) - yy * i1 + N(0) + aa0
@@ -75,19 +75,19 @@ Public Class ClsElFinBW2
                         Exit For
                     End If
                 Next j2
-            Case aa(dimMsotto - 1) + 1 To aa(dimMsotto)
+            Case aa(dimMsotto - 1) To aa(dimMsotto) - 1
                 'tratto relativo alla sezione centrale della parte sotto del condotto.
                 cont = Ntot + N(dimN) + 1
                 yy = CInt(Fix((indice - aa(dimMsotto - 1)) / cont))
                 xx = indice - aa(dimMsotto - 1) - yy * cont + N(0)
                 yy = yy + MtotSotto
-            Case aa(dimMsotto) + 1 To aa(dimMsotto + 1)
+            Case aa(dimMsotto) To aa(dimMsotto + 1) - 1
                 'tratto relativo alla parte comune della parte sotto e sopra del condotto.
                 cont = N(0) + Ntot + N(dimN) + 1
                 yy = CInt(Fix((indice - aa(dimMsotto)) / cont))
                 xx = indice - aa(dimMsotto) - yy * cont
                 yy = yy + MtotSotto + M(0)
-            Case aa(dimMsotto + 1) + 1 To aa(dimMsotto + 2)
+            Case aa(dimMsotto + 1) To aa(dimMsotto + 2) - 1
                 'tratto relativo alla pare centrale della sezione sopra del condotto
                 cont = Ntot + N(dimN) + 1
                 yy = CInt(Fix((indice - aa(dimMsotto + 1)) / cont))
@@ -105,7 +105,7 @@ Public Class ClsElFinBW2
                     ' Upper bands lose width on the left, so their left edge moves right by each
                     ' dropped fin.
                     aa0 = aa0 + N(2 * dimMsotto + 2 + j2)
-                    If indice > aa(dimMsotto + 2 + j2) And indice <= aa(dimMsotto + 3 + j2) Then
+                    If indice >= aa(dimMsotto + 2 + j2) And indice < aa(dimMsotto + 3 + j2) Then
                         i1 = ii + 1
                         yy = CInt(Fix((indice - aa(dimMsotto + 2 + j2)) / i1))
                         xx = indice - aa(dimMsotto + 2 + j2) - yy * i1 + N(0) + aa0

@@ -29,23 +29,23 @@ Public Class ClsElFinW
 		Dim somma_N As Integer
 		jsup = N(0)
 		Select Case indice
-			Case 0 To loc_b(0)
+			Case 0 To loc_b(0) - 1
 				dum2 = nTot + 1
 				' Jinf is the row and j the deltaX column; band 0 starts N(0) columns in. Example:
 				' nTot = 4, N(0) = 2, indice = 7 gives dum2 = 5, Jinf = 1, j = 7 - 5 + 2 = 4.
 				Jinf = CInt(Fix(indice / dum2))
 				j = indice - Jinf * dum2 + N(0)
-			Case loc_b(0) + 1 To loc_b(1)
+			Case loc_b(0) To loc_b(1) - 1
 				dum2 = N(0) + nTot + 1
 				Jinf = CInt(Fix((indice - loc_b(0)) / dum2))
 				j = indice - loc_b(0) - Jinf * dum2
 				Jinf += M(0)
-			Case loc_b(1) + 1 To loc_b(2)
+			Case loc_b(1) To loc_b(2) - 1
 				dum2 = nTot + N(dimN) + 1
 				Jinf = CInt(Fix((indice - loc_b(1)) / dum2))
 				j = indice - loc_b(1) - Jinf * dum2 + N(0)
 				Jinf += M(0) + M(1)
-			Case loc_b(2) + 1 To loc_b(3)
+			Case loc_b(2) To loc_b(3) - 1
 				dum2 = N(0) + nTot + N(dimN) + 1
 				Jinf = CInt(Fix((indice - loc_b(2)) / dum2))
 				j = indice - loc_b(2) - Jinf * dum2
@@ -58,7 +58,7 @@ Public Class ClsElFinW
 					' jsup accumulates the low-x columns cut off by the transit bands so far, so j
 					' is measured from the x origin of the whole grid.
 					jsup += N(nloc - 3)
-					If (indice > loc_b(nloc - 1)) And (indice <= loc_b(nloc)) Then
+					If (indice >= loc_b(nloc - 1)) And (indice < loc_b(nloc)) Then
 						Jinf = CInt(Fix((indice - loc_b(nloc - 1)) / (dum1 + 1)))
 						j = indice - loc_b(nloc - 1) - Jinf * (dum1 + 1) + jsup
 						' sour_N holds the rows of the earlier bands; the +1 accounts for the
