@@ -78,26 +78,26 @@ Public Class ClsElFinBW1
                 ' with nTot = 4, index 7 is row 1, column 2 plus that offset.
                 nColonne = nTot + 1
                 indY = nodoDaVerificare \ nColonne
-                indX = nodoDaVerificare - (indY * nColonne) + N(0) + N(1) + N(2) + N(3)
+                indX = nodoDaVerificare - (indY * nColonne) + N(0) + N(1) + N(2)
             Case vetPart(0) + 1 To vetPart(1) 'siamo nella prima parte
                 nColonne = nTot + N(dimN - 1) + 1
-                indY = (nodoDaVerificare - vetPart(0)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(0)) - (indY * nColonne) + N(0) + N(1) + N(2) + N(3)
+                indY = (nodoDaVerificare - vetPart(0) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(0) - 1) - (indY * nColonne) + N(0) + N(1) + N(2)
                 indY += M(0)
             Case vetPart(1) + 1 To vetPart(2) 'siamo nella seconda parte
-                nColonne = N(1) + N(3) + nTot + 1
-                indY = (nodoDaVerificare - vetPart(1)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(1)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(2) + nTot + 1
+                indY = (nodoDaVerificare - vetPart(1) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(1) - 1) - (indY * nColonne) + N(0) + N(1)
                 indY += M(0) + M(1)
             Case vetPart(2) + 1 To vetPart(3) 'siamo nella terza parte
-                nColonne = N(1) + N(3) + nTot + N(dimN - 1) + 1
-                indY = (nodoDaVerificare - vetPart(2)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(2)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(2) + nTot + N(dimN - 1) + 1
+                indY = (nodoDaVerificare - vetPart(2) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(2) - 1) - (indY * nColonne) + N(0) + N(1)
                 indY += M(0) + M(1) + M(2)
             Case vetPart(3) + 1 To vetPart(4) 'siamo nella quarta parte
-                nColonne = N(1) + N(3) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(3)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(3)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(1) + N(2) + nTot + N(dimN - 1) + N(dimN) + 1
+                indY = (nodoDaVerificare - vetPart(3) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(3) - 1) - (indY * nColonne) + N(0)
                 indY += M(0) + M(1) + M(2) + M(3)
             Case vetPart(4) + 1 To vetPart(5) 'siamo nella quinta parte
                 nColonne = N(0) + N(1) + N(2) + nTot + N(dimN - 1) + N(dimN) + 1
@@ -108,8 +108,8 @@ Public Class ClsElFinBW1
                 indY += M(0) + M(1) + M(2) + M(3) + M(4)
             Case vetPart(5) + 1 To vetPart(6) 'siamo nella sesta parte
                 nColonne = N(4) + N(5) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(5)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(5)) - (indY * nColonne) + N(3) - 1
+                indY = (nodoDaVerificare - vetPart(5) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(5) - 1) - (indY * nColonne) + N(3)
                 ' The +1 skips the extra row that band 5 adds.
                 indY += M(0) + M(1) + M(2) + M(3) + M(4) + M(5) + 1
             Case Else
