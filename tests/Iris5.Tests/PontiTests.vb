@@ -74,7 +74,8 @@ Public Class PontiTests
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
     ''' FrmDefPonte.5 assigns it (horizontal row, then the other row; BW2 shows only the second).
     ''' As BtnCalc, ValidaMat is asked and the cell it points at is given a material until it passes;
-    ''' then the bridge is calculated: the flow goes from inside to outside and Psi is finite.
+    ''' then the bridge is calculated: the flow goes from inside to outside, Psi is finite and each
+    ''' node of the mesh lies at a point of its own.
     ''' ValidaMat of A and W does not look at those cells (A's junction and added bands, W's rows and
     ''' side columns), so they are drawn here as the user draws them in FrmDefPonte; left empty, A's
     ''' solver meets a zero pivot and W's mesh is shorter than DefDeltaElFin fills. A starts with
@@ -152,6 +153,8 @@ Public Class PontiTests
                     Assert.True(pon.FlussoInt > 0 AndAlso pon.FlussoEst > 0, cat & i)
                     Assert.InRange(pon.FlussoEst / pon.FlussoInt, 0.99, 1.01)
                     Assert.False(Double.IsNaN(pon.PsiInt) OrElse Double.IsInfinity(pon.PsiInt), cat & i)
+                    Dim punti = Enumerable.Range(0, pon.Nmat).Select(Function(k) String.Join(";", pon.IndToCoord(k)))
+                    Assert.Equal(pon.Nmat, punti.Distinct.Count)
                 End If
             Next
         Next
