@@ -299,10 +299,9 @@ Public Class ClsPonteA
                                     nodo.mat(nodo.M + nodo.Madd + nodo.Madd1 - 1, 0).Spess = 0
                                     Exit Sub
                                 End If
-                                ' Rows from the clicked one onward slide down one index; only
-                                ' columns 0 to N are copied.
+                                ' Rows from the clicked one onward slide down one index.
                                 For i = nodo.M + nodo.Madd + nodo.Madd1 - indVert To nodo.M + nodo.Madd + nodo.Madd1 - 2
-                                    For j = 0 To nodo.N
+                                    For j = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                         nodo.mat(i, j) = nodo.mat(i + 1, j).Clone
                                     Next
                                 Next
@@ -487,7 +486,7 @@ Public Class ClsPonteA
                                     Exit Sub
                                 End If
                                 For i = indVert - nodo.Madd1 - 1 To nodo.M + nodo.Madd - 2
-                                    For j = 0 To nodo.N
+                                    For j = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                         nodo.mat(i, j) = nodo.mat(i + 1, j).Clone
                                     Next
                                 Next

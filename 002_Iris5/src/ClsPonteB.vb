@@ -561,7 +561,7 @@ Public Class ClsPonteB
                 Else
                     If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) = DialogResult.No Then Exit Sub
                     For i As Integer = Me.nodo.M + Me.nodo.Madd + Me.nodo.Madd1 - indVert To Me.nodo.M + Me.nodo.Madd + Me.nodo.Madd1 - 2
-                        For j As Integer = 0 To Me.nodo.N
+                        For j As Integer = 0 To Me.nodo.N + Me.nodo.Nadd + Me.nodo.Nadd1 - 1
                             Me.nodo.mat(i, j) = Me.nodo.mat(i + 1, j).Clone
                         Next
                     Next

@@ -524,7 +524,7 @@ Inherits ClsPonte
 
                         End If
                         For i As Int32 = indVert - nodo.Madd1 To nodo.M + nodo.Madd - 2
-                            For j As Int32 = 0 To nodo.N - 1
+                            For j As Int32 = 0 To nodo.N + nodo.Nadd - 1
                                 If i = 0 Then
                                     Dim s As Double = nodo.mat(i, j).Spess
                                     nodo.mat(i, j) = nodo.mat(i + 1, j).Clone()

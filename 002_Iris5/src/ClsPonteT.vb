@@ -773,7 +773,7 @@ Public Class ClsPonteT
                                 Exit Sub
                             End If
                             For j As Integer = nodo.M + nodo.Madd - indY To nodo.M + nodo.Madd - 2
-                                For i As Integer = 0 To nodo.N
+                                For i As Integer = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                     nodo.mat(j, i) = nodo.mat(j + 1, i).Clone()
                                 Next
                             Next
