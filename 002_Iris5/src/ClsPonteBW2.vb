@@ -956,7 +956,7 @@ Public Class ClsPonteBW2
                     For K = nodo.N + nodo.Nadd + 1 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                         If nodo.mat(0, K).Spess > 0 AndAlso nodo.mat(L, K).Lambda > 0 Then
                             rit(1) = nodo.Nadd1 - 1
-                            rit(2) = nodo.Madd1
+                            rit(2) = L + nodo.Madd1
                             Return rit
                         End If
                     Next

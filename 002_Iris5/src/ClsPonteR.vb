@@ -865,7 +865,7 @@ Inherits ClsPonte
                     For j = nodo.N + nodo.Nadd + 1 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                         If nodo.mat(index, j).Lambda > 0 Then
                             err(1) = nodo.Nadd1 - 1
-                            err(2) = nodo.Madd1
+                            err(2) = index + nodo.Madd1
                             Return err
                         End If
                     Next
