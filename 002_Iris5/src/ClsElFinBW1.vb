@@ -78,38 +78,38 @@ Public Class ClsElFinBW1
                 ' with nTot = 4, index 7 is row 1, column 2 plus that offset.
                 nColonne = nTot + 1
                 indY = nodoDaVerificare \ nColonne
-                indX = nodoDaVerificare - (indY * nColonne) + N(0) + N(1) + N(2) + N(3)
+                indX = nodoDaVerificare - (indY * nColonne) + N(0) + N(1) + N(2)
             Case vetPart(0) + 1 To vetPart(1) 'siamo nella prima parte
                 nColonne = nTot + N(dimN - 1) + 1
-                indY = (nodoDaVerificare - vetPart(0)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(0)) - (indY * nColonne) + N(0) + N(1) + N(2) + N(3)
+                indY = (nodoDaVerificare - vetPart(0) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(0) - 1) - (indY * nColonne) + N(0) + N(1) + N(2)
                 indY += M(0)
             Case vetPart(1) + 1 To vetPart(2) 'siamo nella seconda parte
-                nColonne = N(1) + N(3) + nTot + 1
-                indY = (nodoDaVerificare - vetPart(1)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(1)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(2) + nTot + 1
+                indY = (nodoDaVerificare - vetPart(1) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(1) - 1) - (indY * nColonne) + N(0) + N(1)
                 indY += M(0) + M(1)
             Case vetPart(2) + 1 To vetPart(3) 'siamo nella terza parte
-                nColonne = N(1) + N(3) + nTot + N(dimN - 1) + 1
-                indY = (nodoDaVerificare - vetPart(2)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(2)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(2) + nTot + N(dimN - 1) + 1
+                indY = (nodoDaVerificare - vetPart(2) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(2) - 1) - (indY * nColonne) + N(0) + N(1)
                 indY += M(0) + M(1) + M(2)
             Case vetPart(3) + 1 To vetPart(4) 'siamo nella quarta parte
-                nColonne = N(1) + N(3) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(3)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(3)) - (indY * nColonne) + N(0) + N(2)
+                nColonne = N(1) + N(2) + nTot + N(dimN - 1) + N(dimN) + 1
+                indY = (nodoDaVerificare - vetPart(3) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(3) - 1) - (indY * nColonne) + N(0)
                 indY += M(0) + M(1) + M(2) + M(3)
             Case vetPart(4) + 1 To vetPart(5) 'siamo nella quinta parte
-                nColonne = N(0) + N(1) + N(2) + N(3) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(4)) \ nColonne
+                nColonne = N(0) + N(1) + N(2) + nTot + N(dimN - 1) + N(dimN) + 1
+                indY = (nodoDaVerificare - vetPart(4) - 1) \ nColonne
                 ' Band 5 spans every column. Its offsets, counted from vetPart(4), start at 1, and
                 ' the -1 makes them start at column 0.
-                indX = (nodoDaVerificare - vetPart(4)) - (indY * nColonne) - 1
+                indX = (nodoDaVerificare - vetPart(4) - 1) - (indY * nColonne)
                 indY += M(0) + M(1) + M(2) + M(3) + M(4)
             Case vetPart(5) + 1 To vetPart(6) 'siamo nella sesta parte
                 nColonne = N(4) + N(5) + nTot + N(dimN - 1) + N(dimN) + 1
-                indY = (nodoDaVerificare - vetPart(5)) \ nColonne
-                indX = (nodoDaVerificare - vetPart(5)) - (indY * nColonne) + N(3) - 1
+                indY = (nodoDaVerificare - vetPart(5) - 1) \ nColonne
+                indX = (nodoDaVerificare - vetPart(5) - 1) - (indY * nColonne) + N(3)
                 ' The +1 skips the extra row that band 5 adds.
                 indY += M(0) + M(1) + M(2) + M(3) + M(4) + M(5) + 1
             Case Else
@@ -386,9 +386,9 @@ Public Class ClsElFinBW1
                     lPar(1) += deltaY(M(0) + i)
                 Next
                 If M(3) = 0 Then
-                    cont1 += N(2) + nTot + 1
-                Else
                     cont1 += N(1) + N(2) + nTot + 1
+                Else
+                    cont1 += N(2) + nTot + 1
                 End If
                 mTempSup(1, cont0 + M(2)) = temp(cont1)
                 mXsup(1, cont0 + M(2)) = mXsup(1, cont0 + M(2) - 1) + deltaY(M(0) + M(2))
@@ -1608,7 +1608,7 @@ Public Class ClsElFinBW1
         ElseIf y >= mSpessY1(3) And y <= mSpessY(3) Then
             sTemp.nLargh = N(1) + N(2) + nTot + N(dimN - 1)
 
-            sTemp.b0 = nTot * M(0) + (nTot + N(dimN - 1)) * M(1) + (N(1) + N(2) + nTot) * M(2) + (N(2) + nTot + N(dimN - 1)) * (M(3) - 1)
+            sTemp.b0 = nTot * M(0) + (nTot + N(dimN - 1)) * M(1) + (N(2) + nTot) * M(2) + (N(2) + nTot + N(dimN - 1)) * (M(3) - 1)
             sTemp.b1 = (nTot + 1) * M(0) + (nTot + N(dimN - 1) + 1) * M(1) + (N(2) + nTot + 1) * M(2) + (N(2) + nTot + N(dimN - 1) + 1) * (M(3) - 1)
 
             vet = XtoJ(x, mSpessX(2), N(2) + nTot + N(dimN - 1), N(0) + N(1), deltaX)

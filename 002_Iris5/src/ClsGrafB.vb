@@ -30,6 +30,7 @@ Public Class ClsGrafB
 
             g.DrawString((indStrutt + 1).ToString, fo, br, x1, y1)
         Next
+        fo.Dispose()
     End Sub
     ''' <summary>
     ''' Flow lines are drawn only for a boundary whose Bint is 1 or more. Each pair of calls follows
@@ -134,6 +135,7 @@ Public Class ClsGrafB
             x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
             br = New SolidBrush(mPonte.ParInf.materiali(i).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             x1 = x2
         Next
         ' Qua disegno i pilastri della struttura e i materiali del front
@@ -149,18 +151,21 @@ Public Class ClsGrafB
                 x2 = x1 + n.mat(0, n.N + n.Nadd + i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.N - 1
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.Nadd - 1
                 x2 = x1 + n.mat(0, n.N + i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + j, n.N + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y2 = y1
@@ -177,6 +182,7 @@ Public Class ClsGrafB
                 x2 = x1 + n.mat(0, n.N + n.Nadd + i).Spess * mScala
                 br = New SolidBrush(n.mat(j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             'disegno il lato orizzontale
@@ -184,18 +190,21 @@ Public Class ClsGrafB
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.Nadd - 1
                 x2 = x1 + n.mat(0, n.N + i).Spess * mScala
                 br = New SolidBrush(n.mat(j, n.N + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             'solaio superiore lato dx
             x2 = x0 + Wpix
             br = New SolidBrush(mPonte.SolDx.materiali(j).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             y2 = y1
 
         Next
@@ -208,6 +217,7 @@ Public Class ClsGrafB
 
                 br = New SolidBrush(n.mat(n.M + n.Madd + j, n.N + n.Nadd + i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             For i = 0 To n.N - 1
@@ -215,6 +225,7 @@ Public Class ClsGrafB
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 br = New SolidBrush(n.mat(n.M + n.Madd + j, i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
             y2 = y1
@@ -226,6 +237,7 @@ Public Class ClsGrafB
             x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
             br = New SolidBrush(mPonte.ParSup.materiali(i).Colore)
             DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+            br.Dispose()
             x1 = x2
         Next
         n = Nothing
@@ -345,7 +357,7 @@ Public Class ClsGrafB
 
             x1 = nx(5)
             x2 = x0 + Wpix
-            y1 = ny(3)
+            y1 = ny(6)
             y2 = y1
             g.DrawLine(pen, x1, y1, x2, y2)
 
@@ -408,6 +420,9 @@ Public Class ClsGrafB
         y1 = ny(6)
         y2 = ny(3)
         g.DrawLine(penD, x1, y1, x2, y2)
+        pen.Dispose()
+        penB.Dispose()
+        penD.Dispose()
 
     End Sub
     ''' <summary>
@@ -490,6 +505,7 @@ Public Class ClsGrafB
             y2 -= 10
             g.DrawString((i + ind.Nadd1 + 1).ToString, Fo, Brushes.Black, (xPrec + x1) / 2 - Fo.Size / 2, y2)
         Next
+        Fo.Dispose()
 
         ind = Nothing
         ScriviNumStrutt(g)
@@ -529,6 +545,7 @@ Public Class ClsGrafB
             End Select
             g.DrawString((ind + 1).ToString, Fo, br, x1, y1)
         Next
+        Fo.Dispose()
     End Sub
     ''' <summary>
     ''' Each boundary gets its pen from DefColPenna for its Bint. ScriviAB runs last, so the letters
@@ -647,6 +664,7 @@ Public Class ClsGrafB
             End Select
 
         Next
+        Fo.Dispose()
 
     End Sub
 #End Region
@@ -749,6 +767,8 @@ Public Class ClsGrafB
         nod = Nothing
         Dim PenE As Pen = New Pen(Color.Black, 3)
         g.DrawRectangle(PenE, x_1, y_1, x_2 - x_1, y_2 - y_1)
+        PenE.Dispose()
+        g.Dispose()
 
 
     End Sub

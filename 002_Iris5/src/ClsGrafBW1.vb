@@ -30,6 +30,7 @@ Public Class ClsGrafBW1
             End Select
             g.DrawString((i + 1).ToString, fn, col, xp, yp)
         Next
+        fn.Dispose()
     End Sub
 
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As Graphics)
@@ -162,6 +163,7 @@ Public Class ClsGrafBW1
             yp = ys + CType(mPonte.SolDx, ClsPareteBase).materiali(i).Spess * mScala
             mt = New SolidBrush(CType(mPonte.SolDx, ClsPareteBase).materiali(i).Colore)
             DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+            mt.Dispose()
             ys = yp
         Next
 
@@ -178,6 +180,7 @@ Public Class ClsGrafBW1
                 xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
                 mt = New SolidBrush(nd.mat(j, i).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             ys = yp
@@ -200,6 +203,7 @@ Public Class ClsGrafBW1
                 xs = xp + nd.mat(0, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Spess * mScala
                 mt = New SolidBrush(nd.mat(nd.M + nd.Madd + i, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             'parinf parinf          SUD
@@ -208,12 +212,13 @@ Public Class ClsGrafBW1
                 xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
                 mt = New SolidBrush(nd.mat(nd.M + nd.Madd + i, j).Colore)
                 DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                mt.Dispose()
                 xp = xs
             Next
             ys = yp
         Next
-        ' Skipped when there is no width left of nx(5). In that case the Madd rows below start
-        ' from the ys the Madd1 loop left.
+        ' Skipped when there is no width left of nx(5). In that case ys is set straight to the
+        ' lower face of the slab.
         If nx(5) - x0 > 0 Then
             ys = ny(6)
             For i As Integer = 0 To CType(mPonte.SolDx, ClsPareteBase).materiali.Count - 1
@@ -223,10 +228,13 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + j).Spess * mScala
                     mt = New SolidBrush(nd.mat(i, nd.N + j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 ys = yp
             Next
+        Else
+            ys = ny(6) + CType(mPonte.SolDx, ClsPareteBase).Spess * mScala
         End If
         ' Madd rows continue downward from the current ys. Rows of zero height are skipped and do
         ' not advance ys.
@@ -240,6 +248,7 @@ Public Class ClsGrafBW1
                     xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                     xp = xs
                 Next
                 'rivest verticale    o  connessione
@@ -247,6 +256,7 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, nd.N + j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 'solSol                   Nord
@@ -255,6 +265,7 @@ Public Class ClsGrafBW1
                     xs = xp + nd.mat(0, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M + i, nd.N + nd.Nadd + nd.Nadd1 - 1 - j).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp) '306
+                    mt.Dispose()
                     xp = xs
                 Next
                 ys = yp
@@ -268,6 +279,7 @@ Public Class ClsGrafBW1
             xs = xp + CType(mPonte.ParInf, ClsPareteBase).materiali(j).Spess * mScala
             mt = New SolidBrush(CType(mPonte.ParInf, ClsPareteBase).materiali(j).Colore)
             DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+            mt.Dispose()
             xp = xs
         Next
         'rivestVert              est Colore
@@ -280,6 +292,7 @@ Public Class ClsGrafBW1
                     yp = ys + CType(mPonte.SolDx, ClsPareteBase).materiali(j).Spess * mScala
                     mt = New SolidBrush(nd.mat(j, nd.N + i).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                     ys = yp
                 Next
                 'connessione
@@ -287,6 +300,7 @@ Public Class ClsGrafBW1
                     yp = ys + nd.mat(nd.M, 0).Spess * mScala
                     mt = New SolidBrush(nd.mat(nd.M, nd.N + i).Colore)
                     DisegnaMat(g, bCol, mt, xp, xs, ys, yp)
+                    mt.Dispose()
                 End If
                 xp = xs
             End If
@@ -427,6 +441,7 @@ Public Class ClsGrafBW1
         xp = x0 + wPix : xs = xp
         yp = y0 - hPix + SpM1 * mScala : ys = y0 - (mPonte.ParInf.Lungh + SpMm) * mScala
         g.DrawLine(pn, xp, yp, xs, ys)
+        pn.Dispose() : penR.Dispose() : penB.Dispose()
 
     End Sub
 
@@ -500,6 +515,7 @@ Public Class ClsGrafBW1
             g.DrawString((i + nd.Nadd1 + 1).ToString, fn, Brushes.Black, (xp + xs) / 2 - fn.Size / 2, ys)
             xp = xs
         Next
+        fn.Dispose()
         nd = Nothing
         ScriviNumStrutt(g)
         ScriviNumAmb(g, 20)
@@ -662,6 +678,7 @@ Public Class ClsGrafBW1
                     g.DrawString("A", fn, col, xp, yp)
             End Select
         Next
+        fn.Dispose()
     End Sub
 
     ''' <summary>
@@ -694,6 +711,7 @@ Public Class ClsGrafBW1
             End Select
             g.DrawString((i + 1).ToString, fn, col, xp, yp)
         Next
+        fn.Dispose()
     End Sub
 
     ''' <summary>
@@ -772,6 +790,7 @@ Public Class ClsGrafBW1
         nd = Nothing
         Dim pn As New Pen(Color.Black, 3)
         g.DrawRectangle(pn, xp, yp, xs - xp, ys - yp)
+        pn.Dispose() : g.Dispose()
     End Sub
 
     ''' <summary>

@@ -22,6 +22,7 @@ Public Class ClsGrafGF
       End Select
       g.DrawString((i + 1).ToString, f, p, x, y)
     Next i
+    f.Dispose()
 
   End Sub
 
@@ -84,6 +85,9 @@ Public Class ClsGrafGF
     y2 = y0
 
     g.DrawLine(penInt, x1, y1, x2, y2)
+    pen.Dispose()
+    penDef.Dispose()
+    penInt.Dispose()
   End Sub
 
   Protected Overrides Sub DisegnaLineeFlusso(ByRef g As System.Drawing.Graphics)
@@ -123,6 +127,7 @@ Public Class ClsGrafGF
       y1 = ny(2)
       sb = New SolidBrush(Color.SandyBrown)
       g.FillRectangle(sb, x1, y1, x2, hPix)
+      sb.Dispose()
     End If
 
     x1 = nx(1)
@@ -134,6 +139,7 @@ Public Class ClsGrafGF
       x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
       sb = New SolidBrush(CType(mPonte.ParInf, ClsPareteBase).materiali(i).Colore)
       DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+      sb.Dispose()
       x1 = x2
     Next
     y2 = y1
@@ -149,6 +155,7 @@ Public Class ClsGrafGF
         x2 = nx(0)
         sb = New SolidBrush(CType(.mat(.M + .Madd + j, .N + .Nadd + .Nadd1 - 1), ClsMateriale).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
         x1 = x2
         'est-ingr
         For i As Integer = .Nadd1 - 2 To 0 Step -1
@@ -157,6 +164,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + .Madd + j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'interni
@@ -164,6 +172,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + .Madd + j, i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         y2 = y1
@@ -177,11 +186,13 @@ Public Class ClsGrafGF
         x2 = nx(0)
         sb = New SolidBrush(CType(.mat(j, .N + .Nadd + .Nadd1 - 1), ClsMateriale).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
         x1 = x2
         For i As Integer = .Nadd1 - 2 To 0 Step -1
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'INTERNI
@@ -189,6 +200,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(.mat(j, i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'Intermedi
@@ -196,12 +208,14 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + i).Spess * mScala
           sb = New SolidBrush(.mat(j, .N + i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'parete SX
         x2 = nx(4)
         sb = New SolidBrush(CType(mPonte.SolDx, ClsPareteBase).materiali(j).Colore)
         DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+        sb.Dispose()
 
         y2 = y1
       Next j
@@ -215,6 +229,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + .Nadd + i).Spess * mScala
           sb = New SolidBrush(CType(.mat(.M + j, .N + .Nadd + i), ClsMateriale).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
         'INTERNO
@@ -222,6 +237,7 @@ Public Class ClsGrafGF
           x2 = x1 + CType(mPonte.ParInf, ClsPareteBase).materiali(i).Spess * mScala
           sb = New SolidBrush(.mat(.M + j, i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
 
@@ -230,6 +246,7 @@ Public Class ClsGrafGF
           x2 = x1 + .mat(0, .N + i).Spess * mScala
           sb = New SolidBrush(.mat(.M + j, .N + i).Colore)
           DisegnaMat(g, bCol, sb, x1, x2, y2, y1)
+          sb.Dispose()
           x1 = x2
         Next i
 
@@ -337,6 +354,8 @@ Public Class ClsGrafGF
     p = New Pen(Color.Black, 3)
 
     gr.DrawRectangle(p, x1, y1, x2 - x1, y2 - y1)
+    p.Dispose()
+    gr.Dispose()
   End Sub
 
   Public Overrides Function PuntoToInd(p As System.Drawing.Point) As Integer()
@@ -525,6 +544,7 @@ Public Class ClsGrafGF
 
 
     End With
+    f.Dispose()
     'Aggiunge numeri ambiente
     ScriviNumAmb(g, 20)
     'numeri campata
@@ -581,6 +601,7 @@ Public Class ClsGrafGF
     xx = nx(2)
     yy = y0 - hPix
     g.DrawString("B", f, p, xx, yy)
+    f.Dispose()
   End Sub
 
   Protected Overrides Sub ScriviNumAmb(ByRef g As Graphics, AltFont As Integer)
@@ -609,6 +630,7 @@ Public Class ClsGrafGF
     End If
 
     g.DrawString("2", f, p, x, y)
+    f.Dispose()
   End Sub
 
   Protected Overrides Sub CalcDim(bDef As Byte)

@@ -39,6 +39,7 @@ Public Class ClsGrafT
             s = (i + 1).ToString
             g.DrawString(s, sFont, sBrush, xx, yy)
         Next
+        sFont.Dispose()
     End Sub
     Public Sub New(ByRef po As ClsPonte)
         MyBase.New(po)
@@ -66,6 +67,7 @@ Public Class ClsGrafT
             sBrush = New SolidBrush(mPonte.ParInf.materiali(i).Colore)
 
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
 
             x1 = x2
         Next
@@ -86,6 +88,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, mPonte.nodo.N + mPonte.nodo.Nadd + i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   inferiore 
@@ -95,6 +98,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   soletta interna
@@ -104,19 +108,21 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(mPonte.nodo.M + j, mPonte.nodo.N + i).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
         Next
 
         '	SOLETTA DESTRA
         For i As Integer = 0 To mPonte.SolDx.materiali.Count - 1
             y2 = y1
-            y1 = y2 + mScala * mPonte.SolSx.materiali(i).Spess
+            y1 = y2 + mScala * mPonte.SolDx.materiali(i).Spess
             x1 = x0
             x2 = x1 + mScala * mPonte.SolSx.Lungh
 
             '   soletta interna
             sBrush = New SolidBrush(mPonte.SolSx.materiali(i).Colore)
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
             '   ambiente ausiliario
             For k As Integer = mPonte.nodo.Nadd1 - 1 To 0 Step -1
                 x1 = x2
@@ -124,6 +130,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + mPonte.nodo.Nadd + k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
 
             '   nodo orizzontale 
@@ -134,6 +141,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
             '   - rettangolo
             For k As Integer = 0 To mPonte.nodo.Nadd - 1
@@ -142,6 +150,7 @@ Public Class ClsGrafT
 
                 sBrush = New SolidBrush(mPonte.nodo.mat(i, mPonte.nodo.N + k).Colore)
                 DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+                sBrush.Dispose()
             Next
             '   - triangolo rettangolo verticale
             x1 = x2
@@ -150,6 +159,7 @@ Public Class ClsGrafT
             x2 = x0 + wPix
             sBrush = New SolidBrush(mPonte.SolDx.materiali(i).Colore)
             DisegnaMat(g, bCol, sBrush, x1, x2, y2, y1)
+            sBrush.Dispose()
         Next
 
         CompletaGraf(bCol, g)
@@ -239,6 +249,8 @@ Public Class ClsGrafT
             Dim p As Pen = New Pen(Color.Black, 3)
 
             g.DrawRectangle(p, x1, y1, x2 - x1, y2 - y1)
+            p.Dispose()
+            g.Dispose()
         End With
     End Sub
     Protected Overrides Sub DisegnaLineeFlusso(ByRef g As System.Drawing.Graphics)
@@ -364,6 +376,7 @@ Public Class ClsGrafT
                 g.DrawString((i + .Nadd1 + 1).ToString, grSt, Brushes.Black, (xx + x2) / 2 - grSt.Size / 2, yy)
                 xx = x2
             Next
+            grSt.Dispose()
         End With
 
         ' The zone and structure numbers are drawn after the layer numbers, so they lie on top.
@@ -459,6 +472,7 @@ Public Class ClsGrafT
                     g.DrawString("B", f, sBrush, x, y)
             End Select
         Next
+        f.Dispose()
     End Sub
     Protected Overrides Sub ScriviNumAmb(ByRef g As System.Drawing.Graphics, ByVal AltFont As Integer)
         Dim xx, yy As Single
@@ -496,6 +510,7 @@ Public Class ClsGrafT
             g.DrawString(s, sFont, sBrush, xx, yy)
 
         Next
+        sFont.Dispose()
     End Sub
     Protected Overrides Sub DisegnaEstInt(ByRef g As System.Drawing.Graphics)
         Dim p As Pen
@@ -517,6 +532,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
@@ -547,6 +563,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -568,6 +585,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -580,6 +598,7 @@ Public Class ClsGrafT
             x2 = nx(2)
             y1 = y0
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -590,6 +609,7 @@ Public Class ClsGrafT
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x1 = x2
@@ -602,6 +622,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = ny(1)
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -612,6 +633,7 @@ Public Class ClsGrafT
             x2 = x1
             y1 = y0 - hPix
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
             x2 = x0 + wPix
@@ -624,12 +646,14 @@ Public Class ClsGrafT
             x2 = x0 + wPix
             y1 = y0
             y2 = y0
+            p.Dispose()
             p = New Pen(Color.Blue, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
             x2 = nx(1)
             y1 = ny(0) - ny(1) + ny(2)
             y2 = y1
+            p.Dispose()
             p = New Pen(Color.Red, 2)
             g.DrawLine(p, x1, y1, x2, y2)
 
@@ -640,6 +664,7 @@ Public Class ClsGrafT
             g.DrawLine(p, x1, y1, x2, y2)
         End If
 
+        p.Dispose()
         ' The orange edges are drawn in every case, after the coloured ones, so they lie on top of
         ' them.
         p = New Pen(Color.Orange, 2)
@@ -659,6 +684,7 @@ Public Class ClsGrafT
         y1 = y0 - hPix
         y2 = y1
         g.DrawLine(p, x1, y1, x2, y2)
+        p.Dispose()
     End Sub
     Public Overrides Function PuntoToInd(ByVal p As System.Drawing.Point) As Integer()
         Dim k1 As Double() = CoordGrafToFis(p)
@@ -699,7 +725,7 @@ Public Class ClsGrafT
                     ii = mPonte.nodo.Nadd1 + mPonte.nodo.N + 1
                     While k1(0) > sp1
                         ii = ii + 1
-                        sp1 = sp1 + mPonte.nodo.mat(0, ii - mPonte.nodo.Nadd1 - mPonte.nodo.N - 1).Spess
+                        sp1 = sp1 + mPonte.nodo.mat(0, ii - mPonte.nodo.Nadd1 - 1).Spess
                     End While
                 End If
 

@@ -74,7 +74,8 @@ Public Class PontiTests
     ''' Every thumbnail of each category in FrmNuovoPonte adds its bridge; each gets the structure as
     ''' FrmDefPonte.5 assigns it (horizontal row, then the other row; BW2 shows only the second).
     ''' As BtnCalc, ValidaMat is asked and the cell it points at is given a material until it passes;
-    ''' then the bridge is calculated: the flow goes from inside to outside and Psi is finite.
+    ''' then the bridge is calculated: the flow goes from inside to outside, Psi is finite and each
+    ''' node of the mesh lies at a point of its own.
     ''' ValidaMat of A and W does not look at those cells (A's junction and added bands, W's rows and
     ''' side columns), so they are drawn here as the user draws them in FrmDefPonte; left empty, A's
     ''' solver meets a zero pivot and W's mesh is shorter than DefDeltaElFin fills. A starts with
@@ -152,6 +153,8 @@ Public Class PontiTests
                     Assert.True(pon.FlussoInt > 0 AndAlso pon.FlussoEst > 0, cat & i)
                     Assert.InRange(pon.FlussoEst / pon.FlussoInt, 0.99, 1.01)
                     Assert.False(Double.IsNaN(pon.PsiInt) OrElse Double.IsInfinity(pon.PsiInt), cat & i)
+                    Dim punti = Enumerable.Range(0, pon.Nmat).Select(Function(k) String.Join(";", pon.IndToCoord(k)))
+                    Assert.Equal(pon.Nmat, punti.Distinct.Count)
                 End If
             Next
         Next
@@ -160,7 +163,8 @@ Public Class PontiTests
 
     ''' <summary>
     ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
-    ''' drawing the highlighted cell fills the gap.
+    ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
+    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -174,10 +178,23 @@ Public Class PontiTests
         Dim err() As Integer = pon.ValidaMat
         pon.Mtrl(err(1), err(2)) = New ClsMateriale With {.Descr = "Muratura", .Lambda = 0.5, .Mu = 10}
         Assert.Equal(0.5, pon.ParSup.materiali(0).Lambda)
+
+        Dim pp As New Iris5.ClsPontePP(1)
+        For k As Integer = 1 To 20
+            err = pp.ValidaMat
+            If err(1) = -1 Then Exit For
+            pp.Mtrl(err(1), err(2)) = New ClsMateriale With {.Descr = "Muratura", .Lambda = 0.5, .Mu = 10}
+        Next
+        pp.DivStrato(2, 2)
+        pp.SolDx.materiali(1).Lambda = 0
+        Assert.Equal({-1, 2, 3}, pp.ValidaMat)
+        Rispondi("", Sub() pp.ElimStrato(2, 3))
+        Assert.Equal(1, pp.SolDx.materiali.Count)
+        Assert.Equal({-1, -1, -1}, pp.ValidaMat)
     End Sub
 
     ''' <summary>
-    ''' M5: PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
+    ''' PROG\validazione.iris opened by modIO.ApriProg as the menu opens it; FrmVal finds case 1
     ''' within the standard's 0.1 K. The solver runs at a fixed mesh (mNfix 40): on this case the
     ''' imposed 20/0 °C corner keeps the total flow from settling, so Calcola refines on.
     ''' </summary>
@@ -201,7 +218,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' P4: a calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
+    ''' A calculated bridge saved to the user archive (zenvozoU.db) by SalvaArch and reopened by
     ''' ApriPonte, as FrmApriPonte adds it back, is the same bridge.
     ''' </summary>
     <Fact>
@@ -233,7 +250,7 @@ Public Class PontiTests
     End Sub
 
     ''' <summary>
-    ''' T7: FrmRis shows every tab of a calculated corner, FrmCalcPsi opened from it its flow and L2D, and the zip of "Esporta XML" (ModXml.CreaZip)
+    ''' FrmRis shows every tab of a calculated corner, FrmCalcPsi opened from it its flow and L2D, and the zip of "Esporta XML" (ModXml.CreaZip)
     ''' holds the two maps and the XML with its type and external Psi with a dot separator.
     ''' </summary>
     <Fact>
@@ -341,6 +358,7 @@ Public Class PontiTests
     ''' Duplica on the first row appends its copy to the list and the tree; Giù then moves the first
     ''' bridge, calculated, to second place and Su the third one back to second: the list, the grid and
     ''' the tree nodes of FrmMainIris (texts and Tags 1..4) follow, and the moved bridge keeps its Psi.
+    ''' Elimina on the last row leaves nothing for Su to move, and a copied wall keeps its length.
     ''' </summary>
     <Fact>
     Public Sub DuplicaESposta()
@@ -371,13 +389,31 @@ Public Class PontiTests
         Assert.Equal({"0.000", "0.000", psi, "0.000"}, grd.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
         Assert.Equal(attesi, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) n.Text))
         Assert.Equal({1, 2, 3, 4}, nodi.Cast(Of Windows.Forms.TreeNode).Select(Function(n) CInt(n.Tag)))
+
+        ' Elimina on the last row, answered Sì, then Su: nothing is left selected to move.
+        Dim si As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler si.Tick, Sub()
+                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                    If f.GetType.Name = "MessageBoxForm" Then f.DialogResult = Windows.Forms.DialogResult.Yes
+                                Next
+                            End Sub
+        si.Start()
+        clic.Invoke(frm, {grd, New Windows.Forms.DataGridViewCellEventArgs(8, 3)})
+        si.Stop()
+        t.GetMethod("BtnSu_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
+        Assert.Equal({"Due", "Tre", "Uno"}, Prog.ponti.Select(Function(p) p.descr))
+
+        Dim spessa As Iris5.ClsPareteIris = Parete()
+        spessa.materiali(0).Spess = 0.45
+        spessa.CalcTot()
+        Assert.Equal(spessa.Lungh, spessa.Clone.Lungh, 6)
         Prog.ponti.Clear()
         carica.Invoke(main, Nothing)
         frm.Dispose()
     End Sub
 
     ''' <summary>
-    ''' T4: two bridges added one after the other with "Aggiungi nuovo", each by its category and
+    ''' Two bridges added one after the other with "Aggiungi nuovo", each by its category and
     ''' first thumbnail in FrmNuovoPonte, are both in the project, and each dialog leaves the main
     ''' window enabled.
     ''' </summary>
