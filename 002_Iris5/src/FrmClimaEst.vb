@@ -134,7 +134,6 @@ Public Class FrmClimaEst
             sigleConf.Add(Datar("siglaConf").ToString)
         End While
         Datar.Close()
-        If ss.Length > 0 Then ss = ss.Substring(0, ss.Length - 1)
         ' The confProv query above reuses the @sigla parameter added for the comuni query, so
         ' clearing must come only after it has run.
         Cmd.Parameters.Clear()
@@ -144,6 +143,7 @@ Public Class FrmClimaEst
             Cmd.Parameters.AddWithValue("@p" & Cmd.Parameters.Count.ToString, siglaConf)
         Next
         If ss.Length > 0 Then
+            ss = ss.Substring(0, ss.Length - 1)
             Cmd.CommandText = "SELECT sigla, prov FROM prov WHERE sigla IN ( " + ss + " ) " +
                               "ORDER BY sigla"
             Datar = Cmd.ExecuteReader

@@ -1386,16 +1386,15 @@ Module modIO
 
         End With
         Catch
-            cnn.Close()
-            cnn.Dispose()
             FrmMainIris.prbCalc.Visible = False
             FrmMainIris.lblIDpon.Visible = False
             Application.UseWaitCursor = False
             Throw
+        Finally
+            cnn.Close()
+            cnn.Dispose()
         End Try
 
-        cnn.Close()
-        cnn.Dispose()
         Try
             ' Once the target is deleted, the temp file is the only complete copy. Both failure
             ' branches below copy it to another name.
