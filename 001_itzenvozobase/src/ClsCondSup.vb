@@ -36,6 +36,7 @@ Public Class ClsCondSup
         End Get
         Set(ByVal Value As Double)
             mTint = Value
+            Call calcTint()
             Call calcFattTemp(1)
         End Set
     End Property

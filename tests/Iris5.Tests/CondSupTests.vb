@@ -67,6 +67,16 @@ Public Class CondSupTests
     End Sub
 
     <Fact>
+    Public Sub TintCambiataConTintCostante()
+        ' With the method already on constant Tint, a new Tint reaches every month and the pressures.
+        Dim cs As New ClsCondSup(ClimaMilano())
+        cs.TipoCalcSup = 1
+        cs.Tint = 22
+        Assert.Equal(22.0, cs.Ti(7))
+        Assert.Equal(0.65 * ZenvozoUtil.PressSat(22, 0), cs.Press(1), 6)
+    End Sub
+
+    <Fact>
     Public Sub RicambioEProduzione()
         ' 0.25 kg/h into 300 m³ at 0.5 vol/h: about 220 Pa of excess; October, with the highest
         ' outdoor pressure of the heating season, becomes the critical month.
