@@ -771,7 +771,7 @@ Public Class ClsFinestra
         Dim cmd As New OleDbCommand("", cnn)
         ' OleDb binds parameters by position, not by name, so the AddWithValue calls below must
         ' stay in the same order as this VALUES list.
-        cmd.CommandText = "INSERT INTO finestre (ID, Descr, Area, Ff, U, Eps, TipoDato, IndSpess, IndEps, IndGas, IndQ, Tipo, opa, Lw, Hw, Lg, Hg, Hg2) VALUES (@ID, @descr, @area, @Ff, @U, @eps, @tipoDato, @indSpess, @indEps, @indGas, @indQ, @tipo, @opa, @Lw, @Hw, @Lg, @Hg, @Hg2)"
+        cmd.CommandText = "INSERT INTO finestre (ID, Descr, Area, Ff, U, Eps, TipoDato, IndSpess, IndEps, IndGas, IndQ, Q, Tipo, opa, Lw, Hw, Lg, Hg, Hg2) VALUES (@ID, @descr, @area, @Ff, @U, @eps, @tipoDato, @indSpess, @indEps, @indGas, @indQ, @Q, @tipo, @opa, @Lw, @Hw, @Lg, @Hg, @Hg2)"
         With cmd.Parameters
             .AddWithValue("@ID", ID)
             .AddWithValue("@descr", If(Descr, ""))
@@ -784,6 +784,7 @@ Public Class ClsFinestra
             .AddWithValue("@indEps", Trasp.IndEps)
             .AddWithValue("@indGas", Trasp.IndGas)
             .AddWithValue("@indQ", IndQ)
+            .AddWithValue("@Q", mQ)
             .AddWithValue("@tipo", Tipo)
             .AddWithValue("@opa", BOpa)
             .AddWithValue("@Lw", Lw)
@@ -872,6 +873,10 @@ Public Class ClsFinestra
         End Try
         cmd.CommandText = String.Format("UPDATE finestre SET tipo={0},opa={1},Lw={2},Hw={3},Lg={4},Hg={5},Hg2={6} WHERE ID={7}", Tipo, BOpa, VirgPunto(Lw.ToString), VirgPunto(Hw.ToString), VirgPunto(Lg.ToString), VirgPunto(Hg.ToString), VirgPunto(Hg2.ToString), ID)
         cmd.ExecuteNonQuery()
+        Try
+            cmd.CommandText = "UPDATE finestre SET Q=@Q WHERE ID=@ID" : cmd.Parameters.AddWithValue("@Q", mQ) : cmd.Parameters.AddWithValue("@ID", ID) : cmd.ExecuteNonQuery()
+        Catch
+        End Try
 
         Telaio.Salva(cnn, ID)
         If BOpa < 2 Then Trasp.Salva(cnn, ID) : GiuntoTrasp.Salva(cnn, ID, 1, "finGiunti")

@@ -91,4 +91,26 @@ Public Class FinestraTests
         Assert.Equal(0.6 * 0.9 * 0.8 * 1.8, Asol(1), 6)
         Assert.Equal(Uw, copia.U, 6)
     End Sub
+
+    <Fact>
+    Public Sub QSalvatoERiaperto()
+        ' An explicit Q comes back from the archive, saved through either connection.
+        ZenvozoIO.ImpostaDB()
+        Dim archivio As String = IO.Path.Combine(IO.Path.GetTempPath(), "finQ" & Guid.NewGuid.ToString("N") & ".db")
+        Dim fin As ClsFinestra = Finestra()
+        fin.Q = 3
+        Using cnn As New SQLiteConnection("Data Source=" & archivio)
+            cnn.Open()
+            fin.Salva(cnn, 1)
+        End Using
+        Using cnn As New OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, archivio))
+            cnn.Open()
+            fin.Salva(cnn, 2)
+            For Each id As Integer In {1, 2}
+                Dim copia As New ClsFinestra(New ClsClimaOra(45, 9.39))
+                copia.Apri(cnn, id)
+                Assert.Equal(3.0, copia.Q)
+            Next
+        End Using
+    End Sub
 End Class
