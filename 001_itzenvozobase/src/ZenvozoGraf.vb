@@ -295,15 +295,15 @@ Public NotInheritable Class ZenvozoGraf
 
                         g.DrawRectangle(Pens.Black, xStart, yStart, xSpessore, yLung)
                         yStart += yLung
-                    ' Layers are stacked upward from H - bSopra instead of downward from bSopra.
+                    ' Layers are stacked upward from H - bSotto instead of downward from bSopra.
                     Case -1
                         'sotto-sopra
                         If mat.bUte = 1 Then
-                            g.FillRectangle(hatchBrush, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                            g.FillRectangle(hatchBrush, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         Else
-                            g.FillRectangle(brushMateriale, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                            g.FillRectangle(brushMateriale, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         End If
-                        g.DrawRectangle(Pens.Black, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                        g.DrawRectangle(Pens.Black, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         yStart += yLung
                     Case Else
                         'dx-sx
@@ -371,7 +371,7 @@ Public NotInheritable Class ZenvozoGraf
                             g.DrawString(i.ToString, font, Brushes.Black, L - bDx, yStart + yLung / 2 - font.Size)
                             yStart += yLung
                         Case -1
-                            g.DrawString(i.ToString, font, Brushes.Black, L - bDx, H - bSopra - yStart - yLung / 2 - font.Size / 2)
+                            g.DrawString(i.ToString, font, Brushes.Black, L - bDx, H - bSotto + bSopra - yStart - yLung / 2 - font.Size / 2)
                             yStart += yLung
                         Case Else
                             g.DrawString(i.ToString, font, Brushes.Black, xStart + xSpessore / 2 - font.Size / 2, H - bSotto - font.Size)

@@ -35,6 +35,16 @@ Public Class PareteTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_StratoDalBassoNellaCornice()
+        ' One layer fills the frame alike stacked from the bottom (-1) or from the top (0).
+        Dim par As New ClsPareteTermica, f1 = IO.Path.GetTempFileName(), f2 = IO.Path.GetTempFileName()
+        par.materiali.Add(New ClsMateriale With {.cat = "MUR", .Spess = 0.3})
+        ZenvozoGraf.Grafico(Nothing, par, 20, 30, 25, 10, 0, f1, 300, 200, -1)
+        ZenvozoGraf.Grafico(Nothing, par, 20, 30, 25, 10, 0, f2, 300, 200, 0)
+        Assert.Equal(IO.File.ReadAllBytes(f2), IO.File.ReadAllBytes(f1))
+    End Sub
+
+    <Fact>
     Public Sub Materiale_SalvatoInArchivioERiapertoUguale()
         Using cnn = Connessione()
             ZenvozoIO.CreaTabMateriali(cnn)
