@@ -324,7 +324,7 @@ Public NotInheritable Class ZenvozoGraf
             Next
 
             If bNumeri = 1 Then
-                ScriviGraf(g, par, bSx, bDx, bSopra, bSotto, L, H)
+                ScriviGraf(g, par, bSx, bDx, bSopra, bSotto, L, H, nOrient)
             End If
 
             g.Flush()
@@ -339,15 +339,16 @@ Public NotInheritable Class ZenvozoGraf
         End If
     End Sub
 
-    Public Shared Sub ScriviGraf(ByRef g As Graphics, ByRef par As ClsPareteBase, bSx As Single, bDx As Single, bSopra As Single, bSotto As Single, L As Single, H As Single)
+    Public Shared Sub ScriviGraf(ByRef g As Graphics, ByRef par As ClsPareteBase, bSx As Single, bDx As Single, bSopra As Single, bSotto As Single, L As Single, H As Single, Optional orient As Integer = 100)
         Dim xSpessore As Single, yLung As Single
         Dim xStart As Single, yStart As Single
         Dim font As New Font("MS Sans Serif", 10)
 
         Dim mater As Collection(Of ClsMateriale) = par.materiali
         If mater.Any Then
-            ' This reads par.Orient directly, without the override that Grafico accepts.
-            If par.Orient > 0 Then
+            ' 100 means take the orientation from par, as in Grafico.
+            If orient = 100 Then orient = par.Orient
+            If orient > 0 Then
                 xStart = bSx
                 yStart = bSopra
                 yLung = H - bSopra - bSotto
@@ -360,13 +361,13 @@ Public NotInheritable Class ZenvozoGraf
             ' Labels are 1-based and follow the order of par.materiali, centred on each layer.
             For i As Integer = 1 To mater.Count
                 With mater(i - 1)
-                    If par.Orient > 0 Then
+                    If orient > 0 Then
                         xSpessore = .Spess * (L - bSx - bDx) / par.Spess
                     Else
                         yLung = .Spess * (H - bSopra - bSotto) / par.Spess
                     End If
 
-                    Select Case par.Orient
+                    Select Case orient
                         Case -2, 0
                             g.DrawString(i.ToString, font, Brushes.Black, L - bDx, yStart + yLung / 2 - font.Size)
                             yStart += yLung

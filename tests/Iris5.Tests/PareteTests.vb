@@ -45,6 +45,17 @@ Public Class PareteTests
     End Sub
 
     <Fact>
+    Public Sub Grafico_NumeriNellOrientamentoDisegnato()
+        ' Numbered layers of a wall stored side by side, drawn top-down by the override, as those of a wall stored top-down.
+        Dim par = Parete(), f1 = IO.Path.GetTempFileName(), f2 = IO.Path.GetTempFileName()
+        par.Orient = 1
+        ZenvozoGraf.Grafico(Nothing, par, 20, 30, 25, 10, 1, f1, 300, 200, 0)
+        par.Orient = 0
+        ZenvozoGraf.Grafico(Nothing, par, 20, 30, 25, 10, 1, f2, 300, 200)
+        Assert.Equal(IO.File.ReadAllBytes(f2), IO.File.ReadAllBytes(f1))
+    End Sub
+
+    <Fact>
     Public Sub Materiale_SalvatoInArchivioERiapertoUguale()
         Using cnn = Connessione()
             ZenvozoIO.CreaTabMateriali(cnn)
