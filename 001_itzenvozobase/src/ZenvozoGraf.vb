@@ -204,6 +204,9 @@ Public NotInheritable Class ZenvozoGraf
         graphic.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         graphic.DrawImage(Img, 0, 0, w1, h1)
         resizedImage.Save(sNewFoto, System.Drawing.Imaging.ImageFormat.Jpeg)
+        graphic.Dispose()
+        resizedImage.Dispose()
+        Img.Dispose()
         Return sNewFoto
     End Function
 
