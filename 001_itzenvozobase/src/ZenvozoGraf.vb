@@ -48,10 +48,10 @@ Public NotInheritable Class ZenvozoGraf
             .TitleAlignment = StringAlignment.Far
             .TextOrientation = CType(-2, TextOrientation)
             .IntervalType = Charting.DateTimeIntervalType.Number
-            ' The step is the power of ten just below valMax, and the limits are rounded outward
-            ' to it. For valMin -20 and valMax 350: log10 is 2.54, so the step is 100 and the axis
-            ' runs from -100 to 400.
-            .Interval = CDbl(10 ^ (Math.Floor(Math.Log10(valMax))))
+            ' The step is the power of ten just below valMax (below -valMin when valMax is not above
+            ' zero, 1 when both are zero), and the limits are rounded outward to it. For valMin -20
+            ' and valMax 350: log10 is 2.54, so the step is 100 and the axis runs from -100 to 400.
+            .Interval = CDbl(10 ^ (Math.Floor(Math.Log10(If(valMax > 0, valMax, If(valMin < 0, -valMin, 1))))))
             .Minimum = (Math.Floor(valMin / .Interval)) * .Interval
             .Maximum = (Math.Ceiling(valMax / .Interval)) * .Interval
             .MajorGrid.LineColor = Color.Gray
