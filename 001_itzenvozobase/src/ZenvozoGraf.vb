@@ -48,10 +48,10 @@ Public NotInheritable Class ZenvozoGraf
             .TitleAlignment = StringAlignment.Far
             .TextOrientation = CType(-2, TextOrientation)
             .IntervalType = Charting.DateTimeIntervalType.Number
-            ' The step is the power of ten just below valMax, and the limits are rounded outward
-            ' to it. For valMin -20 and valMax 350: log10 is 2.54, so the step is 100 and the axis
-            ' runs from -100 to 400.
-            .Interval = CDbl(10 ^ (Math.Floor(Math.Log10(valMax))))
+            ' The step is the power of ten just below valMax (below -valMin when valMax is not above
+            ' zero, 1 when both are zero), and the limits are rounded outward to it. For valMin -20
+            ' and valMax 350: log10 is 2.54, so the step is 100 and the axis runs from -100 to 400.
+            .Interval = CDbl(10 ^ (Math.Floor(Math.Log10(If(valMax > 0, valMax, If(valMin < 0, -valMin, 1))))))
             .Minimum = (Math.Floor(valMin / .Interval)) * .Interval
             .Maximum = (Math.Ceiling(valMax / .Interval)) * .Interval
             .MajorGrid.LineColor = Color.Gray
@@ -204,6 +204,9 @@ Public NotInheritable Class ZenvozoGraf
         graphic.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         graphic.DrawImage(Img, 0, 0, w1, h1)
         resizedImage.Save(sNewFoto, System.Drawing.Imaging.ImageFormat.Jpeg)
+        graphic.Dispose()
+        resizedImage.Dispose()
+        Img.Dispose()
         Return sNewFoto
     End Function
 
@@ -295,15 +298,15 @@ Public NotInheritable Class ZenvozoGraf
 
                         g.DrawRectangle(Pens.Black, xStart, yStart, xSpessore, yLung)
                         yStart += yLung
-                    ' Layers are stacked upward from H - bSopra instead of downward from bSopra.
+                    ' Layers are stacked upward from H - bSotto instead of downward from bSopra.
                     Case -1
                         'sotto-sopra
                         If mat.bUte = 1 Then
-                            g.FillRectangle(hatchBrush, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                            g.FillRectangle(hatchBrush, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         Else
-                            g.FillRectangle(brushMateriale, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                            g.FillRectangle(brushMateriale, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         End If
-                        g.DrawRectangle(Pens.Black, xStart, H - bSopra - yStart - yLung, xSpessore, yLung)
+                        g.DrawRectangle(Pens.Black, xStart, H - bSotto + bSopra - yStart - yLung, xSpessore, yLung)
                         yStart += yLung
                     Case Else
                         'dx-sx
@@ -324,7 +327,7 @@ Public NotInheritable Class ZenvozoGraf
             Next
 
             If bNumeri = 1 Then
-                ScriviGraf(g, par, bSx, bDx, bSopra, bSotto, L, H)
+                ScriviGraf(g, par, bSx, bDx, bSopra, bSotto, L, H, nOrient)
             End If
 
             g.Flush()
@@ -339,15 +342,16 @@ Public NotInheritable Class ZenvozoGraf
         End If
     End Sub
 
-    Public Shared Sub ScriviGraf(ByRef g As Graphics, ByRef par As ClsPareteBase, bSx As Single, bDx As Single, bSopra As Single, bSotto As Single, L As Single, H As Single)
+    Public Shared Sub ScriviGraf(ByRef g As Graphics, ByRef par As ClsPareteBase, bSx As Single, bDx As Single, bSopra As Single, bSotto As Single, L As Single, H As Single, Optional orient As Integer = 100)
         Dim xSpessore As Single, yLung As Single
         Dim xStart As Single, yStart As Single
         Dim font As New Font("MS Sans Serif", 10)
 
         Dim mater As Collection(Of ClsMateriale) = par.materiali
         If mater.Any Then
-            ' This reads par.Orient directly, without the override that Grafico accepts.
-            If par.Orient > 0 Then
+            ' 100 means take the orientation from par, as in Grafico.
+            If orient = 100 Then orient = par.Orient
+            If orient > 0 Then
                 xStart = bSx
                 yStart = bSopra
                 yLung = H - bSopra - bSotto
@@ -360,18 +364,18 @@ Public NotInheritable Class ZenvozoGraf
             ' Labels are 1-based and follow the order of par.materiali, centred on each layer.
             For i As Integer = 1 To mater.Count
                 With mater(i - 1)
-                    If par.Orient > 0 Then
+                    If orient > 0 Then
                         xSpessore = .Spess * (L - bSx - bDx) / par.Spess
                     Else
                         yLung = .Spess * (H - bSopra - bSotto) / par.Spess
                     End If
 
-                    Select Case par.Orient
+                    Select Case orient
                         Case -2, 0
                             g.DrawString(i.ToString, font, Brushes.Black, L - bDx, yStart + yLung / 2 - font.Size)
                             yStart += yLung
                         Case -1
-                            g.DrawString(i.ToString, font, Brushes.Black, L - bDx, H - bSopra - yStart - yLung / 2 - font.Size / 2)
+                            g.DrawString(i.ToString, font, Brushes.Black, L - bDx, H - bSotto + bSopra - yStart - yLung / 2 - font.Size / 2)
                             yStart += yLung
                         Case Else
                             g.DrawString(i.ToString, font, Brushes.Black, xStart + xSpessore / 2 - font.Size / 2, H - bSotto - font.Size)
