@@ -641,7 +641,7 @@ Public Class ClsPonteB
                         Me.nodo.mat(indVert - 1 - Me.nodo.Madd1, Me.nodo.Nadd1 + Me.nodo.N + Me.nodo.Nadd - 1 - indOrizz).Annulla()
                     Case Me.nodo.Nadd1 To Me.nodo.Nadd1 + Me.nodo.N - 1
                         If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) = DialogResult.No Then Exit Sub
-                        For i As Integer = indVert - Me.nodo.Madd1 To Me.nodo.M + Me.nodo.Madd - 2
+                        For i As Integer = indVert - Me.nodo.Madd1 - 1 To Me.nodo.M + Me.nodo.Madd - 2
                             For j As Integer = 0 To Me.nodo.N + Me.nodo.Nadd + Me.nodo.Nadd1 - 1
                                 Me.nodo.mat(i, j) = Me.nodo.mat(i + 1, j).Clone
                             Next

@@ -639,7 +639,7 @@ Public Class ClsPonteBW1
                         nodo.mat(indVert - 1 - nodo.Madd1, nodo.Nadd1 + nodo.N + nodo.Nadd - 1 - indOrizz).Annulla()
                     Case nodo.Nadd1 To nodo.Nadd1 + nodo.N - 1
                         If MessageBox.Show("Eliminare l'intera riga?", "Elimina", MessageBoxButtons.YesNo) = DialogResult.No Then Exit Sub
-                        For i1 = indVert - nodo.Madd1 To nodo.M + nodo.Madd - 2
+                        For i1 = indVert - nodo.Madd1 - 1 To nodo.M + nodo.Madd - 2
                             For i2 = 0 To nodo.N + nodo.Nadd + nodo.Nadd1 - 1
                                 nodo.mat(i1, i2) = nodo.mat(i1 + 1, i2).Clone
                             Next

@@ -164,7 +164,8 @@ Public Class PontiTests
     ''' <summary>
     ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
     ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
-    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again.
+    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
+    ''' on the first of two added rows of B and BW1 takes that row away.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -191,6 +192,14 @@ Public Class PontiTests
         Rispondi("", Sub() pp.ElimStrato(2, 3))
         Assert.Equal(1, pp.SolDx.materiali.Count)
         Assert.Equal({-1, -1, -1}, pp.ValidaMat)
+
+        For Each b As Iris5.ClsPonte In {New Iris5.ClsPonteB(1), New Iris5.ClsPonteBW1(1)}
+            Dim r As Integer = b.nodo.Madd1 + b.nodo.M + 1
+            b.DivStrato(b.nodo.Nadd1, r)
+            b.Mtrl(b.nodo.Nadd1, r + 1) = New ClsMateriale With {.Descr = "Cordolo", .Lambda = 2, .Mu = 100}
+            Rispondi("", Sub() b.ElimStrato(b.nodo.Nadd1, r))
+            Assert.Equal("Cordolo", b.Mtrl(b.nodo.Nadd1, r).Descr)
+        Next
     End Sub
 
     ''' <summary>
