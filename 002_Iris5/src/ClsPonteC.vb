@@ -496,7 +496,7 @@ Public Class ClsPonteC
                             nodo.mat(0, indOrizz).Spess = 0
                         Else
                             For i As Integer = indOrizz To nodo.N + nodo.Nadd - 2
-                                For j As Integer = 0 To nodo.M
+                                For j As Integer = 0 To nodo.M + nodo.Madd - 1
                                     nodo.mat(j, i) = nodo.mat(j, i + 1).Clone
                                 Next
                             Next

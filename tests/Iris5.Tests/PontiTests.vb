@@ -165,7 +165,8 @@ Public Class PontiTests
     ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
     ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
     ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
-    ''' on the first of two added rows of B and BW1 takes that row away.
+    ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
+    ''' junction rows and columns it moves every cell after the deleted column.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -200,6 +201,18 @@ Public Class PontiTests
             Rispondi("", Sub() b.ElimStrato(b.nodo.Nadd1, r))
             Assert.Equal("Cordolo", b.Mtrl(b.nodo.Nadd1, r).Descr)
         Next
+
+        ' C of type 3: grid row 1 and column 1 are the junction, split here into two each.
+        Dim croce = Function()
+                        Dim c As New Iris5.ClsPonteC(3)
+                        c.DivStrato(0, 1)
+                        c.DivStrato(1, 0)
+                        c.Mtrl(2, 2) = New ClsMateriale With {.Descr = "Cordolo", .Lambda = 2, .Mu = 100}
+                        Return c
+                    End Function
+        Dim ca As Iris5.ClsPonteC = croce()
+        Rispondi("", Sub() ca.ElimStrato(1, 0))
+        Assert.Equal("Cordolo", ca.Mtrl(1, 2).Descr)
     End Sub
 
     ''' <summary>
