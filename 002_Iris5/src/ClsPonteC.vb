@@ -514,7 +514,7 @@ Public Class ClsPonteC
                             nodo.mat(nodo.M, 0).Spess = 0
                         Else
                             For i As Integer = indVert To nodo.M + nodo.Madd - 2
-                                For j As Integer = 0 To nodo.N - 1
+                                For j As Integer = 0 To nodo.N + nodo.Nadd - 1
                                     nodo.mat(i, j) = nodo.mat(i + 1, j).Clone
                                 Next
                             Next

@@ -166,7 +166,7 @@ Public Class PontiTests
     ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
     ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
     ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
-    ''' junction rows and columns it moves every cell after the deleted column.
+    ''' junction rows and columns it moves every cell after the deleted column or row.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -213,6 +213,9 @@ Public Class PontiTests
         Dim ca As Iris5.ClsPonteC = croce()
         Rispondi("", Sub() ca.ElimStrato(1, 0))
         Assert.Equal("Cordolo", ca.Mtrl(1, 2).Descr)
+        ca = croce()
+        Rispondi("", Sub() ca.ElimStrato(0, 1))
+        Assert.Equal("Cordolo", ca.Mtrl(2, 1).Descr)
     End Sub
 
     ''' <summary>
