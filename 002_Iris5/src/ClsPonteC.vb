@@ -443,7 +443,7 @@ Public Class ClsPonteC
             Case 0 To nodo.M - 1 'è uno strato verticale
                 If indOrizz = nodo.N + nodo.Nadd Then 'è a contatto con parete orizz.
                     If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.No Then
-                        If nodo.N = 1 Then
+                        If nodo.M = 1 Then
                             mParSup.materiali(0).Lambda = 0
                             mParSup.materiali(0).cat = ""
                         Else

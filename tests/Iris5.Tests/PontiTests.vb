@@ -166,7 +166,8 @@ Public Class PontiTests
     ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
     ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
     ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
-    ''' junction rows and columns it moves every cell after the deleted column or row.
+    ''' junction rows and columns it moves every cell after the deleted column or row, and on the
+    ''' only layer of the upper wall it empties that layer.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -216,6 +217,9 @@ Public Class PontiTests
         ca = croce()
         Rispondi("", Sub() ca.ElimStrato(0, 1))
         Assert.Equal("Cordolo", ca.Mtrl(2, 1).Descr)
+        ca = New Iris5.ClsPonteC(3) With {.ParInf = Parete()}
+        Rispondi("", Sub() ca.ElimStrato(3, 0))
+        Assert.Equal(1, ca.ParSup.materiali.Count)
     End Sub
 
     ''' <summary>
