@@ -531,7 +531,7 @@ Public Class ClsPonteC
 
             Case nodo.M + nodo.Madd 'è a contatto con la parete inferiore
                 If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.No Then
-                    If nodo.M = 1 Then
+                    If nodo.N = 1 Then
                         mParInf.materiali(0).Lambda = 0
                         mParInf.materiali(0).cat = ""
                     Else

@@ -167,7 +167,7 @@ Public Class PontiTests
     ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
     ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
     ''' junction rows and columns it moves every cell after the deleted column or row, and on the
-    ''' only layer of the upper wall it empties that layer.
+    ''' only layer of one wall it empties that layer.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -220,6 +220,9 @@ Public Class PontiTests
         ca = New Iris5.ClsPonteC(3) With {.ParInf = Parete()}
         Rispondi("", Sub() ca.ElimStrato(3, 0))
         Assert.Equal(1, ca.ParSup.materiali.Count)
+        ca = New Iris5.ClsPonteC(3) With {.ParSup = Parete()}
+        Rispondi("", Sub() ca.ElimStrato(0, 3))
+        Assert.Equal(1, ca.ParInf.materiali.Count)
     End Sub
 
     ''' <summary>
