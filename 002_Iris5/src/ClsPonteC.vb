@@ -349,11 +349,11 @@ Public Class ClsPonteC
                 Else
                     nodo.Madd += 1
                     nodo.mat(indVert, 0).Spess = 0.5 * nodo.mat(indVert, 0).Spess
-                    ' Rows are moved by reference, so after the split rows indVert and indVert + 1
-                    ' hold the same objects, halved thickness included.
+                    ' Each row takes a clone of the one before it, so after the split rows indVert
+                    ' and indVert + 1 both have the halved thickness, each in objects of its own.
                     For j As Integer = nodo.M + nodo.Madd - 1 To indVert + 1 Step -1
                         For i As Integer = 0 To nodo.N + nodo.Nadd - 1
-                            nodo.mat(j, i) = nodo.mat(j - 1, i)
+                            nodo.mat(j, i) = nodo.mat(j - 1, i).Clone
                         Next
                     Next
 
@@ -364,11 +364,11 @@ Public Class ClsPonteC
                 nodo.Nadd += 1
                 nodo.mat(0, indOrizz).Spess = 0.5 * nodo.mat(0, indOrizz).Spess
 
-                ' Columns are moved by reference, so the split column and its copy share the same
-                ' material objects.
+                ' Each column takes a clone of the one before it, so the split column and its copy
+                ' keep material objects of their own.
                 For j As Integer = nodo.N + nodo.Nadd - 1 To indOrizz + 1 Step -1
                     For i As Integer = 0 To nodo.M + nodo.Madd - 1
-                        nodo.mat(i, j) = nodo.mat(i, j - 1)
+                        nodo.mat(i, j) = nodo.mat(i, j - 1).Clone
                     Next
                 Next
 

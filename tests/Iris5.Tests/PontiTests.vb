@@ -167,7 +167,7 @@ Public Class PontiTests
     ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
     ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
     ''' junction rows and columns it moves every cell after the deleted column or row, and on the
-    ''' only layer of one wall it empties that layer.
+    ''' only layer of one wall it empties that layer. A split junction row keeps its own thickness.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -223,6 +223,11 @@ Public Class PontiTests
         ca = New Iris5.ClsPonteC(3) With {.ParSup = Parete()}
         Rispondi("", Sub() ca.ElimStrato(0, 3))
         Assert.Equal(1, ca.ParInf.materiali.Count)
+        ca = New Iris5.ClsPonteC(3)
+        ca.DivStrato(0, 1)
+        Dim gest As New Iris5.ClsGestFormC(ca)
+        gest.SpessVert(2) = 0.08
+        Assert.Equal(0.05, ca.nodo.mat(1, 0).Spess, 6)
     End Sub
 
     ''' <summary>
