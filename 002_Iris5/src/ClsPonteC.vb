@@ -349,11 +349,11 @@ Public Class ClsPonteC
                 Else
                     nodo.Madd += 1
                     nodo.mat(indVert, 0).Spess = 0.5 * nodo.mat(indVert, 0).Spess
-                    ' Rows are moved by reference, so after the split rows indVert and indVert + 1
-                    ' hold the same objects, halved thickness included.
+                    ' Each row takes a clone of the one before it, so after the split rows indVert
+                    ' and indVert + 1 both have the halved thickness, each in objects of its own.
                     For j As Integer = nodo.M + nodo.Madd - 1 To indVert + 1 Step -1
                         For i As Integer = 0 To nodo.N + nodo.Nadd - 1
-                            nodo.mat(j, i) = nodo.mat(j - 1, i)
+                            nodo.mat(j, i) = nodo.mat(j - 1, i).Clone
                         Next
                     Next
 
@@ -364,11 +364,11 @@ Public Class ClsPonteC
                 nodo.Nadd += 1
                 nodo.mat(0, indOrizz).Spess = 0.5 * nodo.mat(0, indOrizz).Spess
 
-                ' Columns are moved by reference, so the split column and its copy share the same
-                ' material objects.
+                ' Each column takes a clone of the one before it, so the split column and its copy
+                ' keep material objects of their own.
                 For j As Integer = nodo.N + nodo.Nadd - 1 To indOrizz + 1 Step -1
                     For i As Integer = 0 To nodo.M + nodo.Madd - 1
-                        nodo.mat(i, j) = nodo.mat(i, j - 1)
+                        nodo.mat(i, j) = nodo.mat(i, j - 1).Clone
                     Next
                 Next
 
@@ -443,7 +443,7 @@ Public Class ClsPonteC
             Case 0 To nodo.M - 1 'è uno strato verticale
                 If indOrizz = nodo.N + nodo.Nadd Then 'è a contatto con parete orizz.
                     If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.No Then
-                        If nodo.N = 1 Then
+                        If nodo.M = 1 Then
                             mParSup.materiali(0).Lambda = 0
                             mParSup.materiali(0).cat = ""
                         Else
@@ -496,7 +496,7 @@ Public Class ClsPonteC
                             nodo.mat(0, indOrizz).Spess = 0
                         Else
                             For i As Integer = indOrizz To nodo.N + nodo.Nadd - 2
-                                For j As Integer = 0 To nodo.M
+                                For j As Integer = 0 To nodo.M + nodo.Madd - 1
                                     nodo.mat(j, i) = nodo.mat(j, i + 1).Clone
                                 Next
                             Next
@@ -514,7 +514,7 @@ Public Class ClsPonteC
                             nodo.mat(nodo.M, 0).Spess = 0
                         Else
                             For i As Integer = indVert To nodo.M + nodo.Madd - 2
-                                For j As Integer = 0 To nodo.N - 1
+                                For j As Integer = 0 To nodo.N + nodo.Nadd - 1
                                     nodo.mat(i, j) = nodo.mat(i + 1, j).Clone
                                 Next
                             Next
@@ -531,7 +531,7 @@ Public Class ClsPonteC
 
             Case nodo.M + nodo.Madd 'è a contatto con la parete inferiore
                 If MessageBox.Show("Eliminare " & Mtrl(indOrizz, indVert).Descr & "?", "Elimina", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.No Then
-                    If nodo.M = 1 Then
+                    If nodo.N = 1 Then
                         mParInf.materiali(0).Lambda = 0
                         mParInf.materiali(0).cat = ""
                     Else

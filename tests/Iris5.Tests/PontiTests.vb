@@ -164,7 +164,10 @@ Public Class PontiTests
     ''' <summary>
     ''' A gap in the upper wall of a B bridge is highlighted on that wall's own cell (row 0), so
     ''' drawing the highlighted cell fills the gap. In a PP bridge the floor layer added by "Dividi"
-    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again.
+    ''' and left empty is pointed at on its own row, and "Elimina" takes it away again. "Elimina"
+    ''' on the first of two added rows of B and BW1 takes that row away; on a C corner with two
+    ''' junction rows and columns it moves every cell after the deleted column or row, and on the
+    ''' only layer of one wall it empties that layer. A split junction row keeps its own thickness.
     ''' </summary>
     <Fact>
     Public Sub ValidaMatIndicaLaLacunaDellaParete()
@@ -191,6 +194,40 @@ Public Class PontiTests
         Rispondi("", Sub() pp.ElimStrato(2, 3))
         Assert.Equal(1, pp.SolDx.materiali.Count)
         Assert.Equal({-1, -1, -1}, pp.ValidaMat)
+
+        For Each b As Iris5.ClsPonte In {New Iris5.ClsPonteB(1), New Iris5.ClsPonteBW1(1)}
+            Dim r As Integer = b.nodo.Madd1 + b.nodo.M + 1
+            b.DivStrato(b.nodo.Nadd1, r)
+            b.Mtrl(b.nodo.Nadd1, r + 1) = New ClsMateriale With {.Descr = "Cordolo", .Lambda = 2, .Mu = 100}
+            Rispondi("", Sub() b.ElimStrato(b.nodo.Nadd1, r))
+            Assert.Equal("Cordolo", b.Mtrl(b.nodo.Nadd1, r).Descr)
+        Next
+
+        ' C of type 3: grid row 1 and column 1 are the junction, split here into two each.
+        Dim croce = Function()
+                        Dim c As New Iris5.ClsPonteC(3)
+                        c.DivStrato(0, 1)
+                        c.DivStrato(1, 0)
+                        c.Mtrl(2, 2) = New ClsMateriale With {.Descr = "Cordolo", .Lambda = 2, .Mu = 100}
+                        Return c
+                    End Function
+        Dim ca As Iris5.ClsPonteC = croce()
+        Rispondi("", Sub() ca.ElimStrato(1, 0))
+        Assert.Equal("Cordolo", ca.Mtrl(1, 2).Descr)
+        ca = croce()
+        Rispondi("", Sub() ca.ElimStrato(0, 1))
+        Assert.Equal("Cordolo", ca.Mtrl(2, 1).Descr)
+        ca = New Iris5.ClsPonteC(3) With {.ParInf = Parete()}
+        Rispondi("", Sub() ca.ElimStrato(3, 0))
+        Assert.Equal(1, ca.ParSup.materiali.Count)
+        ca = New Iris5.ClsPonteC(3) With {.ParSup = Parete()}
+        Rispondi("", Sub() ca.ElimStrato(0, 3))
+        Assert.Equal(1, ca.ParInf.materiali.Count)
+        ca = New Iris5.ClsPonteC(3)
+        ca.DivStrato(0, 1)
+        Dim gest As New Iris5.ClsGestFormC(ca)
+        gest.SpessVert(2) = 0.08
+        Assert.Equal(0.05, ca.nodo.mat(1, 0).Spess, 6)
     End Sub
 
     ''' <summary>
