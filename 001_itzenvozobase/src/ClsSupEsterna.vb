@@ -205,11 +205,10 @@ Public Class ClsSupEsterna
                     comando.ExecuteNonQuery()
                 Catch
                 End Try
-                ' RIproverò a fare l'update
-                comando.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} " _
-                                                 + "WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString()), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString()), ID, IDpar)
-                ' The retry is always an UPDATE, even when the failed first statement was the
-                ' INSERT. It is not wrapped, so a second failure propagates to the caller.
+                ' RIproverò a fare l'update (o l'inserimento)
+                comando.CommandText = st
+                ' The retry repeats the first statement, UPDATE or INSERT. It is not wrapped, so a
+                ' second failure propagates to the caller.
                 comando.ExecuteNonQuery()
             End If
         End Try
@@ -348,9 +347,8 @@ Public Class ClsSupEsterna
                     comando.ExecuteNonQuery()
                 Catch
                 End Try
-                ' RIproverò a fare l'update
-                comando.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} " _
-                                                 + "WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString()), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString()), ID, IDpar)
+                ' RIproverò a fare l'update (o l'inserimento)
+                comando.CommandText = st
                 comando.ExecuteNonQuery()
             End If
         End Try

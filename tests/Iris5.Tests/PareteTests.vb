@@ -15,6 +15,15 @@ Public Class PareteTests
         Return cnn
     End Function
 
+    ' Archivio Jet vuoto: la stand-in OleDb lo apre come file SQLite.
+    Private Shared Function ConnessioneOleDb() As OleDb.OleDbConnection
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "supEst_" & Guid.NewGuid.ToString("N") & ".mdb")
+        IO.File.WriteAllBytes(file, {})
+        Dim cnn As New OleDb.OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, file))
+        cnn.Open()
+        Return cnn
+    End Function
+
     <Fact>
     Public Sub CalcTot_DaUSpessoreEMassaDegliStrati()
         Dim par = Parete()
@@ -85,6 +94,17 @@ Public Class PareteTests
             Assert.Equal({0.4, 0.36}, {letto.Area, letto.Spess})
             letto.Elimina(cnn, "pannelli", "ID", 5)
             Assert.Equal(0L, CLng(New SQLite.SQLiteCommand("SELECT COUNT(*) FROM pannelliMat", cnn).ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SupEst_InserimentoInTabellaSenzaEpsAggiungeLaRiga()
+        Using cnn = ConnessioneOleDb()
+            Call New OleDb.OleDbCommand("CREATE TABLE pannelli (ID INT, IDpar INT, indCol TINYINT, alpha DOUBLE, bIrr TINYINT, A INT, R INT, G INT, B INT, azienda TEXT, nome TEXT, codice TEXT)", cnn).ExecuteNonQuery()
+            Call New ClsSupEsterna With {.Eps = 0.85}.Salva(cnn, "pannelli", 5, 0, 0)
+            Dim letto As New ClsSupEsterna
+            letto.Apri(cnn, "pannelli", 5, 0)
+            Assert.Equal(0.85, letto.Eps)
         End Using
     End Sub
 
