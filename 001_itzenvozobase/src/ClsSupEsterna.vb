@@ -268,9 +268,9 @@ Public Class ClsSupEsterna
                 comando.ExecuteNonQuery()
             Catch
             End Try
-            ' Blanks these three columns on every row, including values already stored in
-            ' columns that existed before.
-            comando.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            ' Blanks only the empty (NULL) cells of these three columns, as those of a column
+            ' just added; the values already stored stay.
+            comando.CommandText = String.Format("UPDATE {0} SET azienda=IIF(azienda IS NULL,'',azienda), nome=IIF(nome IS NULL,'',nome), codice=IIF(codice IS NULL,'',codice)", tabella)
             comando.ExecuteNonQuery()
             ' poi riesco
             comando.CommandText = String.Format("UPDATE {0} SET azienda='{1}', nome='{2}', codice='{3}' WHERE ID={4} AND IDpar={5}", tabella, ZenvozoUtil.Apo2(azienda), ZenvozoUtil.Apo2(nome), ZenvozoUtil.Apo2(codice), ID, IDpar)
