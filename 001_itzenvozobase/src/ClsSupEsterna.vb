@@ -391,7 +391,7 @@ Public Class ClsSupEsterna
                 comando.ExecuteNonQuery()
             Catch
             End Try
-            comando.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            comando.CommandText = String.Format("UPDATE {0} SET azienda=COALESCE(azienda,''), nome=COALESCE(nome,''), codice=COALESCE(codice,'')", tabella)
             comando.ExecuteNonQuery()
             ' poi riesco
             comando.CommandText = String.Format("UPDATE {0} SET azienda='{1}', nome='{2}', codice='{3}' WHERE ID={4} AND IDpar={5}", tabella, ZenvozoUtil.Apo2(azienda), ZenvozoUtil.Apo2(nome), ZenvozoUtil.Apo2(codice), ID, IDpar)

@@ -121,6 +121,18 @@ Public Class PareteTests
     End Sub
 
     <Fact>
+    Public Sub SupEst_ColonnaCodiceAggiuntaTieneINomiDelleAltreRighe()
+        Using cnn = Connessione()
+            Call New SQLite.SQLiteCommand("CREATE TABLE pannelli (ID INT, IDpar INT, indCol TINYINT, alpha DOUBLE, bIrr TINYINT, eps DOUBLE, A INT, R INT, G INT, B INT, azienda TEXT, nome TEXT);" &
+                "INSERT INTO pannelli (ID, IDpar, azienda, nome) VALUES (1, 0, 'Ditta', 'Intonaco')", cnn).ExecuteNonQuery()
+            Call New ClsSupEsterna With {.nome = "Pittura"}.Salva(cnn, "pannelli", 2, 0, 0)
+            Dim letto As New ClsSupEsterna
+            letto.Apri(cnn, "pannelli", 1, 0)
+            Assert.Equal({"Ditta", "Intonaco"}, {letto.azienda, letto.nome})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Giunto_SalvatoSenzaTabellaERiaperto()
         Using cnn = Connessione()
             Dim g As New ClsGiunto With {.Psi = 0.06, .LunghTot = 4.8, .BMiglio = 1}
