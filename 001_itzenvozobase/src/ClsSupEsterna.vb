@@ -205,11 +205,10 @@ Public Class ClsSupEsterna
                     comando.ExecuteNonQuery()
                 Catch
                 End Try
-                ' RIproverò a fare l'update
-                comando.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} " _
-                                                 + "WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString()), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString()), ID, IDpar)
-                ' The retry is always an UPDATE, even when the failed first statement was the
-                ' INSERT. It is not wrapped, so a second failure propagates to the caller.
+                ' RIproverò a fare l'update (o l'inserimento)
+                comando.CommandText = st
+                ' The retry repeats the first statement, UPDATE or INSERT. It is not wrapped, so a
+                ' second failure propagates to the caller.
                 comando.ExecuteNonQuery()
             End If
         End Try
@@ -269,9 +268,9 @@ Public Class ClsSupEsterna
                 comando.ExecuteNonQuery()
             Catch
             End Try
-            ' Blanks these three columns on every row, including values already stored in
-            ' columns that existed before.
-            comando.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            ' Blanks only the empty (NULL) cells of these three columns, as those of a column
+            ' just added; the values already stored stay.
+            comando.CommandText = String.Format("UPDATE {0} SET azienda=IIF(azienda IS NULL,'',azienda), nome=IIF(nome IS NULL,'',nome), codice=IIF(codice IS NULL,'',codice)", tabella)
             comando.ExecuteNonQuery()
             ' poi riesco
             comando.CommandText = String.Format("UPDATE {0} SET azienda='{1}', nome='{2}', codice='{3}' WHERE ID={4} AND IDpar={5}", tabella, ZenvozoUtil.Apo2(azienda), ZenvozoUtil.Apo2(nome), ZenvozoUtil.Apo2(codice), ID, IDpar)
@@ -348,9 +347,8 @@ Public Class ClsSupEsterna
                     comando.ExecuteNonQuery()
                 Catch
                 End Try
-                ' RIproverò a fare l'update
-                comando.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} " _
-                                                 + "WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString()), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString()), ID, IDpar)
+                ' RIproverò a fare l'update (o l'inserimento)
+                comando.CommandText = st
                 comando.ExecuteNonQuery()
             End If
         End Try
@@ -393,7 +391,7 @@ Public Class ClsSupEsterna
                 comando.ExecuteNonQuery()
             Catch
             End Try
-            comando.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            comando.CommandText = String.Format("UPDATE {0} SET azienda=COALESCE(azienda,''), nome=COALESCE(nome,''), codice=COALESCE(codice,'')", tabella)
             comando.ExecuteNonQuery()
             ' poi riesco
             comando.CommandText = String.Format("UPDATE {0} SET azienda='{1}', nome='{2}', codice='{3}' WHERE ID={4} AND IDpar={5}", tabella, ZenvozoUtil.Apo2(azienda), ZenvozoUtil.Apo2(nome), ZenvozoUtil.Apo2(codice), ID, IDpar)
