@@ -8,6 +8,7 @@ Partial Public Class FrmDefPonte
 
     Private Sub GrdStrutt_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GrdStrutt.CellClick
         Dim parete As New ClsPareteIris
+        Dim bStrutt12 As Boolean = True, bStrutt34 As Boolean = True
 
         ' AddPonte runs before the dialogs open, so it runs even if the user cancels and nothing
         ' changes.
@@ -49,6 +50,8 @@ Partial Public Class FrmDefPonte
                 Else
                     parete = Nothing
                 End If
+                ' The ticks are kept here: the form is disposed below.
+                bStrutt12 = .ChkStrutt12.Checked : bStrutt34 = .ChkStrutt34.Checked
                 .Close()
                 .Dispose()
             End With
@@ -73,12 +76,13 @@ Partial Public Class FrmDefPonte
                     Case "C"
                         ponte.ParSup = parete
                     Case "A", "IW", "T"
-                        ' The check boxes decide whether SolSx, SolDx or both receive the wall.
-                        ' MergePar then runs on the pair either way.
-                        If frmApriPar.ChkStrutt12.Checked Then
+                        ' The check boxes of the archive dialog decide whether SolSx, SolDx or both
+                        ' receive the wall (both for a wall from "Crea struttura"). MergePar then
+                        ' runs on the pair either way.
+                        If bStrutt12 Then
                             ponte.SolSx = parete
                         End If
-                        If frmApriPar.ChkStrutt34.Checked Then
+                        If bStrutt34 Then
                             ponte.SolDx = parete
                         End If
                         ponte.MergePar(ponte.SolSx, ponte.SolDx)

@@ -462,4 +462,29 @@ Public Class PontiTests
         frm.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' "Da archivio" on the second row of a T bridge, with "Struttura 3" unticked in FrmApriPar,
+    ''' gives the structure opened to structure 1 alone.
+    ''' </summary>
+    <Fact>
+    Public Sub StrutturaDaArchivioSoloAQuellaSpuntata()
+        ZenvozoIO.ImpostaDB()
+        Prog.ponti.Clear()
+        Prog.ponti.Add(New Iris5.ClsPonteT(1) With {.ParInf = Parete()})
+        GetType(Iris5.ClsProgIris).Assembly.GetType("Iris5.modIris").GetField("IDpon").SetValue(Nothing, 1)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim t As Type = GetType(Iris5.FrmApriPar)
+        Dim frm As New Iris5.FrmDefPonte
+        frm.Carica()
+        ConDialogo(Of Iris5.FrmApriPar)(Sub(dlg)
+                                            dlg.ChkStrutt34.Checked = False
+                                            t.GetMethod("GrdPar_CellClick", flags).Invoke(dlg, {dlg, New Windows.Forms.DataGridViewCellEventArgs(0, 0)})
+                                            t.GetMethod("BtnApri_Click", flags).Invoke(dlg, {dlg, EventArgs.Empty})
+                                        End Sub,
+                                        Sub() GetType(Iris5.FrmDefPonte).GetMethod("GrdStrutt_CellClick", flags).Invoke(frm, {frm, New Windows.Forms.DataGridViewCellEventArgs(0, 1)}))
+        Assert.StartsWith("Copertura", Prog.ponti(0).SolSx.Descr)
+        Assert.Equal("", Prog.ponti(0).SolDx.Descr)
+        frm.Dispose()
+    End Sub
+
 End Class
