@@ -920,9 +920,9 @@ Public Class ClsTerra
     ''' Inoltre crea i record appropriati anche per gli elementi che lo costituiscono.</remarks>
     Public Sub Salva(ByRef cnn As SQLiteConnection, ByVal ID As Integer, Optional ByVal IDterr As Integer = 0)
         Dim cmd As New SQLiteCommand(cnn)
-        ' With IDterr 0, the old record is matched by type instead of IDterr.
+        ' With IDterr 0, the old record is matched by bVesp instead of IDterr.
         If IDterr = 0 Then
-            cmd.CommandText = "DELETE FROM terra WHERE ID=" & ID & " AND tipo=" & mBvesp
+            cmd.CommandText = "DELETE FROM terra WHERE ID=" & ID & " AND bVesp=" & mBvesp
         Else
             cmd.CommandText = "DELETE FROM terra WHERE ID=" & ID & " AND IDterr =" & IDterr
         End If

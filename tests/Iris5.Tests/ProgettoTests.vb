@@ -194,6 +194,21 @@ Public Class ProgettoTests
         Prog = New Iris5.ClsProgIris
         ModIO("Apri", file)
         Assert.Equal(2.5, CType(Prog.ponti(1), Iris5.ClsPonteGF).terreno.Terra.Lambda)
+
+        ' The soil saved on its own (ClsTerra.Salva, IDterr 0) twice into a file reopens as last
+        ' saved.
+        Using cnn As New SQLite.SQLiteConnection("Data Source=" & IO.Path.GetTempFileName())
+            cnn.Open()
+            ok.Start()
+            For Each lambda As Double In {1.5, 2.5}
+                gf.terreno.Terra.Lambda = lambda
+                gf.terreno.Salva(cnn, 7)
+            Next
+            Dim ter As New Iris5.ClsTerra(0)
+            ter.Apri(cnn, 7, 0)
+            Assert.Equal(2.5, ter.Terra.Lambda)
+            ok.Stop()
+        End Using
     End Sub
 
     <Fact>
