@@ -935,13 +935,13 @@ Public Class ClsTerra
 
         Try
             ' Numbers go through ToString, which follows the current culture, and then VirgPunto.
-            ' Only descr is a parameter, and null is saved as empty text. Errors on insert are
-            ' ignored.
+            ' Only descr is a parameter, and null is saved as empty text. A failed insert raises
+            ' its error, so nothing more is saved against a missing record.
             cmd.CommandText = "INSERT INTO terra (ID,IDterr,bVesp,descr,tipoTerr,lambda) VALUES (" & ID & "," & IDterr & "," & mBvesp & ",@descr," & mTipoTerr & "," & ZenvozoUtil.VirgPunto(mTerra.Lambda.ToString) & ")"
             cmd.Parameters.AddWithValue("@descr", If(descr, ""))
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Throw
         End Try
         cmd.Parameters.Clear()
         If mBvesp = 1 Then
@@ -999,7 +999,7 @@ Public Class ClsTerra
             cmd.Parameters.AddWithValue("@descr", If(descr, ""))
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Throw
         End Try
         cmd.Parameters.Clear()
         If mBvesp = 1 Then

@@ -196,7 +196,7 @@ Public Class ProgettoTests
         Assert.Equal(2.5, CType(Prog.ponti(1), Iris5.ClsPonteGF).terreno.Terra.Lambda)
 
         ' The soil saved on its own (ClsTerra.Salva, IDterr 0) twice into a file reopens as last
-        ' saved.
+        ' saved; into an older terra table without IDterr its save fails aloud.
         Using cnn As New SQLite.SQLiteConnection("Data Source=" & IO.Path.GetTempFileName())
             cnn.Open()
             ok.Start()
@@ -207,6 +207,8 @@ Public Class ProgettoTests
             Dim ter As New Iris5.ClsTerra(0)
             ter.Apri(cnn, 7, 0)
             Assert.Equal(2.5, ter.Terra.Lambda)
+            Call New SQLite.SQLiteCommand("DROP TABLE terra; CREATE TABLE terra (ID INTEGER, tipo INTEGER, tipoPar INTEGER, descr TEXT)", cnn).ExecuteNonQuery()
+            Assert.ThrowsAny(Of Exception)(Sub() gf.terreno.Salva(cnn, 7))
             ok.Stop()
         End Using
     End Sub
