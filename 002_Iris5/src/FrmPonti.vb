@@ -264,7 +264,9 @@ Public Class FrmPonti
         Dim finx = New OpenFileDialog
         finx.Filter = "File XML (*.xml)|*.xml;*.elx"
         If finx.ShowDialog(FrmMainIris) = Windows.Forms.DialogResult.Cancel Then Exit Sub
-        Dim pon = ImportaXML(finx.FileName)
+        Dim pon As ClsPonte = Nothing
+        ' A file that ends before its structures do makes the reading fail; it is not read either.
+        Try : pon = ImportaXML(finx.FileName) : Catch : End Try
         If pon Is Nothing Then MsgBox("Impossibile leggere il file XML") : Exit Sub
         prog.ponti.Add(pon)
         Dim nd = FrmMainIris.trvPonti.Nodes(0).Nodes(2)

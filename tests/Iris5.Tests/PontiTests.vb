@@ -322,7 +322,8 @@ Public Class PontiTests
     ''' (InvertiEstInt), the plaster's λ from its resistance and μ made positive, and it calculates
     ''' to a finite Psi, named after the file. A "C" at position 2 is the corner of type 6 and takes the
     ''' file's two walls. A file without the import tags (as "Esporta XML" writes it) ends the reading in
-    ''' time, and "Importa da XML" says it could not read it and adds no bridge.
+    ''' time, and "Importa da XML" says it could not read it and adds no bridge; so it does for a file
+    ''' whose structures are missing.
     ''' </summary>
     <Fact>
     Public Sub ImportaXmlAngolo()
@@ -350,6 +351,7 @@ Public Class PontiTests
         Dim frm As New Iris5.FrmPonti
         Dim clic As Reflection.MethodInfo = GetType(Iris5.FrmPonti).GetMethod("BtnXML_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Assert.Equal({"Impossibile leggere il file XML"}, Rispondi(senza, Sub() clic.Invoke(frm, {frm, EventArgs.Empty})))
+        Assert.Equal({"Impossibile leggere il file XML"}, Rispondi(FileXml("Ca1", 0), Sub() clic.Invoke(frm, {frm, EventArgs.Empty})))
         Assert.Equal(1, Prog.ponti.Count)
         frm.Dispose()
     End Sub
