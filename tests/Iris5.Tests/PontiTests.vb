@@ -359,7 +359,8 @@ Public Class PontiTests
     ''' (InvertiEstInt), the plaster's λ from its resistance and μ made positive, and it calculates
     ''' to a finite Psi, named after the file. A "C" at position 2 is the corner of type 6 and takes the
     ''' file's two walls. A file without the import tags (as "Esporta XML" writes it) ends the reading in
-    ''' time, and "Importa da XML" says it could not read it and adds no bridge.
+    ''' time, and "Importa da XML" says it could not read it and adds no bridge; so it does for a file
+    ''' whose structures are missing.
     ''' </summary>
     <Fact>
     Public Sub ImportaXmlAngolo()
@@ -387,6 +388,7 @@ Public Class PontiTests
         Dim frm As New Iris5.FrmPonti
         Dim clic As Reflection.MethodInfo = GetType(Iris5.FrmPonti).GetMethod("BtnXML_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Assert.Equal({"Impossibile leggere il file XML"}, Rispondi(senza, Sub() clic.Invoke(frm, {frm, EventArgs.Empty})))
+        Assert.Equal({"Impossibile leggere il file XML"}, Rispondi(FileXml("Ca1", 0), Sub() clic.Invoke(frm, {frm, EventArgs.Empty})))
         Assert.Equal(1, Prog.ponti.Count)
         frm.Dispose()
     End Sub
@@ -496,6 +498,31 @@ Public Class PontiTests
         t.GetMethod("BtnRedo_Click", flags).Invoke(frm, {frm, EventArgs.Empty})
         Assert.Equal(2, Prog.ponti(0).Mtrl(0, 0).Lambda)
         Assert.False(CType(t.GetProperty("BtnRedo", flags).GetValue(frm), Windows.Forms.Button).Enabled)
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' "Da archivio" on the second row of a T bridge, with "Struttura 3" unticked in FrmApriPar,
+    ''' gives the structure opened to structure 1 alone.
+    ''' </summary>
+    <Fact>
+    Public Sub StrutturaDaArchivioSoloAQuellaSpuntata()
+        ZenvozoIO.ImpostaDB()
+        Prog.ponti.Clear()
+        Prog.ponti.Add(New Iris5.ClsPonteT(1) With {.ParInf = Parete()})
+        GetType(Iris5.ClsProgIris).Assembly.GetType("Iris5.modIris").GetField("IDpon").SetValue(Nothing, 1)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim t As Type = GetType(Iris5.FrmApriPar)
+        Dim frm As New Iris5.FrmDefPonte
+        frm.Carica()
+        ConDialogo(Of Iris5.FrmApriPar)(Sub(dlg)
+                                            dlg.ChkStrutt34.Checked = False
+                                            t.GetMethod("GrdPar_CellClick", flags).Invoke(dlg, {dlg, New Windows.Forms.DataGridViewCellEventArgs(0, 0)})
+                                            t.GetMethod("BtnApri_Click", flags).Invoke(dlg, {dlg, EventArgs.Empty})
+                                        End Sub,
+                                        Sub() GetType(Iris5.FrmDefPonte).GetMethod("GrdStrutt_CellClick", flags).Invoke(frm, {frm, New Windows.Forms.DataGridViewCellEventArgs(0, 1)}))
+        Assert.StartsWith("Copertura", Prog.ponti(0).SolSx.Descr)
+        Assert.Equal("", Prog.ponti(0).SolDx.Descr)
         frm.Dispose()
     End Sub
 
