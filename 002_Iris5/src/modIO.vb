@@ -1303,6 +1303,7 @@ Module modIO
                             .Terra.Lambda = rsPonti("lambda")
                             .Terra.Mu = rsPonti("mu")
                         End With
+                        rsPonti.Close()
 
 
                     End If
